@@ -1,0 +1,40 @@
+Imports System.Data.Common
+Imports System.Data.Odbc
+
+Namespace DBA
+
+
+  ''' <summary>
+  ''' Wraps the ODBC provider factory. Every object comes back unconfigured, so callers set
+  ''' connection strings, command text and parameter values themselves.
+  ''' </summary>
+  Public Class ODBCConnector : Implements ICusomDataAccessor
+
+    Private factory As OdbcFactory
+
+    Public Sub New()
+      factory = OdbcFactory.Instance
+    End Sub
+
+    Public Function CreateAdapter() As System.Data.IDbDataAdapter Implements ICusomDataAccessor.CreateAdapter
+      Return factory.CreateDataAdapter
+    End Function
+
+    Public Function CreateCommand() As System.Data.IDbCommand Implements ICusomDataAccessor.CreateCommand
+      Return factory.CreateCommand
+    End Function
+
+    ''' <summary>
+    ''' The connection has no connection string and is not opened; the caller must set both.
+    ''' </summary>
+    Public Function CreateDatabase() As System.Data.IDbConnection Implements ICusomDataAccessor.CreateDatabase
+      Return factory.CreateConnection
+    End Function
+
+    Public Function CreateParameter() As System.Data.IDataParameter Implements ICusomDataAccessor.CreateParameter
+      Return factory.CreateParameter
+    End Function
+
+  End Class
+
+End Namespace
