@@ -10,7 +10,7 @@ Imports EvmeFen
 Namespace DBA
     ''' <summary>
     ''' Data access for the 表紙登録_工事名２ table. Every method that opens its own connection uses the
-    ''' same GetConnection("1", "利用者", "", ConnectionType.SqlServer) call, so all reads and writes
+    ''' same GetConnection("1", "外堀", "", ConnectionType.SqlServer) call, so all reads and writes
     ''' go to one SQL Server database.
     ''' </summary>
     Public Class dbaHyoshiToroku_KojiMei2
@@ -23,7 +23,7 @@ Namespace DBA
         ''' <returns>検索結果(DataTable)</returns>
         Public Function SelectListData() As DataTable
             ' All rows are returned, deleted ones included, ordered by 位置.
-            Dim ds As DataSet = ExecuteDataset(GetConnection("1", "利用者", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL())
+            Dim ds As DataSet = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL())
 
             ' An empty result gives Nothing, not an empty DataTable, so callers must check for
             ' Nothing before reading rows. The other Select methods follow the same rule.
@@ -77,7 +77,7 @@ Namespace DBA
             clsParam.ConvArrayToParam(ArySearch, sqlParam)
 
             '2014/02/26 セキュリティ対応
-            ds = ExecuteDataset(GetConnection("1", "利用者", "", ConnectionType.SqlServer), CommandType.Text, sql, sqlParam)
+            ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, sql, sqlParam)
 
             If IsNothing(ds) OrElse IsNothing(ds.Tables(0)) OrElse ds.Tables(0).Rows.Count = 0 Then
                 Return Nothing
@@ -212,7 +212,7 @@ Namespace DBA
 
             sqlParam(0) = CreateHasSettedParameter("@Meisyo", Meisyo)
 
-            ds = ExecuteDataset(GetConnection("1", "利用者", "", ConnectionType.SqlServer), CommandType.Text, CreateUserDataSQL(), sqlParam)
+            ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateUserDataSQL(), sqlParam)
 
             If IsNothing(ds) OrElse IsNothing(ds.Tables(0)) OrElse ds.Tables(0).Rows.Count = 0 Then
                 Return Nothing
@@ -298,7 +298,7 @@ Namespace DBA
             ' This overload owns its connection and transaction. On any error it rolls back and
             ' rethrows, and Finally disposes both whether the insert succeeded or not.
             Dim Ret As Integer = 0
-            Dim cn As IDbConnection = GetConnection("1", "利用者", "", ConnectionType.SqlServer)
+            Dim cn As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
             Dim tran As IDbTransaction = Nothing
             Try
                 cn.Open()
@@ -407,7 +407,7 @@ Namespace DBA
         '2014/02/26 セキュリティ対応
         Public Overloads Function Update(ByVal entity As entityMast) As Integer
             Dim Ret As Integer = 0
-            Dim cn As IDbConnection = GetConnection("1", "利用者", "", ConnectionType.SqlServer)
+            Dim cn As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
             Dim tran As IDbTransaction = Nothing
             Try
                 cn.Open()
@@ -489,7 +489,7 @@ Namespace DBA
 
             ' The query selects NO itself, so this returns the NO passed in when a row exists and
             ' "" when none does. 名称 is never read here.
-            strRet = ConvNullToString(ExecuteScalar(GetConnection("1", "利用者", "", ConnectionType.SqlServer), CommandType.Text, CreateGetNameSQL(), sqlParam), "")
+            strRet = ConvNullToString(ExecuteScalar(GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateGetNameSQL(), sqlParam), "")
 
             Return strRet
         End Function

@@ -54,7 +54,7 @@ Public Class dbaJyokyo
     ''' </summary>
     ''' <returns>取得データ テーブル</returns>
     Public Function SelectListData() As DataTable
-        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("0", "田中", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL)
+        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("0", "内堀", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL)
         If IsNothing(ds) = True Then Return Nothing
         If IsNothing(ds.Tables(0)) = True Then Return Nothing
         ' An empty result comes back as Nothing, not as an empty table, so callers must test for
@@ -121,7 +121,7 @@ Public Class dbaJyokyo
         sql = CreateListDataSQL2(strCode_F, strCode_T, strMeisyo, bolDelFlg, strTorokuBi_F, strTorokuBi_T, strKoshinBi_F, strKoshinBi_T, strTorokuUser, strKoshinUser, ArySearch, Param)
         Param.ConvArrayToParam(ArySearch, aryParam)
 
-        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("0", "田中", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, sql, aryParam)
+        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("0", "内堀", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, sql, aryParam)
         If IsNothing(ds) = True Then Return Nothing
         If IsNothing(ds.Tables(0)) = True Then Return Nothing
         If ds.Tables(0).Rows.Count = 0 Then Return Nothing
@@ -330,7 +330,7 @@ Public Class dbaJyokyo
 
         ' Finds the row by code whatever its delete flag, so deleted statuses can be read back
         ' here. Returns Nothing when no row matches.
-        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("0", "田中", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, CreateUserDataSQL1, p1)
+        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("0", "内堀", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, CreateUserDataSQL1, p1)
         If IsNothing(ds) = True Then Return Nothing
         If IsNothing(ds.Tables(0)) = True Then Return Nothing
         If ds.Tables(0).Rows.Count = 0 Then Return Nothing
@@ -439,7 +439,7 @@ Public Class dbaJyokyo
 
         Dim cn As IDbConnection
         ' This overload owns the connection and the transaction from open to dispose.
-        cn = GetConnection("0", "田中", "", DbCommon.ConnectionType.SqlServer)
+        cn = GetConnection("0", "内堀", "", DbCommon.ConnectionType.SqlServer)
 
         Dim tran As IDbTransaction = Nothing
         Try
@@ -567,7 +567,7 @@ Public Class dbaJyokyo
         Dim cn As IDbConnection
         ' Same connection and transaction ownership as Insert1: rollback and rethrow on failure,
         ' dispose in every case.
-        cn = GetConnection("0", "田中", "", DbCommon.ConnectionType.SqlServer)
+        cn = GetConnection("0", "内堀", "", DbCommon.ConnectionType.SqlServer)
 
         Dim tran As IDbTransaction = Nothing
         Try

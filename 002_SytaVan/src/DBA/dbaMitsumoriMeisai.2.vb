@@ -22,7 +22,7 @@ Partial Public Class dbaMitsumoriMeisai
         Dim srpCount As Integer = 0
 
         ' コネクションを取得
-        Dim cn As IDbConnection = Helper.GetConnection("1", "見本工業", "", DbCommon.ConnectionType.SqlServer)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         ' トランザクション
         Dim tran As IDbTransaction = Nothing
 

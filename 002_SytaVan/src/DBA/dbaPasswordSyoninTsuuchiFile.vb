@@ -23,7 +23,7 @@ Namespace DBA
                 MelleRa.DBA.Helper.CreateHasSettedParameter("SyoninSetteiCD", strSyoninSetteiCD)
             }
 
-            ds = MelleRa.DBA.Helper.ExecuteDataset(MelleRa.DBA.Helper.GetConnection("1", "belsara", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer), _
+            ds = MelleRa.DBA.Helper.ExecuteDataset(MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer), _
                                                        CommandType.Text, _
                                                        CreateListDataSQL(strSyoninSetteiCD), _
                                                        objParams)
@@ -85,7 +85,7 @@ Namespace DBA
 
             Dim iRet As Integer = 0
 
-            Dim cn As IDbConnection = MelleRa.DBA.Helper.GetConnection("1", "belsara", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
+            Dim cn As IDbConnection = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -195,7 +195,7 @@ Namespace DBA
 
             Dim iRet As Integer = 0
 
-            Dim cn As IDbConnection = MelleRa.DBA.Helper.GetConnection("1", "belsara", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
+            Dim cn As IDbConnection = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 

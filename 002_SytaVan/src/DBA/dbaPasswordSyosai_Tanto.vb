@@ -21,7 +21,7 @@ Namespace DBA
                                                 MelleRa.DBA.Helper.CreateHasSettedParameter("@Kbn", strKbn) _
                                                 }
 
-            ds = MelleRa.DBA.Helper.ExecuteDataset(MelleRa.DBA.Helper.GetConnection("1", "belsara", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer),
+            ds = MelleRa.DBA.Helper.ExecuteDataset(MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer),
                                                        CommandType.Text,
                                                        CreateListDataSQL(),
                                                        objParams)
@@ -77,7 +77,7 @@ Namespace DBA
 
             Dim iRet As Integer = 0
 
-            Dim cn As IDbConnection = MelleRa.DBA.Helper.GetConnection("1", "belsara", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
+            Dim cn As IDbConnection = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 

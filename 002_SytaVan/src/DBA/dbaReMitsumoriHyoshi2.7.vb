@@ -172,7 +172,7 @@ Namespace DBA
       Dim result As Integer = 0
       ' Each call opens its own connection, so this update cannot join a caller's transaction. Use
       ' the overload that takes a transaction for that.
-      Dim cn As IDbConnection = GetConnection("1", "サンプル建設", "", ConnectionType.SqlServer)
+      Dim cn As IDbConnection = GetConnection("1", "大手門", "", ConnectionType.SqlServer)
       Dim tran As IDbTransaction = Nothing
 
       Try
@@ -278,7 +278,7 @@ Namespace DBA
       Dim result As Integer = 0
       ' Same pattern as Update2: its own connection, ReadCommitted, commit on success, rollback
       ' and rethrow on failure.
-      Dim cn As IDbConnection = GetConnection("1", "サンプル建設", "", ConnectionType.SqlServer)
+      Dim cn As IDbConnection = GetConnection("1", "大手門", "", ConnectionType.SqlServer)
       Dim tran As IDbTransaction = Nothing
 
       Try
@@ -361,7 +361,7 @@ Namespace DBA
 
       Dim result As Integer = 0
       ' Same transaction wrapper as Update2 and Update3, applied to the totals update.
-      Dim cn As IDbConnection = GetConnection("1", "サンプル建設", "", ConnectionType.SqlServer)
+      Dim cn As IDbConnection = GetConnection("1", "大手門", "", ConnectionType.SqlServer)
       Dim tran As IDbTransaction = Nothing
 
       Try

@@ -19,7 +19,7 @@ Public Class dbaTenkenKeihiKeisanMeisaiFile
         Dim prm(1) As IDataParameter
         prm(0) = Helper.CreateHasSettedParameter("@MeisaiTsunagiKbn", strSetMeisai)
         prm(1) = Helper.CreateHasSettedParameter("@GyoNo", strGyoNo)
-        dataset = Helper.ExecuteDataset(Helper.GetConnection("1", "山田", "", DbCommon.ConnectionType.SqlServer), _
+        dataset = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer), _
                                            CommandType.Text, _
                                            CreateListDataSQL(strSetMeisai, strGyoNo), _
                                            prm)
@@ -82,7 +82,7 @@ Public Class dbaTenkenKeihiKeisanMeisaiFile
         Dim prm(1) As IDataParameter
         prm(0) = Helper.CreateHasSettedParameter("@MeisaiTsunagiKbn", strSetMeisai)
         prm(1) = Helper.CreateHasSettedParameter("@GyoNo", strGyoNo)
-        dataset = Helper.ExecuteDataset(Helper.GetConnection("1", "山田", "", DbCommon.ConnectionType.SqlServer), _
+        dataset = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer), _
                                            CommandType.Text, _
                                            CreateListDataSQL(strSetMeisai, strGyoNo), _
                                            prm)
@@ -134,7 +134,7 @@ Public Class dbaTenkenKeihiKeisanMeisaiFile
     Public Overloads Function Insert(ByVal entity As Entity.entityTenkenKeihikeisanMeisaiFile) As Integer
         Dim i_Ret As Integer = 0
         '-- コネクションの取得
-        Dim conn As IDbConnection = Helper.GetConnection("1", "山田", "", DbCommon.ConnectionType.SqlServer)
+        Dim conn As IDbConnection = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             conn.Open()
@@ -294,7 +294,7 @@ Public Class dbaTenkenKeihiKeisanMeisaiFile
     Public Overloads Function Update(ByVal entity As Entity.entityTenkenKeihikeisanMeisaiFile) As Integer
         Dim i_Ret As Integer = 0
         '-- コネクションの取得
-        Dim conn As IDbConnection = Helper.GetConnection("1", "山田", "", DbCommon.ConnectionType.SqlServer)
+        Dim conn As IDbConnection = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             conn.Open()
