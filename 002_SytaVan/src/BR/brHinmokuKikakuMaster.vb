@@ -271,7 +271,7 @@ Public Class brHinmokuKikakuMaster
 
             ' Only statements issued on the transaction begun below belong to it. Each write
             ' method sets up its own, so two calls never share one commit.
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -341,7 +341,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -385,7 +385,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -426,7 +426,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -480,7 +480,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -539,7 +539,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -582,7 +582,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -624,7 +624,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -665,7 +665,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -709,7 +709,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -941,7 +941,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -983,7 +983,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -1022,7 +1022,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -1086,7 +1086,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -1130,7 +1130,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始
@@ -1173,7 +1173,7 @@ Public Class brHinmokuKikakuMaster
         Dim myTransaction As IDbTransaction = Nothing
         Try
 
-            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.WRITE)
+            myConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
             ' データベースのオープン
             myConnection.Open()
             '開始

@@ -100,7 +100,7 @@ Namespace BR
             Dim sqlTransaction As System.Data.IDbTransaction = Nothing
 
             Try
-                cn = GetConnection("1", "外堀", "", ConnectionType.Standard)
+                cn = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
                 cn.Open()
                 ' Every Delete below shares this ReadCommitted transaction, so either all entities
                 ' are removed or none are.
@@ -144,7 +144,7 @@ Namespace BR
             Dim sqlTransaction As System.Data.IDbTransaction = Nothing
 
             Try
-                cn = GetConnection("1", "外堀", "", ConnectionType.Standard)
+                cn = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
                 cn.Open()
                 ' The same all-or-nothing rule as DeleteData applies, but each entity goes through
                 ' Delete2.
@@ -182,7 +182,7 @@ Namespace BR
             Dim sqlTransaction As System.Data.IDbTransaction = Nothing
 
             Try
-                cn = GetConnection("1", "外堀", "", ConnectionType.Standard)
+                cn = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
                 cn.Open()
                 sqlTransaction = cn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
 

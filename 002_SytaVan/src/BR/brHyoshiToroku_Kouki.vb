@@ -99,7 +99,7 @@ Namespace BR
             Dim sqlTransaction As System.Data.IDbTransaction = Nothing
 
             Try
-                cn = GetConnection("1", "外堀", "", ConnectionType.Standard)
+                cn = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
                 cn.Open()
                 ' Every Delete below shares this ReadCommitted transaction, so either all entities
                 ' are removed or none are.
@@ -142,7 +142,7 @@ Namespace BR
             Dim sqlTransaction As System.Data.IDbTransaction = Nothing
 
             Try
-                cn = GetConnection("1", "外堀", "", ConnectionType.Standard)
+                cn = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
                 cn.Open()
                 ' The same all-or-nothing rule as DeleteData applies, but each entity goes through
                 ' Delete2.
@@ -180,7 +180,7 @@ Namespace BR
             Dim sqlTransaction As System.Data.IDbTransaction = Nothing
 
             Try
-                cn = GetConnection("1", "外堀", "", ConnectionType.Standard)
+                cn = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
                 cn.Open()
                 sqlTransaction = cn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
 

@@ -107,7 +107,7 @@ Public Class brHyoshiToroku_ShiharaiJyoken
         Dim oConn As IDbConnection = Nothing
         Dim oTran As IDbTransaction = Nothing
         Try
-            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.OLTP)
+            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             oConn.Open()
             oTran = oConn.BeginTransaction(IsolationLevel.ReadCommitted)
             Using oDba As New dbaHyoshiToroku_ShiharaiJyoken
@@ -151,7 +151,7 @@ Public Class brHyoshiToroku_ShiharaiJyoken
         Dim oConn As IDbConnection = Nothing
         Dim oTran As IDbTransaction = Nothing
         Try
-            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.OLTP)
+            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             oConn.Open()
             oTran = oConn.BeginTransaction(IsolationLevel.ReadCommitted)
             Using oDba As New dbaHyoshiToroku_ShiharaiJyoken
@@ -191,7 +191,7 @@ Public Class brHyoshiToroku_ShiharaiJyoken
         Dim oConn As IDbConnection = Nothing
         Dim oTran As IDbTransaction = Nothing
         Try
-            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.OLTP)
+            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             oConn.Open()
             oTran = oConn.BeginTransaction(IsolationLevel.ReadCommitted)
             Using oDba As New dbaHyoshiToroku_ShiharaiJyoken

@@ -107,7 +107,7 @@ Public Class brHyoshiToroku_TokkiJikou01
         Dim oConn As IDbConnection = Nothing
         Dim oTran As IDbTransaction = Nothing
         Try
-            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.OLTP)
+            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             oConn.Open()
             oTran = oConn.BeginTransaction(IsolationLevel.ReadCommitted)
             Using oDba As New dbaHyoshiToroku_TokkiJikou01
@@ -150,7 +150,7 @@ Public Class brHyoshiToroku_TokkiJikou01
         Dim oConn As IDbConnection = Nothing
         Dim oTran As IDbTransaction = Nothing
         Try
-            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.OLTP)
+            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             oConn.Open()
             oTran = oConn.BeginTransaction(IsolationLevel.ReadCommitted)
             Using oDba As New dbaHyoshiToroku_TokkiJikou01
@@ -191,7 +191,7 @@ Public Class brHyoshiToroku_TokkiJikou01
         Dim oConn As IDbConnection = Nothing
         Dim oTran As IDbTransaction = Nothing
         Try
-            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.OLTP)
+            oConn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             oConn.Open()
             oTran = oConn.BeginTransaction(IsolationLevel.ReadCommitted)
             Using oDba As New dbaHyoshiToroku_TokkiJikou01

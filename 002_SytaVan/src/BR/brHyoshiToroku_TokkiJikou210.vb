@@ -97,7 +97,7 @@ Namespace BR
             Dim transaction As IDbTransaction = Nothing
 
             Try
-                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.NORMAL)
+                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
                 connection.Open()
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -140,7 +140,7 @@ Namespace BR
             Dim transaction As IDbTransaction = Nothing
 
             Try
-                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.NORMAL)
+                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
                 connection.Open()
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -180,7 +180,7 @@ Namespace BR
             Dim transaction As IDbTransaction = Nothing
 
             Try
-                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.NORMAL)
+                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
                 connection.Open()
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 

@@ -96,7 +96,7 @@ Namespace BR
             Dim transaction As IDbTransaction = Nothing
 
             Try
-                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.NORMAL)
+                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
                 connection.Open()
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -138,7 +138,7 @@ Namespace BR
             Dim transaction As IDbTransaction = Nothing
 
             Try
-                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.NORMAL)
+                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
                 connection.Open()
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -178,7 +178,7 @@ Namespace BR
             Dim transaction As IDbTransaction = Nothing
 
             Try
-                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.NORMAL)
+                connection = GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
                 connection.Open()
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 

@@ -26,7 +26,7 @@ Public Class brJyokyo
             con = MelleRa.DBA.Helper.GetConnection("0", _
                                                         "内堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -161,7 +161,7 @@ Public Class brJyokyo
             con = MelleRa.DBA.Helper.GetConnection("0", _
                                                         "内堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始

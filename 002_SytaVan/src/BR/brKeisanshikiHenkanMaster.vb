@@ -60,7 +60,7 @@ Public Class brKeisanshikiHenkanMaster
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -112,7 +112,7 @@ Public Class brKeisanshikiHenkanMaster
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -152,7 +152,7 @@ Public Class brKeisanshikiHenkanMaster
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -195,7 +195,7 @@ Public Class brKeisanshikiHenkanMaster
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始

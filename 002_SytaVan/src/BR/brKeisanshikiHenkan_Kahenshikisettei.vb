@@ -62,7 +62,7 @@ Public Class brKeisanshikiHenkan_Kahenshikisettei
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -115,7 +115,7 @@ Public Class brKeisanshikiHenkan_Kahenshikisettei
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -155,7 +155,7 @@ Public Class brKeisanshikiHenkan_Kahenshikisettei
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -196,7 +196,7 @@ Public Class brKeisanshikiHenkan_Kahenshikisettei
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "外堀", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始

@@ -87,7 +87,7 @@ Public Class brKensetsuBukkaCyubunruiMeisyoMaster
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "建設物価マスタ", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始
@@ -133,7 +133,7 @@ Public Class brKensetsuBukkaCyubunruiMeisyoMaster
             con = MelleRa.DBA.Helper.GetConnection("1", _
                                                         "建設物価マスタ", _
                                                         "", _
-                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+                                                        MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             '接続オブジェクトを開く。
             con.Open()
             'トランザクション開始

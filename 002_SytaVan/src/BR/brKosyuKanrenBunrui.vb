@@ -38,7 +38,7 @@ Namespace BR
 
             Try
                 '接続を開く
-                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.system)
+                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
 
                 cn.Open()
                 'BeginTransaction
@@ -85,7 +85,7 @@ Namespace BR
 
             Try
                 '接続を開く
-                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.system)
+                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
 
                 cn.Open()
                 'BeginTransaction

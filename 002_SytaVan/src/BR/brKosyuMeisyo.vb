@@ -25,7 +25,7 @@ Namespace BR
 
             Try
                 '接続を開く
-                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.system)
+                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
 
                 cn.Open()
                 'BeginTransaction
@@ -157,7 +157,7 @@ Namespace BR
 
             Try
                 '接続を開く
-                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.system)
+                cn = MelleRa.DBA.Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
 
                 cn.Open()
                 'BeginTransaction

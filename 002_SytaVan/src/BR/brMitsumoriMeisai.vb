@@ -69,7 +69,7 @@ Public Class brMitsumoriMeisai
         Try
             ' A new connection for every call. The arguments are the same in every method of this
             ' class.
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             ' This transaction reads only committed data from other sessions, and its own changes
@@ -126,7 +126,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -170,7 +170,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -214,7 +214,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -261,7 +261,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -304,7 +304,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -355,7 +355,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -404,7 +404,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -448,7 +448,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -493,7 +493,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -538,7 +538,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -586,7 +586,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -631,7 +631,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -726,7 +726,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -803,7 +803,7 @@ Public Class brMitsumoriMeisai
         Dim tran As IDbTransaction = Nothing
 
         Try
-            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.HANMOTO)
+            conn = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
             conn.Open()
 
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)

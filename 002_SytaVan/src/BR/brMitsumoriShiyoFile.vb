@@ -74,7 +74,7 @@ Public Class brMitsumoriShiyoFile
         Dim tx As IDbTransaction = Nothing
 
         Try
-            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             ' Under ReadCommitted, other sessions see none of these changes until commit.
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
@@ -125,7 +125,7 @@ Public Class brMitsumoriShiyoFile
         Dim tx As IDbTransaction = Nothing
 
         Try
-            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -170,7 +170,7 @@ Public Class brMitsumoriShiyoFile
         Dim tx As IDbTransaction = Nothing
 
         Try
-            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -216,7 +216,7 @@ Public Class brMitsumoriShiyoFile
         Dim tx As IDbTransaction = Nothing
 
         Try
-            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 

@@ -69,7 +69,7 @@ Public Class brMitsumoriShiyoKanri
         Dim tx As IDbTransaction = Nothing
 
         Try
-            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -117,7 +117,7 @@ Public Class brMitsumoriShiyoKanri
         Dim InsCnt As Integer = 0
 
         Try
-            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 

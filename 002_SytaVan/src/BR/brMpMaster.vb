@@ -73,7 +73,7 @@ Public Class brMpMaster
         Dim tx As IDbTransaction = Nothing
 
         Try
-            cn = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -124,7 +124,7 @@ Public Class brMpMaster
         Dim tx As IDbTransaction = Nothing
 
         Try
-            cn = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.IDS)
+            cn = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tx = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 

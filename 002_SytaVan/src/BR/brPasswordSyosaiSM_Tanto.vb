@@ -64,7 +64,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 ' ReadCommitted means reads inside this transaction see only data other sessions
                 ' have committed.
@@ -117,7 +117,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -155,7 +155,7 @@ Namespace BR
             Dim Transaction As System.Data.IDbTransaction = Nothing
 
             Try
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -186,7 +186,7 @@ Namespace BR
             Dim Transaction As System.Data.IDbTransaction = Nothing
 
             Try
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 

@@ -27,7 +27,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -65,7 +65,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -163,7 +163,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 

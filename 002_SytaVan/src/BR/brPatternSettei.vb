@@ -27,7 +27,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -164,7 +164,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -243,7 +243,7 @@ Namespace BR
 
             Try
 
-                Connection = DBA.Helper.GetConnection("1", "外堀")
+                Connection = Helper.GetConnection("1", "外堀")
                 Connection.Open()
                 Transaction = Connection.BeginTransaction(IsolationLevel.ReadCommitted)
 

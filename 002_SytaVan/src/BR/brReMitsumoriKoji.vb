@@ -84,7 +84,7 @@ Public Class brReMitsumoriKoji
         Dim tran As IDbTransaction = Nothing
         Try
             '接続及びトランザクションオブジェクトの生成
-            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             conn.Open()
             ' If GetConnection, Open or BeginTransaction throws, tran stays Nothing and the Catch
             ' skips the rollback. Only cleanup and the rethrow run.
@@ -134,7 +134,7 @@ Public Class brReMitsumoriKoji
         Dim tran As IDbTransaction = Nothing
         Try
             '接続及びトランザクションオブジェクトの生成
-            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             conn.Open()
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -177,7 +177,7 @@ Public Class brReMitsumoriKoji
         Dim tran As IDbTransaction = Nothing
         Try
             '接続及びトランザクションオブジェクトの生成
-            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             conn.Open()
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -225,7 +225,7 @@ Public Class brReMitsumoriKoji
         Dim tran As IDbTransaction = Nothing
         Try
             '接続及びトランザクションオブジェクトの生成
-            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             conn.Open()
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
             'インスタンス生成
@@ -273,7 +273,7 @@ Public Class brReMitsumoriKoji
         Dim tran As IDbTransaction = Nothing
         Try
             '接続及びトランザクションオブジェクトの生成
-            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             conn.Open()
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
             'インスタンス生成
@@ -317,7 +317,7 @@ Public Class brReMitsumoriKoji
         Dim tran As IDbTransaction = Nothing
         Try
             '接続及びトランザクションオブジェクトの生成
-            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             conn.Open()
             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
             'インスタンス生成
@@ -393,7 +393,7 @@ Public Class brReMitsumoriKoji
         Dim tran As IDbTransaction = Nothing
         Try
             '接続及びトランザクションオブジェクトの生成
-            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlClient)
+            conn = MelleRa.DBA.Helper.GetConnection("1", "大手門", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             ' The transaction is owned here, not by _Dba. It is committed after _Dba has been
             ' disposed at End Using.
             conn.Open()

@@ -255,7 +255,7 @@ Public Class brSystemSetteiFile
         Try
             ' All writes share one connection and one ReadCommitted transaction, so the inserts
             ' and updates are committed together or not at all.
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -308,7 +308,7 @@ Public Class brSystemSetteiFile
         Try
             ' RegistData2 only updates, through Update2, under the same all-or-nothing transaction
             ' as RegistData.
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 

@@ -78,7 +78,7 @@ Public Class brTenkenKeihiKeisanKanri
         Try
             ' All deletes share one ReadCommitted transaction. If any Delete fails, every earlier
             ' delete in the batch is rolled back.
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -122,7 +122,7 @@ Public Class brTenkenKeihiKeisanKanri
         Dim tran As IDbTransaction = Nothing
         Dim intTenkenKoumokuIDNo As Integer = 0
         Try
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -178,7 +178,7 @@ Public Class brTenkenKeihiKeisanKanri
         Dim tran As IDbTransaction = Nothing
         Dim intTenkenKoumokuIDNo As Integer = 0
         Try
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 

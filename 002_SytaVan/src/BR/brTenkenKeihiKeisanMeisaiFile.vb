@@ -77,7 +77,7 @@ Public Class brTenkenKeihiKeisanMeisaiFile
         Try
             ' Deletes share one ReadCommitted transaction, so the batch is all or nothing. A
             ' Nothing delArray throws inside the Try and rolls back.
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -116,7 +116,7 @@ Public Class brTenkenKeihiKeisanMeisaiFile
         Dim cn As IDbConnection = Nothing
         Dim tran As IDbTransaction = Nothing
         Try
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 
@@ -157,7 +157,7 @@ Public Class brTenkenKeihiKeisanMeisaiFile
         Dim cn As IDbConnection = Nothing
         Dim tran As IDbTransaction = Nothing
         Try
-            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.Living)
+            cn = Helper.GetConnection("1", "外堀", "", MelleRa.DBA.DbCommon.ConnectionType.SqlServer)
             cn.Open()
             tran = cn.BeginTransaction(IsolationLevel.ReadCommitted)
 

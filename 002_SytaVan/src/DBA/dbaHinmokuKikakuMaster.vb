@@ -33,7 +33,7 @@ Namespace DBA
             oParam(1) = Helper.CreateHasSettedParameter("@ShizaiMasterCode", strShizaiMasterCode)
             oParam(2) = Helper.CreateHasSettedParameter("@UniqueCode", strUniqueCode)
 
-            intCount = CInt(Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            intCount = CInt(Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                                        CommandType.Text, _
                                                                        CreateCountSQL(strHinmeikikakuCode, strShizaiMasterCode, strUniqueCode), _
                                                                        oParam), "0"))
@@ -99,7 +99,7 @@ Namespace DBA
             oParam(1) = Helper.CreateHasSettedParameter("@ShizaiMasterCode", strShizaiMasterCode)
             oParam(2) = Helper.CreateHasSettedParameter("@UniqueCode", strUniqueCode)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL(strHinmeikikakuCode, strShizaiMasterCode, strUniqueCode), _
                                                       oParam)
@@ -166,7 +166,7 @@ Namespace DBA
 
             Dim oParam(2) As IDataParameter
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL1(), _
                                                       oParam)
@@ -224,7 +224,7 @@ Namespace DBA
             Dim oParam(2) As IDataParameter
             oParam(0) = Helper.CreateHasSettedParameter("@strCyubunruiCode", strCyubunruiCode)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL2(), _
                                                       oParam)
@@ -288,7 +288,7 @@ Namespace DBA
             oParam(0) = Helper.CreateHasSettedParameter("@strCyubunruiCode", strCyubunruiCode)
             oParam(1) = Helper.CreateHasSettedParameter("@strSyobunruiNarabi", strSyobunruiNarabi)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL3(strCyubunruiCode, strSyobunruiNarabi), _
                                                       oParam)
@@ -354,7 +354,7 @@ Namespace DBA
             oParam(0) = Helper.CreateHasSettedParameter("@strCyubunruiCode", strCyubunruiCode)
             oParam(1) = Helper.CreateHasSettedParameter("@strSyobunruiNarabi", strSyobunruiNarabi)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL31(), _
                                                       oParam)
@@ -413,7 +413,7 @@ Namespace DBA
             Dim oParam As IDataParameter
             oParam = Helper.CreateHasSettedParameter("@strEarthsenKubun", strEarthsenKubun)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL32(), _
                                                       oParam)
@@ -476,7 +476,7 @@ Namespace DBA
             oParam(4) = Helper.CreateHasSettedParameter("@strEDSyobunruiNarabi", strEDSyobunruiNarabi)
             oParam(5) = Helper.CreateHasSettedParameter("@strEDHinmeiKikakuNarabi", strEDHinmeiKikakuNarabi)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL8(strSTCyubunruiCode, strSTSyobunruiNarabi, strSTHinmeiKikakuNarabi, strEDCyubunruiCode, strEDSyobunruiNarabi, strEDHinmeiKikakuNarabi), _
                                                       oParam)
@@ -560,7 +560,7 @@ Namespace DBA
             oParam(1) = Helper.CreateHasSettedParameter("@ShizaiMasterCode", strShizaiMasterCode)
             oParam(2) = Helper.CreateHasSettedParameter("@UniqueCode", strUniqueCode)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL(strHinmeikikakuCode, strShizaiMasterCode, strUniqueCode), _
                                                       oParam)
@@ -691,7 +691,7 @@ Namespace DBA
             oParam(0) = Helper.CreateHasSettedParameter("@strCyubunruiCode", strCyuBunruiCode)
             oParam(1) = Helper.CreateHasSettedParameter("@strSyobunruiNarabi", strSyobunruiNarabi)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL21(strSyobunruiNarabi), _
                                                       oParam)
@@ -772,8 +772,8 @@ Namespace DBA
 
             SelectMaxUniqueCode = 0
 
-            If Not IsDBNull(Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), CommandType.Text, CreateMaxUniqueCodeSQL)) Then
-                SelectMaxUniqueCode = Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), CommandType.Text, CreateMaxUniqueCodeSQL)
+            If Not IsDBNull(Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), CommandType.Text, CreateMaxUniqueCodeSQL)) Then
+                SelectMaxUniqueCode = Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), CommandType.Text, CreateMaxUniqueCodeSQL)
             End If
 
         End Function
@@ -814,7 +814,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1021,7 +1021,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1185,7 +1185,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1281,7 +1281,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1378,7 +1378,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1456,7 +1456,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1549,7 +1549,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1671,7 +1671,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1751,7 +1751,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1826,7 +1826,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -1900,7 +1900,7 @@ Namespace DBA
             Dim oParam(0) As IDataParameter
             oParam(0) = Helper.CreateHasSettedParameter("@TableName", strTableName)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, "", ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, "", ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateSystemDataSQL(), _
                                                       oParam)
@@ -1978,7 +1978,7 @@ Namespace DBA
             oParam(4) = Helper.CreateHasSettedParameter("@Kikaku", strKikaku_S)
 
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL4(strBunruiCD_S, strBunruiCD_E, _
                                                                          strHinmeiCD_S, strHinmeiCD_E, _
@@ -2142,7 +2142,7 @@ Namespace DBA
             oParam(4) = Helper.CreateHasSettedParameter("@Hinmei", strHinmei_S)
             oParam(5) = Helper.CreateHasSettedParameter("@Kikaku", strKikaku_S)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL5(strBunruiCD_S, strBunruiCD_E, _
                                                                          strHinmeiCD_S, strHinmeiCD_E, _
@@ -2329,7 +2329,7 @@ Namespace DBA
             oParam(4) = Helper.CreateHasSettedParameter("@Hinmei", strHinmei_S)
             oParam(5) = Helper.CreateHasSettedParameter("@Kikaku", strKikaku_S)
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL51(strBunruiCD_S, strBunruiCD_E, _
                                                                          strHinmeiCD_S, strHinmeiCD_E, _
@@ -2567,7 +2567,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -2653,11 +2653,11 @@ Namespace DBA
 
             SelectMaxSyobunruiNarabi = 0
 
-            If Not IsDBNull(Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            If Not IsDBNull(Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                  CommandType.Text, _
                                                  CreateMaxSyobunruiNarabiSQL, _
                                                  oParam)) Then
-                SelectMaxSyobunruiNarabi = Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+                SelectMaxSyobunruiNarabi = Helper.ExecuteScalar(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                                 CommandType.Text, _
                                                                 CreateMaxSyobunruiNarabiSQL, _
                                                                 oParam)
@@ -2697,7 +2697,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -2777,7 +2777,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -2853,7 +2853,7 @@ Namespace DBA
 
             Dim intRtn As Integer = 0
 
-            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX)
+            Dim conn As IDbConnection = Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer)
 
             Dim tran As IDbTransaction = Nothing
 
@@ -2932,7 +2932,7 @@ Namespace DBA
         Public Function SelectListData6(ByVal strMasterDBName As String, _
                                         ByVal strServerName As String) As DataTable
 
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.PELRIMEX), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", strMasterDBName, strServerName, ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       CreateListDataSQL6())
 

@@ -22,7 +22,7 @@ Public Class dbaHyoshiToroku_TokkiJikou03
     ''' <remarks></remarks>
     Public Function SelectListData() As DataTable
         ' No deletion-flag filter here, so deleted entries are listed too, in 位置 order.
-        Dim ds As DataSet = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.Easy), _
+        Dim ds As DataSet = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.SqlServer), _
                                            CommandType.Text, _
                                            CreateListDataSQL())
         If IsNothing(ds) = True Then
@@ -79,7 +79,7 @@ Public Class dbaHyoshiToroku_TokkiJikou03
         ' attached, so ArySearch is never empty.
         clsParam.ConvArrayToParam(ArySearch, Param)
 
-        ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.Easy), CommandType.Text, strSQL, Param)
+        ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, strSQL, Param)
 
         If IsNothing(ds) = True Then Return Nothing
         If IsNothing(ds.Tables(0)) = True Then Return Nothing
@@ -238,7 +238,7 @@ Public Class dbaHyoshiToroku_TokkiJikou03
 
         Param(0) = CreateHasSettedParameter("@Meisyo", Meisyo)
 
-        ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.Easy), _
+        ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.SqlServer), _
                            CommandType.Text, _
                            CreateUserDataSQL(), _
                            Param)
@@ -355,7 +355,7 @@ Public Class dbaHyoshiToroku_TokkiJikou03
     Public Function Insert(ByVal entity As entityMast) As Integer
 
         Dim rtn As Integer = 0
-        Dim cn As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.Easy)
+        Dim cn As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()
@@ -549,7 +549,7 @@ Public Class dbaHyoshiToroku_TokkiJikou03
     Public Function Update(ByVal entity As entityMast) As Integer
 
         Dim rtn As Integer = 0
-        Dim cn As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.Easy)
+        Dim cn As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()
@@ -650,7 +650,7 @@ Public Class dbaHyoshiToroku_TokkiJikou03
 
         Param(0) = CreateHasSettedParameter("@No", No)
 
-        Dim ret As String = Converter.ConvNullToString(ExecuteScalar(GetConnection("1", "外堀", "", ConnectionType.Easy), CommandType.Text, CreateGetNameSQL, Param))
+        Dim ret As String = Converter.ConvNullToString(ExecuteScalar(GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateGetNameSQL, Param))
         Return ret
     End Function
 

@@ -30,7 +30,7 @@ Namespace DBA
                                                      Helper.GetConnection("1", _
                                                                           "外堀", _
                                                                           "", _
-                                                                           DbCommon.ConnectionType.OLE), _
+                                                                           DbCommon.ConnectionType.SqlServer), _
                                                       CommandType.Text, CreateListDataSQL)
             If IsNothing(ds) OrElse IsNothing(ds.Tables(0)) OrElse ds.Tables(0).Rows.Count = 0 Then
                 Return Nothing
@@ -85,7 +85,7 @@ Namespace DBA
                                                      Helper.GetConnection("1", _
                                                                           "外堀", _
                                                                           "", _
-                                                                           DbCommon.ConnectionType.OLE), _
+                                                                           DbCommon.ConnectionType.SqlServer), _
                                                       CommandType.Text, _
                                                       strSQL, _
                                                       searchParam)
@@ -273,7 +273,7 @@ Namespace DBA
                                                                 Helper.GetConnection("1", _
                                                                                      "外堀", _
                                                                                      "", _
-                                                                          DbCommon.ConnectionType.OLE), _
+                                                                          DbCommon.ConnectionType.SqlServer), _
                                                                  CommandType.Text, _
                                                                  CreateUserDataSQL, _
                                                                  Helper.CreateHasSettedParameter("@Meisyo", Meisyo))
@@ -398,7 +398,7 @@ Namespace DBA
             Dim cn As IDbConnection = Helper.GetConnection("1", _
                                                                 "外堀", _
                                                                 "", _
-                                                    DbCommon.ConnectionType.OLE)
+                                                    DbCommon.ConnectionType.SqlServer)
             Dim tran As IDbTransaction = Nothing
             Try
                 cn.Open()
@@ -642,7 +642,7 @@ Namespace DBA
             Dim cn As IDbConnection = Helper.GetConnection("1", _
                                                                 "外堀", _
                                                                 "", _
-                                                    DbCommon.ConnectionType.OLE)
+                                                    DbCommon.ConnectionType.SqlServer)
             Dim tran As IDbTransaction = Nothing
             Try
                 cn.Open()
@@ -774,7 +774,7 @@ Namespace DBA
                                                                     Helper.GetConnection("1", _
                                                                                          "外堀", _
                                                                                          "", _
-                                                                              DbCommon.ConnectionType.OLE), _
+                                                                              DbCommon.ConnectionType.SqlServer), _
                                                                     CommandType.Text, _
                                                                     CreateGetNameSQL, p))
             Return strNo

@@ -435,7 +435,7 @@ Public Class dbaHyoshiToroku_TokkiJikou10
     ''' <param name="entity">追加情報</param>
     ''' <returns>影響のあった行数</returns>
     ''' <remarks></remarks>
-    Public Overloads Function Insert(ByVal tran As System.Data.IDbTransaction, _
+    Public Function Insert(ByVal tran As System.Data.IDbTransaction, _
                                      ByVal entity As Entity.entityMast) As Integer
 
         Dim aryParams(6) As System.Data.IDataParameter
@@ -637,7 +637,7 @@ Public Class dbaHyoshiToroku_TokkiJikou10
     ''' <param name="entity">更新情報</param>
     ''' <returns>影響のあった行数</returns>
     ''' <remarks></remarks>
-    Public Overloads Function Update(ByVal tran As System.Data.IDbTransaction, _
+    Public Function Update(ByVal tran As System.Data.IDbTransaction, _
                                      ByVal entity As Entity.entityMast) As Integer
 
         Dim aryParams(5) As System.Data.IDataParameter

@@ -20,7 +20,7 @@ Public Class dbaHyoshiToroku_TokkiJikou201
 
         Dim ds As DataSet
         ' データセットの作成
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.PELRIMEX), _
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer), _
                 CommandType.Text, _
                 CreateListDataSQL())
 
@@ -97,7 +97,7 @@ Public Class dbaHyoshiToroku_TokkiJikou201
         ReDim prams(0)
         clsParam.ConvArrayToParam(ArySearch, prams)
         ' データセットの作成
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.PELRIMEX), _
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer), _
         CommandType.Text, strSQL, prams)
 
         ' A search with no matching rows returns Nothing, not an empty table.
@@ -292,7 +292,7 @@ Public Class dbaHyoshiToroku_TokkiJikou201
         [paramArray](0) = Helper.CreateHasSettedParameter("@Meisyo", Meisyo)
 
         ' データセットの作成
-        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.PELRIMEX), _
+        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer), _
                                     CommandType.Text, _
                                     CreateUserDataSQL(), _
                                     [paramArray])
@@ -419,7 +419,7 @@ Public Class dbaHyoshiToroku_TokkiJikou201
     Public Function Insert(ByVal entity As entityMast) As Integer
         Dim intResult As Integer = 0
         Dim conn As IDbConnection
-        conn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.PELRIMEX)
+        conn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             ' トランザクション開始
@@ -605,7 +605,7 @@ Public Class dbaHyoshiToroku_TokkiJikou201
     Public Function Update(ByVal entity As entityMast) As Integer
         Dim intResult As Integer = 0
         Dim conn As IDbConnection
-        conn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.PELRIMEX)
+        conn = Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             ' トランザクション開始
@@ -716,7 +716,7 @@ Public Class dbaHyoshiToroku_TokkiJikou201
         ' The query selects NO itself. When a row with this NO exists the result is that NO, and
         ' when none exists it is the default given here, "". A non-empty result means the NO is
         ' already used.
-        strResult = Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.PELRIMEX), _
+        strResult = Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection("1", "外堀", "", DbCommon.ConnectionType.SqlServer), _
                                                                 CommandType.Text, _
                                                                 CreateGetNameSQL(), _
                                                                 [paramArray]), "")

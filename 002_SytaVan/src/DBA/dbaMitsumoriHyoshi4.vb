@@ -12,6 +12,12 @@ Namespace DBA
     Public Class dbaMitsumoriHyoshi4
         Inherits MelleRa.DBA.DataAccessBase
 
+        ''' <summary>削除フラグ</summary>
+        Private Enum DELETE_FLAG
+            IsNotDeleted = 0
+            IsDeleted = 1
+        End Enum
+
         ''' <summary>
         ''' 表紙詳細データの取得処理
         ''' </summary>

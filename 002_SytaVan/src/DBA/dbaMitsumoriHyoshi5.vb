@@ -18,6 +18,9 @@ Namespace DBA
     Public Class dbaMitsumoriHyoshi5
         Inherits MelleRa.DBA.DataAccessBase
 
+        ''' <summary>The table read and written; dbaReMitsumoriHyoshi5 sets Re見積表紙データ５.</summary>
+        Protected TableName As String = "見積表紙データ５"
+
         ''' <summary>
         ''' 一覧データを取得する
         ''' </summary>
@@ -66,7 +69,7 @@ Namespace DBA
                 .Append("Select " & vbNewLine)
                 .Append(vbTab & "* " & vbNewLine)
                 .Append("From " & vbNewLine)
-                .Append(vbTab & "見積表紙データ５ " & vbNewLine)
+                .Append(vbTab & TableName & " " & vbNewLine)
                 .Append("Where " & vbNewLine)
                 ' This fixed first condition lets each optional filter below start with And. It
                 ' also leaves out rows with a blank quote number.
@@ -136,7 +139,7 @@ Namespace DBA
                 .Append("Select " & vbNewLine)
                 .Append(vbTab & "* " & vbNewLine)
                 .Append("From " & vbNewLine)
-                .Append(vbTab & "見積表紙データ５ " & vbNewLine)
+                .Append(vbTab & TableName & " " & vbNewLine)
                 .Append("Where " & vbNewLine)
                 .Append(vbTab & "担当者コード = @TantoCD " & vbNewLine)
                 .Append("And " & vbNewLine)
@@ -210,7 +213,7 @@ Namespace DBA
                 .Append("Select " & vbNewLine)
                 .Append(vbTab & "* " & vbNewLine)
                 .Append("From " & vbNewLine)
-                .Append(vbTab & "見積表紙データ５ " & vbNewLine)
+                .Append(vbTab & TableName & " " & vbNewLine)
                 .Append("Where " & vbNewLine)
                 .Append(vbTab & "見積番号 <> '' " & vbNewLine)
                 ' Unlike the class and row position, the quote number is optional here.
@@ -413,7 +416,7 @@ Namespace DBA
             With sql
                 ' The column list and the VALUES list must stay in the same order. Values bind to
                 ' parameters by name but pair with columns by position.
-                .Append("INSERT INTO 見積表紙データ５ " & vbNewLine)
+                .Append("INSERT INTO " & TableName & " " & vbNewLine)
                 .Append("( " & vbNewLine)
                 .Append(vbTab & "見積番号,         " & vbNewLine)
                 .Append(vbTab & "承認区分,         " & vbNewLine)
@@ -562,7 +565,7 @@ Namespace DBA
             Dim sql As New StringBuilder
 
             With sql
-                .Append("UPDATE 見積表紙データ５ " & vbNewLine)
+                .Append("UPDATE " & TableName & " " & vbNewLine)
                 .Append("SET " & vbNewLine)
                 ' Only these seven columns change. Staff code and name, registration date and
                 ' user, and the delete flag keep their stored values.
@@ -614,7 +617,7 @@ Namespace DBA
             Dim sql As New StringBuilder
 
             With sql
-                .Append("DELETE FROM 見積表紙データ５ " & vbNewLine)
+                .Append("DELETE FROM " & TableName & " " & vbNewLine)
                 .Append("WHERE " & vbNewLine)
                 ' Matches on quote number only, so every approval class and row of that quote is
                 ' removed.
@@ -660,7 +663,7 @@ Namespace DBA
             Dim sql As New StringBuilder
 
             With sql
-                .Append("DELETE FROM 見積表紙データ５ " & vbNewLine)
+                .Append("DELETE FROM " & TableName & " " & vbNewLine)
                 .Append("WHERE " & vbNewLine)
                 .Append(vbTab & "見積番号   = @MitsumoriNo " & vbNewLine)
                 ' With both flags False this deletes the whole quote, like Delete0. blnSyoninKbn

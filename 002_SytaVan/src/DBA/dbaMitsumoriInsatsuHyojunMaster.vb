@@ -41,7 +41,7 @@ Namespace DBA
             prms(0) = CreateHasSettedParameter("@TanmatsuNo", strTanmatsuNo)
 
             '実行
-            ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.PELRIMEX), _
+            ds = ExecuteDataset(GetConnection("1", "外堀", "", ConnectionType.SqlServer), _
                                 CommandType.Text, CreateListDataSQL(strTanmatsuNo), prms)
 
             'DataSet正常判定（１グリッドのみ）
@@ -110,7 +110,7 @@ Namespace DBA
             Dim prm As IDataParameter = CreateHasSettedParameter("@TanmatsuNo", strTanmatsuNo)
             ' Uses the list SQL, so an empty or Nothing strTanmatsuNo returns the first row of the
             ' whole table by 端末番号 and not Nothing.
-            Dim cnt As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.PELRIMEX)
+            Dim cnt As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
             Dim cct As CommandType = CommandType.Text
             Dim sql As String = CreateListDataSQL(strTanmatsuNo)
 
@@ -239,7 +239,7 @@ Namespace DBA
             Dim ret As Integer = 0   '戻り値
 
             'トランザクション開始
-            Dim con As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.PELRIMEX)
+            Dim con As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
             ' trn stays Nothing until BeginTransaction succeeds. Catch and Finally test it, so a
             ' failure in con.Open has no rollback or dispose to run on the transaction.
             Dim trn As IDbTransaction = Nothing
@@ -585,7 +585,7 @@ Namespace DBA
             Dim ret As Integer = 0   '戻り値
 
             'トランザクション開始
-            Dim con As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.PELRIMEX)
+            Dim con As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
             Dim trn As IDbTransaction = Nothing
 
             Try

@@ -22,7 +22,7 @@ Public Class dbaMitsumoriShiyoFile
         params(0) = Helper.CreateHasSettedParameter("@MeisaiTsunagiKbn", strMitsumoriShiyoFile)
         params(1) = Helper.CreateHasSettedParameter("@GyoNo", strGyoNo)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.APP), CommandType.Text, CreateListDataSQL(strMitsumoriShiyoFile, strGyoNo), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL(strMitsumoriShiyoFile, strGyoNo), params)
 
         ' Callers get Nothing, not an empty table, when there are no rows.
         If IsNothing(ds) = False Then
@@ -75,7 +75,7 @@ Public Class dbaMitsumoriShiyoFile
         params(0) = Helper.CreateHasSettedParameter("@MeisaiTsunagiKbn", strMitsumoriShiyoFile)
         params(1) = Helper.CreateHasSettedParameter("@GyoNo", strGyoNo)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.APP), CommandType.Text, CreateListDataSQL(strMitsumoriShiyoFile, strGyoNo), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL(strMitsumoriShiyoFile, strGyoNo), params)
 
         If IsNothing(ds) = False Then
             If IsNothing(ds.Tables(0)) = True OrElse ds.Tables(0).Rows.Count = 0 Then
@@ -123,7 +123,7 @@ Public Class dbaMitsumoriShiyoFile
     Public Function Insert(ByVal entity As Entity.entityMitsumoriShiyoFile) As Integer
         Dim conn As IDbConnection
         Dim count As Integer = 0
-        conn = Helper.GetConnection("1", "外堀", "", ConnectionType.APP)
+        conn = Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer)
 
         Dim tran As IDbTransaction = Nothing
         Try
@@ -299,7 +299,7 @@ Public Class dbaMitsumoriShiyoFile
     Public Function Update(ByVal entity As Entity.entityMitsumoriShiyoFile) As Integer
         Dim conn As IDbConnection
         Dim count As Integer = 0
-        conn = Helper.GetConnection("1", "外堀", "", ConnectionType.APP)
+        conn = Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer)
 
         Dim tran As IDbTransaction = Nothing
         Try

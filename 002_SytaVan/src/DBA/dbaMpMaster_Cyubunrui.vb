@@ -18,7 +18,7 @@ Namespace DBA
             ' データを取得するSQL作成
             Dim sqlStr As String = Me.CreateListDataSQL
             ' データの取得
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "MPマスタ", "", ConnectionType.SQL), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "MPマスタ", "", ConnectionType.SqlServer), _
                                                       CommandType.Text, sqlStr)
             ' An empty result returns Nothing, not an empty table, so callers must test for
             ' Nothing before using rows.
@@ -81,7 +81,7 @@ Namespace DBA
             clsParam.ConvArrayToParam(ArySearch, params)
 
             'SQL実行
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "MPマスタ", "", ConnectionType.SQL), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "MPマスタ", "", ConnectionType.SqlServer), _
                                                       CommandType.Text, sqlStr, params)
 
             ' A search that matches no rows returns Nothing rather than an empty DataTable.
@@ -213,7 +213,7 @@ Namespace DBA
             Dim param As IDataParameter = Helper.CreateHasSettedParameter("@Meisyo", Meisyo)
 
             ' データの取得
-            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "MPマスタ", "", ConnectionType.SQL), _
+            Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "MPマスタ", "", ConnectionType.SqlServer), _
                                                       CommandType.Text, Me.CreateUserDataSQL, param)
             ' Nothing means no row has this exact name.
             If (IsNothing(ds) = False) Then
@@ -309,7 +309,7 @@ Namespace DBA
             Dim result As Integer = 0
 
             ' コネクション（トランザクション）の取得
-            Dim cn As IDbConnection = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SQL)
+            Dim cn As IDbConnection = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SqlServer)
 
             ' トランザクション
             Dim tran As IDbTransaction = Nothing
@@ -490,7 +490,7 @@ Namespace DBA
             Dim result As Integer = 0
 
             ' コネクション（トランザクション）の取得
-            Dim cn As IDbConnection = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SQL)
+            Dim cn As IDbConnection = Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SqlServer)
 
             ' トランザクション
             Dim tran As IDbTransaction = Nothing
@@ -587,7 +587,7 @@ Namespace DBA
             ' The query selects NO, not a name. The result is the NO passed in when such a row
             ' exists, and "" when it does not or when the value is null, so callers can use it as
             ' an existence check.
-            Dim Name As String = Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SQL), _
+            Dim Name As String = Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection("1", "MPマスタ", "", DbCommon.ConnectionType.SqlServer), _
                                                                     CommandType.Text, Me.CreateGetNameSQL, params), "")
 
             Return Name

@@ -33,7 +33,7 @@ Public Class dbaPasswordSyosaiM
         params(0) = Helper.CreateHasSettedParameter("@Password", strPassword)
         params(1) = Helper.CreateHasSettedParameter("@Group", strGroup)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.Sql), CommandType.Text, CreateListDataSQL(strPassword), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL(strPassword), params)
 
         If IsNothing(ds) = True Then
             Return Nothing
@@ -102,7 +102,7 @@ Public Class dbaPasswordSyosaiM
         params(0) = Helper.CreateHasSettedParameter("@PassID", strPassID)
         params(1) = Helper.CreateHasSettedParameter("@MenuID", strMenuID)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.Sql), CommandType.Text, CreatePasswordSyosaiMSQL(), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreatePasswordSyosaiMSQL(), params)
 
         If IsNothing(ds) = True Then
             Return Nothing
@@ -187,7 +187,7 @@ Public Class dbaPasswordSyosaiM
         Dim ret As Integer = 0
         ' Owns its connection and a ReadCommitted transaction. Use the overload taking a
         ' transaction to combine this insert with other writes in one commit.
-        Dim objCnn As IDbConnection = Helper.GetConnection("1", "外堀", "", ConnectionType.Sql)
+        Dim objCnn As IDbConnection = Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer)
         Dim objTran As IDbTransaction = Nothing
 
         Try
@@ -445,7 +445,7 @@ Public Class dbaPasswordSyosaiM
         Dim params(0) As System.Data.IDataParameter
         params(0) = Helper.CreateHasSettedParameter("@strID", strID)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.Sql), CommandType.Text, CreateListDataSQL2(), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL2(), params)
 
         If IsNothing(ds) = True Then
             Return Nothing

@@ -30,7 +30,7 @@ Public Class dbaPasswordSyosaiSF
         params(0) = Helper.CreateHasSettedParameter("@Password", strPassword)
         params(1) = Helper.CreateHasSettedParameter("@Group", strGroup)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.Sql), CommandType.Text, CreateListDataSQL(strPassword), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL(strPassword), params)
 
         If IsNothing(ds) = True Then
             Return Nothing
@@ -93,7 +93,7 @@ Public Class dbaPasswordSyosaiSF
         ' Opens its own connection and ReadCommitted transaction. If Open fails, objTran stays
         ' Nothing and no rollback is tried. The exception is rethrown with its stack, and both
         ' objects are disposed either way.
-        Dim objCnn As IDbConnection = Helper.GetConnection("1", "外堀", "", ConnectionType.Sql)
+        Dim objCnn As IDbConnection = Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer)
         Dim objTran As IDbTransaction = Nothing
 
         Try
@@ -359,7 +359,7 @@ Public Class dbaPasswordSyosaiSF
         params(2) = Helper.CreateHasSettedParameter("@strCode_T", strCode_T)
         params(3) = Helper.CreateHasSettedParameter("@strGroup", strGroup)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.Sql), CommandType.Text, CreateListDataSQL2(), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL2(), params)
 
         If IsNothing(ds) = True Then
             Return Nothing

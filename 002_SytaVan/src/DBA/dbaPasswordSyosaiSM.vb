@@ -30,7 +30,7 @@ Public Class dbaPasswordSyosaiSM
         params(0) = Helper.CreateHasSettedParameter("@Code", strCode)
         params(1) = Helper.CreateHasSettedParameter("@Kbn", strKbn)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.Sql), CommandType.Text, CreateListDataSQL(strCode, strKbn), params)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀", "", ConnectionType.SqlServer), CommandType.Text, CreateListDataSQL(strCode, strKbn), params)
 
         If IsNothing(ds) = True Then
             Return Nothing

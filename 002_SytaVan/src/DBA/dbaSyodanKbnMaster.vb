@@ -12,6 +12,12 @@ Namespace DBA
     Public Class dbaSyodanKbnMaster
         Inherits DataAccessBase
 
+        ''' <summary>削除フラグ</summary>
+        Private Enum Flg
+            [False] = 0
+            [True] = 1
+        End Enum
+
 #Region "新規追加※使用中"
 
 #Region "一覧用データの取得　本体"

@@ -31,7 +31,7 @@ Public Class dbaTenkenMitsumoriMeisai
         prms(1) = Helper.CreateHasSettedParameter("@GyoNo", strGyoNo)
         prms(2) = Helper.CreateHasSettedParameter("@Gyoichi", strGyoichi)
 
-        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote), CommandType.Text, _
+        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, _
                                                   CreateListDataSQL(strMitsumoriNo, strGyoNo, strGyoichi), _
                                                   prms)
 
@@ -115,7 +115,7 @@ Public Class dbaTenkenMitsumoriMeisai
         prms(1) = Helper.CreateHasSettedParameter("@GyoNo", strGyoNo)
         prms(2) = Helper.CreateHasSettedParameter("@Gyoichi", strGyoichi)
 
-        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote), CommandType.Text, _
+        Dim ds As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer), CommandType.Text, _
                                                                    CreateListDataSQL(strMitsumoriNo, strGyoNo, strGyoichi), _
                                                                    prms)
 
@@ -533,7 +533,7 @@ Public Class dbaTenkenMitsumoriMeisai
         ' takes a transaction to combine it with other changes.
         Dim ret As Integer = 0
 
-        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()
@@ -784,7 +784,7 @@ Public Class dbaTenkenMitsumoriMeisai
         ' rethrowing on any failure.
         Dim ret As Integer = 0
 
-        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
 
         Try
@@ -983,7 +983,7 @@ Public Class dbaTenkenMitsumoriMeisai
         ' none of it does.
         Dim ret As Integer = 0
 
-        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()
@@ -1077,7 +1077,7 @@ Public Class dbaTenkenMitsumoriMeisai
 
         Dim ret As Integer = 0
 
-        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()
@@ -1164,7 +1164,7 @@ Public Class dbaTenkenMitsumoriMeisai
         ' Runs the truncation in its own transaction, rolling back and rethrowing on failure.
         Dim ret As Integer = 0
 
-        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()
@@ -1248,7 +1248,7 @@ Public Class dbaTenkenMitsumoriMeisai
         ' place.
         Dim ret As Integer = 0
 
-        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()
@@ -1341,7 +1341,7 @@ Public Class dbaTenkenMitsumoriMeisai
         ' none are.
         Dim ret As Integer = 0
 
-        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.Remote)
+        Dim cn As IDbConnection = Helper.GetConnection("1", "大手門", "", DbCommon.ConnectionType.SqlServer)
         Dim tran As IDbTransaction = Nothing
         Try
             cn.Open()

@@ -75,6 +75,12 @@ Public Class entitySekokbnMaster
         End Set
     End Property
 
+    ''' <summary>削除フラグの値</summary>
+    Public Enum DelFlgData
+        isAlive = 0
+        isDelete = 1
+    End Enum
+
     ''' <summary>削除フラグ</summary>
     Private _DelFlg As Integer = 0
     ''' <summary>
