@@ -177,7 +177,7 @@ Public Class dbaTenkenMitsumoriMeisai
             '総合原価
             .SogoGenka = Converter.ConvNullToString(dr("総合点検原価"), "0")
             '原価金額
-            .GenkaKingaku = Converter.ConvNullToString(dr("点検合計原価"), "0")
+            .GenkaKingaku = Converter.ConvNullToString(dr("原価合計金額"), "0")
             '範囲1開始
             .Hani1Kaishi = Converter.ConvNullToString(dr("範囲1開始"), "0")
             '範囲1終了
