@@ -659,8 +659,7 @@ CREATE TABLE [自動処理管理ファイル] (
     [予備02] nvarchar(255),
     [予備03] nvarchar(255),
     [予備04] nvarchar(255),
-    [予備05] nvarchar(255),
-    [計算行項目ゼロ行] bit
+    [予備05] nvarchar(255)
 );
 
 CREATE TABLE [自社名マスタ] (

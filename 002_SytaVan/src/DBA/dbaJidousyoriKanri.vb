@@ -285,7 +285,7 @@ Public Class dbaJidousyoriKanri
             .SyokeigyoHassei = CBool(Converter.ConvNullToString(tableData("小計行発生"), ""))
             .SyokeigyoMarume = CBool(Converter.ConvNullToString(tableData("小計行丸め"), ""))
             .Zentaikeimarume = CBool(Converter.ConvNullToString(tableData("全体計丸め"), ""))
-            .KeisangyoKomokuZero = CBool(Converter.ConvNullToString(tableData("計算行項目ゼロ行"), ""))
+            .KeisangyoKomokuZero = CBool(Converter.ConvNullToString(tableData("計算行項目金額ゼロ削除"), ""))
             .MeisaiNyuryokugamen = CBool(Converter.ConvNullToString(tableData("明細入力画面を離れる時に必ず実行する"), ""))
             .MitsumoriHasuketa = Converter.ConvNullToString(tableData("見積金端数調整桁"), "")
             .MitsumoriHasuhoho = Converter.ConvNullToString(tableData("見積金端数調整方法"), "")
