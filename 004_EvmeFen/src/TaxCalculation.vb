@@ -16,12 +16,12 @@ Public Class TaxCalculation
         Dim decCA As Decimal = 0
         ' Any other strTax leaves the unrounded tax at 0.
         Select Case strTax
-            Case "0"
+            Case "1"
                 ' Tax contained in the amount: 1100 at rate 0.1 gives 1100 / 1.1 = 1000, so the
                 ' tax is 100.
                 decCA = decAmount / (1 + decRate)
                 decTaxC = decAmount - decCA                                 '消費税
-            Case "1"
+            Case "0"
                 ' Tax added on top of the amount: 1000 at rate 0.1 gives 100.
                 decTaxC = decAmount * decRate                               '消費税
         End Select
