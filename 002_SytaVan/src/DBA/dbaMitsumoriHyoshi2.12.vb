@@ -26,7 +26,7 @@ Namespace DBA
             params(0) = Helper.CreateHasSettedParameter("@AnkenNo", strAnkenNo)
 
 
-            iRtn = Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection, CommandType.Text, _
+            iRtn = Converter.ConvNullToString(Helper.ExecuteScalar(Helper.GetConnection("1", "大手門"), CommandType.Text, _
                 Me.CreateAnkenCountSQL(strAnkenNo), params), "0")
 
             Return iRtn
@@ -72,7 +72,7 @@ Namespace DBA
 
             Dim params(0) As System.Data.IDataParameter
 
-            ds = Helper.ExecuteDataset(Helper.GetConnection, CommandType.Text, Me.CreateListDataSQL3(strKensakuJoken), params)
+            ds = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門"), CommandType.Text, Me.CreateListDataSQL3(strKensakuJoken), params)
 
             If Information.IsNothing(ds) = False AndAlso _
                 Information.IsNothing(ds.Tables(0)) = False AndAlso ds.Tables(0).Rows.Count <> 0 Then
@@ -123,7 +123,7 @@ Namespace DBA
             '引数がある場合にはnew IDataParameter(){xxx, xxx, ・・・}の形で設定してください
             Dim ds As System.Data.DataSet
 
-            ds = Helper.ExecuteDataset(Helper.GetConnection, CommandType.Text, Me.CreateListDataSQL4(strSyoninKbn))
+            ds = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門"), CommandType.Text, Me.CreateListDataSQL4(strSyoninKbn))
 
             If Information.IsNothing(ds) = False AndAlso _
                 Information.IsNothing(ds.Tables(0)) = False AndAlso ds.Tables(0).Rows.Count <> 0 Then
@@ -263,7 +263,7 @@ Namespace DBA
         Public Function Update14(ByVal entity As entityMitsumoriHyoshi2) As Integer
 
             Dim iRtn As Integer = 0
-            Dim cn As IDbConnection = Helper.GetConnection()
+            Dim cn As IDbConnection = Helper.GetConnection("1", "大手門")
             Dim tran As IDbTransaction = Nothing
             Try
                 cn.Open()

@@ -196,7 +196,7 @@ Namespace DBA
             ' The parameter is always passed, but the SQL refers to it only when strRevDate_F is
             ' not empty. The command text is built on every call, so the filter and the parameter
             ' stay in step.
-            ds = ExecuteDataset(GetConnection(), CommandType.Text, CreateListDataSQL5(strRevDate_F), params)
+            ds = ExecuteDataset(GetConnection("1", "大手門"), CommandType.Text, CreateListDataSQL5(strRevDate_F), params)
 
             If IsNothing(ds) Then Return Nothing
             If IsNothing(ds.Tables(0)) Then Return Nothing
@@ -417,7 +417,7 @@ Namespace DBA
 
             ' The scalar is run on a fresh connection with no transaction, so it does not take
             ' part in any transaction the caller may have open.
-            count = ConvNullToString(ExecuteScalar(GetConnection(), CommandType.Text, CreateExistsSQL2(), params), "")
+            count = ConvNullToString(ExecuteScalar(GetConnection("1", "大手門"), CommandType.Text, CreateExistsSQL2(), params), "")
 
             ' COUNT(*) always returns one row, so the scalar is the count as text. VB's
             ' string-to-Boolean conversion turns "0" into False and any other number into True.
@@ -460,7 +460,7 @@ Namespace DBA
             Dim cn As IDbConnection
             Dim cnt As Integer = 0
 
-            cn = GetConnection()
+            cn = GetConnection("1", "大手門")
             Dim tran As IDbTransaction = Nothing  'トランザクション
 
             Try
@@ -553,7 +553,7 @@ Namespace DBA
             Dim cn As IDbConnection
             Dim cnt As Integer = 0
 
-            cn = GetConnection()
+            cn = GetConnection("1", "大手門")
             Dim tran As IDbTransaction = Nothing  'トランザクション
 
             Try

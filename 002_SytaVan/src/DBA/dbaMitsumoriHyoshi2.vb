@@ -26,7 +26,7 @@ Namespace DBA
             ' number never refers to it. This lets the single-quotation call and the all-rows call
             ' share one path. The number reaches the database only as a parameter value and is
             ' never written into the SQL text.
-            Dim dsResult As DataSet = Helper.ExecuteDataset(Helper.GetConnection, _
+            Dim dsResult As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門"), _
                                                             CommandType.Text, _
                                                             CreateListDataSQL(strMitsumoriNo), _
                                                             prmCollect)
@@ -403,7 +403,7 @@ Namespace DBA
             ' strSQL and prmCollect must describe the same set of placeholders. Any criterion that
             ' adds a placeholder to the text also needs a matching value in the list, and both
             ' come from the CreateListDataSQL1 call above.
-            Dim dsResult As DataSet = Helper.ExecuteDataset(Helper.GetConnection, _
+            Dim dsResult As DataSet = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門"), _
                                                             CommandType.Text, _
                                                             strSQL, prmCollect)
 

@@ -26,7 +26,7 @@ Public Class dbaMitsumoriHyoshi3
         '-- パラメータ
         parameters(0) = Helper.CreateHasSettedParameter("@MitsumoriNo", strMitsumoriNo)
 
-        ds = Helper.ExecuteDataset(Helper.GetConnection, CommandType.Text, CreateListDataSQL(strMitsumoriNo), parameters)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門"), CommandType.Text, CreateListDataSQL(strMitsumoriNo), parameters)
 
         ' Returns Nothing rather than an empty table when no rows match, so callers must check for
         ' Nothing before using the result.
@@ -93,7 +93,7 @@ Public Class dbaMitsumoriHyoshi3
         '-- パラメータ
         parameters(0) = Helper.CreateHasSettedParameter("@MitsumoriNo", strMitsumoriNo)
         parameters(1) = Helper.CreateHasSettedParameter("@RoumuKbn", strRoumuKbn)
-        ds = Helper.ExecuteDataset(Helper.GetConnection, CommandType.Text, CreateListDataSQL(strMitsumoriNo, strRoumuKbn), parameters)
+        ds = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門"), CommandType.Text, CreateListDataSQL(strMitsumoriNo, strRoumuKbn), parameters)
 
         ' Returns Nothing when the estimate has no row for this labour class.
         If IsNothing(ds) = False Then
@@ -170,7 +170,7 @@ Public Class dbaMitsumoriHyoshi3
     ''' <returns>登録件数</returns>
     Public Function Insert(ByVal entity As entityMitsumoriHyoshi3) As Integer
         Dim ret As Integer = 0
-        Dim con As IDbConnection = Helper.GetConnection()
+        Dim con As IDbConnection = Helper.GetConnection("1", "大手門")
         Dim tran As IDbTransaction = Nothing
 
         ' Opens its own connection and ReadCommitted transaction, so the insert commits on its
@@ -288,7 +288,7 @@ Public Class dbaMitsumoriHyoshi3
     ''' <returns>更新件数</returns>
     Public Function Update(ByVal entity As entityMitsumoriHyoshi3) As Integer
         Dim ret As Integer = 0
-        Dim con As IDbConnection = Helper.GetConnection()
+        Dim con As IDbConnection = Helper.GetConnection("1", "大手門")
         Dim tran As IDbTransaction = Nothing
 
         ' Same pattern as Insert: one ReadCommitted transaction, rolled back and rethrown on any
@@ -390,7 +390,7 @@ Public Class dbaMitsumoriHyoshi3
 
     Public Function Update2(ByVal entity As entityMitsumoriHyoshi3) As Integer
         Dim ret As Integer = 0
-        Dim con As IDbConnection = Helper.GetConnection()
+        Dim con As IDbConnection = Helper.GetConnection("1", "大手門")
         Dim tran As IDbTransaction = Nothing
 
         ' Same pattern as Update, applied to all rows of the estimate.

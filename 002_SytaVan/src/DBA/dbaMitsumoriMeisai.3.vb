@@ -9,7 +9,52 @@ Namespace DBA
 Partial Public Class dbaMitsumoriMeisai
     Inherits DataAccessBase
 
+#Region " DELETE / Delete "
+    ''' <summary>Removes every line of the quote.</summary>
+    Public Function Delete(ByVal tran As IDbTransaction, ByVal entity As entityMitsumoriMeisai) As Integer
+        Return ExecuteDelete(tran, "", entity.MitsumoriNo, 0, 0D)
+    End Function
+
+    ''' <summary>Removes the lines of the quote whose delete flag is set.</summary>
+    Public Function Delete1(ByVal tran As IDbTransaction, ByVal entity As entityMitsumoriMeisai) As Integer
+        Return ExecuteDelete(tran, "AND 削除フラグ = 1 ", entity.MitsumoriNo, 0, 0D)
+    End Function
+
+    ''' <summary>Removes every line of one 工事行位置 of the quote.</summary>
+    Public Function Delete2(ByVal tran As IDbTransaction, ByVal entity As entityMitsumoriMeisai) As Integer
+        Return ExecuteDelete(tran, "AND 工事行位置 = @Gyoichi ", entity.MitsumoriNo, entity.KojiGyo, 0D)
+    End Function
+
+    ''' <summary>Removes one line, matched on quote number, line number and 工事行位置.</summary>
+    Public Function Delete3(ByVal tran As IDbTransaction, ByVal entity As entityMitsumoriMeisai) As Integer
+        Return ExecuteDelete(tran, "AND 行番号 = @GyoNo AND 工事行位置 = @Gyoichi ", entity.MitsumoriNo, entity.KojiGyo, entity.GyoNo)
+    End Function
+
+    ''' <summary>Removes the given line and every later line of the same 工事行位置.</summary>
+    Public Function Delete4(ByVal tran As IDbTransaction, ByVal strMitsumoriNo As String, ByVal intKojiGyoIchi As Integer, ByVal decGyoNo As Decimal) As Integer
+        Return ExecuteDelete(tran, "AND 行番号 >= @GyoNo AND 工事行位置 = @Gyoichi ", strMitsumoriNo, intKojiGyoIchi, decGyoNo)
+    End Function
+
+    ''' <summary>Deletes the lines of 見積明細データ of the quote that also meet strAnd.</summary>
+    Private Function ExecuteDelete(ByVal tran As IDbTransaction, ByVal strAnd As String, ByVal strMitsumoriNo As String, _
+                                   ByVal objGyoichi As Object, ByVal objGyoNo As Object) As Integer
+        Dim params(2) As IDataParameter
+        params(0) = Helper.CreateHasSettedParameter("@MitsumoriNo", strMitsumoriNo)
+        params(1) = Helper.CreateHasSettedParameter("@Gyoichi", objGyoichi)
+        params(2) = Helper.CreateHasSettedParameter("@GyoNo", objGyoNo)
+        Return Helper.ExecuteNonQuery(tran, CommandType.Text, _
+                "DELETE FROM 見積明細データ WHERE 見積番号 = @MitsumoriNo " & strAnd, params)
+    End Function
+#End Region
+
 #Region " UPDATE / Update " 
+    ''' <summary>
+    ''' 更新処理: the whole line from the entity, found by its old line number (entity.OldIchi).
+    ''' </summary>
+    Public Function Update(ByVal tran As IDbTransaction, ByVal entity As entityMitsumoriMeisai) As Integer
+        Return Update7(tran, entity)
+    End Function
+
     ''' <summary>
     ''' UPDATE文作成
     ''' </summary>

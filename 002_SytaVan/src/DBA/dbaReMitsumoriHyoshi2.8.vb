@@ -601,7 +601,7 @@ Partial Public Class dbaReMitsumoriHyoshi2
         ' This call must come after ConvArrayToParam. prmParam only holds what was gathered in
         ' htIn once that conversion has run. strSql is executed as plain command text,
         ' CommandType.Text, with prmParam supplied as its parameters.
-        dst = Helper.ExecuteDataset(Helper.GetConnection, System.Data.CommandType.Text, strSql, prmParam)
+        dst = Helper.ExecuteDataset(Helper.GetConnection("1", "大手門"), System.Data.CommandType.Text, strSql, prmParam)
 
         ' A missing DataSet is reported the same way as a search with no matching rows.
         If IsNothing(dst) Then
