@@ -52,6 +52,8 @@ Public Class JobTests
         EvmeFen.Logging.Error(msg)
         Dim logDir = Path.GetDirectoryName(New Microsoft.VisualBasic.Logging.FileLogTraceListener().FullLogFileName)
         Assert.Contains(Directory.GetFiles(logDir, "*.log"), Function(f) ReadShared(f).Contains(msg))
+        txtOut.WriteLog("", msg)
+        Assert.EndsWith(msg & vbCrLf, File.ReadAllText(txtOut.GetCurrentDirAppData("") & Environment.UserName & "_Log.txt", Encoding.GetEncoding("shift_jis")))
 
         Dim csv = Path.Combine(Temp, "out.csv")
         TextOutPut.WriteText("1,本丸", csv)

@@ -72,4 +72,31 @@ Public Class RuleTests
             XmlManagement.Load_ConditionValue("", "", "Honmaru", "ServerName", "", "Rules.xml")})
     End Sub
 
+    <Fact>
+    Public Sub MessagesAreCaptionedByTheirIcon()
+        Assert.Equal("選択", CaptionOf(Sub() DialogBox.ShowDialogMessage("?", MessageBoxIcon.Question, MessageBoxButtons.YesNo)))
+        Assert.Equal("警告", CaptionOf(Sub() DialogBox.ShowDialogMessage("!", MessageBoxIcon.Warning)))
+        Assert.Equal("エラー", CaptionOf(Sub() DialogBox.ShowDialogMessage(New InvalidOperationException("x"))))
+        ' A process that isn't running is reported to the user as an error.
+        Dim running = True
+        Assert.Equal("エラー", CaptionOf(Sub() running = StartCheck.IsProcess("no-such-process")))
+        Assert.False(running)
+    End Sub
+
+    ''' <summary>Runs the action, closing the message box it shows (under Xvfb), and gives that box's caption.</summary>
+    Private Shared Function CaptionOf(action As Action) As String
+        Dim caption As String = Nothing
+        Using closer As New Timer With {.Interval = 50}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.Cast(Of Form)().ToList()
+                                            caption = box.Text
+                                            box.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            action()
+        End Using
+        Return caption
+    End Function
+
 End Class
