@@ -51,7 +51,7 @@ Partial Public Class SpreadCommonMDI
         With spd
             ' The range covers every column and every row, so at most one cell keeps an outline
             ' after each move. The cost grows with rows times columns on every call.
-            SpreadCommon.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
+            SpreadCommonMDI.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
             ' The row tested is the old row. The border goes on the new cell.
             If intRow < .ActiveSheet.RowCount Then 'Check First Time or New Row
                 .ActiveSheet.Cells(intNewRow, intNewColumn).Border = mBorder

@@ -74,7 +74,7 @@ Partial Public Class SpreadCommonMDIG
         With spd
             ' Every cell border on the sheet is reset first, so at most one cell keeps the orange
             ' outline.
-            SpreadCommon.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
+            SpreadCommonMDIG.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
             If intRow < .ActiveSheet.RowCount Then
                 .ActiveSheet.Cells(intNewRow, intNewColumn).Border = borderCell
             End If

@@ -355,7 +355,7 @@ Public Class SpreadCommonNew
 #Region "カーソル移動を追跡して枠線をオレンジにする"
     ''' <summary>
     ''' Puts a 2-pixel orange border on the new cell. First it passes the whole sheet, column 0 to
-    ''' the last column and row 0 to the last row, to SpreadCommon.ClearCellBorderLine.
+    ''' the last column and row 0 to the last row, to SpreadCommonNew.ClearCellBorderLine.
     ''' </summary>
     Public Shared Sub SetBorderLeaveCell(ByRef spd As FpSpread, _
                                          ByVal intRow As Integer, _
@@ -364,7 +364,7 @@ Public Class SpreadCommonNew
                                          ByVal intNewColumn As Integer)
         Dim Border1 As LineBorder = New LineBorder(Color.Orange, 2)
         With spd
-            SpreadCommon.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
+            SpreadCommonNew.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
             If intRow < .ActiveSheet.RowCount Then
                 .ActiveSheet.Cells(intNewRow, intNewColumn).Border = Border1
             End If
