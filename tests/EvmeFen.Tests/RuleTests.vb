@@ -83,6 +83,29 @@ Public Class RuleTests
         Assert.False(running)
     End Sub
 
+    <Fact>
+    Public Sub CancelledFileDialogsGiveEmptyText()
+        Dim chosen = "x"
+        Assert.Equal("ファイルを選択してください", CaptionOf(Sub() chosen = UI.OpenfileCommon.OpenDialogSettings(Temp, "a.csv", "CSV|*.csv", 1)))
+        Assert.Equal("", chosen)
+        chosen = "x"
+        Assert.Equal("保存先のファイルを選択してください", CaptionOf(Sub() chosen = UI.SavefileCommon.SaveDialogSettings(Temp, "a.csv", "CSV|*.csv", 1)))
+        Assert.Equal("", chosen)
+        chosen = "x"
+        CaptionOf(Sub() chosen = UI.GetFolderCommon.GetFolderSettings())
+        Assert.Equal("", chosen)
+    End Sub
+
+    <Fact>
+    Public Sub OnlyTheRoundedCornerIsLeftUnpainted()
+        Using label As New SetLabelRadius With {.RadiusTopLeft = 10, .Size = New Size(100, 30), .BackColor = Color.Red}
+            Using bmp As New Bitmap(100, 30)
+                label.DrawToBitmap(bmp, New Rectangle(0, 0, 100, 30))
+                Assert.Equal({0, 255, 255, 255}, {bmp.GetPixel(0, 0).A, bmp.GetPixel(99, 0).A, bmp.GetPixel(0, 29).A, bmp.GetPixel(99, 29).A})
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>Runs the action, closing the message box it shows (under Xvfb), and gives that box's caption.</summary>
     Private Shared Function CaptionOf(action As Action) As String
         Dim caption As String = Nothing
