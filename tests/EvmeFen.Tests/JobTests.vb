@@ -21,6 +21,9 @@ Public Class JobTests
     Public Sub E3_NumberTextIsNarrowedAndItsDigitsCounted()
         Assert.Equal(LogicalCheck.NumberCheckResult.isNormal, LogicalCheck.isNumberString("１,２３４", 4))
         Assert.Equal(LogicalCheck.NumberCheckResult.DecimalLimitOver, LogicalCheck.isDecimalString("12.345", 2, 2))
+        Assert.True(Validation.IsNumeric("-1,234.5"))
+        Assert.False(NumericChkClass.IsNumeric("12a"))
+        Assert.False(DateChk.IsDate(2023, 2, 29))
     End Sub
 
     <Fact>
