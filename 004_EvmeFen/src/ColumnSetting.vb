@@ -164,9 +164,8 @@ Public Class ColumnSetting
         '項目が存在しない場合はシステム項目の作成
         Dim workElement As XmlElement
 
-        ' A system entry with no children counts as absent here, so a second entry with the same
-        ' Name is appended.
-        If IsNothing(systemNodes) OrElse systemNodes.Count = 0 Then
+        ' An existing system with no children (all its programs deleted) is reused, as in AddData.
+        If IsNothing(systemNodes) Then
             '  システムが存在しない場合はシステムノードを作成
             systemElement = xmlFile.CreateElement("SystemName")
             systemElement.SetAttribute("Name", strSystemName)
