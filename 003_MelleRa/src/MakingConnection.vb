@@ -157,6 +157,10 @@ Public Class MakingConnection
           '※OpenVPN通して居ることが前提
           csb.Server = "127.0.0.1"
           csb.Port = 13306
+          ' The login and catalog are those the XML branch sets in code for the cloud sites.
+          tmpLoginID = "root"
+          tmpPassword = "YOUR_DB_PASSWORD"
+          tmpDB = "BuildInfo"
 
           'ログインユーザーID
           csb.UserID = tmpLoginID

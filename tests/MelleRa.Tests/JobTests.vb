@@ -1,0 +1,96 @@
+Imports MelleRa
+Imports MelleRa.DBA
+
+''' <summary>One test a job (shared/inventory/jobs.md M1-M7), through MelleRa's own code.</summary>
+Public Class JobTests
+    Inherits Sandboxed
+
+    <Fact>
+    Public Sub M1_TextFromDataBaseChangeXml()
+        WriteSection("Honmaru", "127.0.0.1,1433", "sa", "pw")
+        Assert.Equal("Data Source=127.0.0.1,1433;User ID=sa;Password=pw;Connection Timeout=60;Initial Catalog=外堀;", MakingConnection.ConnectionText("1", "外堀"))
+    End Sub
+
+    <Fact>
+    Public Sub M2_TextWithoutDataBaseChangeXml()
+        ' PELRIMEX's own file, then the ini file of system "1" (this kernel is 6.x), then app.config.
+        WriteSection("PELRIMEX", "127.0.0.1,1434", "px", "pw", "DataBaseChangePELRIMEX.xml")
+        Assert.Equal("Data Source=127.0.0.1,1434;User ID=px;Password=pw;Connection Timeout=60;Initial Catalog=PX;", MakingConnection.ConnectionText("PELRIMEX", "PX"))
+
+        Directory.CreateDirectory(IniFolder())
+        File.WriteAllLines(Path.Combine(IniFolder(), "honmaru_reg.ini"), {"[Reg]", "honmaru_ServerName=127.0.0.1,1435", "honmaru_LoginID=hm", "honmaru_Password=pw"})
+        Assert.Equal("Data Source=127.0.0.1,1435;User ID=hm;Password=pw;Connection Timeout=60;Initial Catalog=大手門;", MakingConnection.ConnectionText("1", "大手門"))
+
+        Assert.Equal("Data Source=127.0.0.1,1;Initial Catalog=内堀;", MakingConnection.ConnectionText("0", "内堀"))
+    End Sub
+
+    <Fact>
+    Public Sub M3_ObjectsOfEachConnector()
+        ' OleDb is left out: Mono has no OLE DB provider (its OleDbFactory.Instance is Nothing).
+        Dim expected = {
+            (DbCommon.ConnectionType.SqlServer, "SqlConnection", "SqlCommand", "SqlDataAdapter", "SqlParameter"),
+            (DbCommon.ConnectionType.MySQL, "MySqlConnection", "MySqlCommand", "MySqlDataAdapter", "MySqlParameter"),
+            (DbCommon.ConnectionType.ODBC, "OdbcConnection", "OdbcCommand", "OdbcDataAdapter", "OdbcParameter"),
+            (DbCommon.ConnectionType.Oracle, "OracleConnection", "OracleCommand", "OracleDataAdapter", "OracleParameter")}
+        Try
+            For Each e In expected
+                DbCommon.Connector = e.Item1
+                Dim con = DbCommon.CreateDatabase()
+                Assert.Equal({e.Item2, e.Item3, e.Item4, e.Item5},
+                             {con.GetType().Name, DbCommon.CreateCommand().GetType().Name, DbCommon.CreateAdapter().GetType().Name, DbCommon.CreateParameter().GetType().Name})
+                Assert.Same(con, DbCommon.CreateCommand(con).Connection)
+            Next
+        Finally
+            DbCommon.Connector = DbCommon.ConnectionType.SqlServer
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub M4_ConnectionAndParametersForTheCallers()
+        WriteSection("Honmaru", "127.0.0.1,1433", "sa", "pw")
+        ' The SqlClient-form text opens through SQL Server even where a caller names ODBC.
+        Dim con = Helper.GetConnection("1", "外堀", , DbCommon.ConnectionType.ODBC)
+        Assert.IsType(Of SqlClient.SqlConnection)(con)
+        Assert.Equal(MakingConnection.ConnectionText("1", "外堀"), con.ConnectionString)
+        Assert.Equal(ConnectionState.Closed, con.State)
+        Assert.Equal(con.ConnectionString, Helper.GetConnection().ConnectionString)
+
+        Dim list As New ArrayList
+        Dim pc As New ParamController
+        pc.AttachParameter(list, "@Code", "A1")
+        pc.AttachParameter(list, "@Date", Nothing)
+        Dim params() As IDataParameter = Nothing
+        pc.ConvArrayToParam(list, params)
+        Assert.Equal({"A1", DBNull.Value}, params.Where(Function(p) p IsNot Nothing).Select(Function(p) p.Value))
+    End Sub
+
+    <Fact>
+    Public Sub M5_SqlTextHelpers()
+        Assert.Equal("a = 1 AND", SqlCommon.JoinAND("a = 1"))
+        Assert.Equal("'O''Neil'", SqlCommon.NullStrConvForVC("O'Neil"))
+        Assert.Equal("1,2", SqlCommon.ArrayToSQLString(New ArrayList From {"1", "", " 2 "}))
+        Assert.Equal("'a''b','c'", SqlCommon.ArrayToSQLString(New ArrayList From {"a'b", "c"}, False))
+        Assert.Equal("2024/05/01", SqlCommon.DateNumToDateStr(20240501))
+        Assert.Equal("20240501", SqlCommon.DateStrToDateNum("2024/05/01"))
+    End Sub
+
+    <Fact>
+    Public Sub M6_ValueOfTheNamedItem()
+        Dim dt As New DataTable
+        dt.Columns.Add("項目名")
+        dt.Columns.Add("値")
+        dt.Rows.Add("開始日", "2024/04/01")
+        dt.Rows.Add("担当's", "田中")
+        Assert.Equal("田中", Utility.GetConditionData(dt, "担当's"))
+        Assert.Equal("", Utility.GetConditionData(dt, "終了日"))
+    End Sub
+
+    <Fact>
+    Public Sub M7_AppSettings()
+        Assert.Equal("Data Source=127.0.0.1,1;Initial Catalog=外堀;", ConfigSettings.ConnectString("acSotobori"))
+        Assert.Equal("templates/sample.xls", ConfigSettings.Sample_TemplatePath)
+        Assert.Equal("-", ConfigSettings.SafeConfigString("appSettings", "Empty", "-"))
+        Assert.Equal("", ConfigSettings.SafeConfigString("appSettings", "Missing"))
+    End Sub
+
+End Class
