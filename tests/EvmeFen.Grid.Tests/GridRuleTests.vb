@@ -111,6 +111,17 @@ Public Class GridRuleTests
         Assert.Equal({45.0F, 150.0F}, {other.ActiveSheet.Columns(0).Width, other.ActiveSheet.Columns(1).Width})
     End Sub
 
+    <Fact>
+    Public Sub ZeroInACurrencyCellIsBlankedOnlyWhenShowZeroIsOff()
+        Dim spd = GridJobTests.Grid("FpSpread1", 2, 2)
+        UI.SpreadCommonMDI.CurrencyCellSettings(spd.ActiveSheet.Cells(0, 0), 0D)
+        UI.SpreadCommonMDI.CurrencyCellSettings(spd.ActiveSheet.Cells(0, 1), 0D, ShowZero:=False)
+        UI.SpreadCommonMDIG.CurrencyCellSettings(spd.ActiveSheet.Cells(1, 0), 0D)
+        UI.SpreadCommonMDIG.CurrencyCellSettings(spd.ActiveSheet.Cells(1, 1), 0D, ShowZero:=False)
+        Assert.Equal({0D, 0D}, Column(spd, 0))
+        Assert.Equal({Nothing, Nothing}, Column(spd, 1))
+    End Sub
+
     Private Enum Columns
         Code = 0
         Name = 1

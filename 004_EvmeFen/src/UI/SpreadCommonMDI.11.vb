@@ -231,10 +231,9 @@ Partial Public Class SpreadCommonMDI
         With fpCell
             .CellType = objCurrCell
             .Value = fpValue
-            ' With the defaults (ShowZero True, InputZero True, unlocked), a value of 0 is
-            ' replaced by Nothing, so the cell shows empty. Locked cells and non-zero values keep
-            ' what was written just above.
-            If ShowZero = True And fpValue = 0 And InputZero = True And isLocked = False Then
+            ' A zero is cleared to Nothing only when ShowZero is False, InputZero is True and the
+            ' cell is unlocked. Locked cells and non-zero values keep what was written just above.
+            If ShowZero = False And fpValue = 0 And InputZero = True And isLocked = False Then
                 .Value = Nothing
             End If
             .Locked = isLocked
@@ -263,7 +262,7 @@ Partial Public Class SpreadCommonMDI
 
     ''' <summary>
     ''' Currency cell like CurrencyCellSettings, but leading zero and fixed point are set for every
-    ''' value, and zero is blanked under a different condition.
+    ''' value.
     ''' </summary>
     Public Shared Sub CurrencyCellSettings2 _
         (

@@ -377,11 +377,9 @@ Partial Public Class SpreadCommonMDIG
         With fpCell
             .CellType = objCurency
             .Value = fpValue
-            ' With ShowZero and InputZero True and an unlocked cell, a zero value is replaced by
-            ' an empty cell, while a locked cell keeps 0. This branch needs ShowZero True, but
-            ' CurrencyCellSettings2 clears only when ShowZero is False, so the two methods treat
-            ' zero differently.
-            If ShowZero And fpValue = 0 And InputZero And Not isLocked Then
+            ' With ShowZero False, InputZero True and an unlocked cell, a zero value is replaced
+            ' by an empty cell, while a locked cell keeps 0, as in CurrencyCellSettings2.
+            If Not ShowZero And fpValue = 0 And InputZero And Not isLocked Then
                 .Value = Nothing
             End If
             .Locked = isLocked
@@ -434,8 +432,7 @@ Partial Public Class SpreadCommonMDIG
 
         '3 セル設定
         Dim objCurency As New CellType.CurrencyCellType
-        ' Same as CurrencyCellSettings, except that the zero-display options are set in both cases
-        ' and the zero-clearing rule below differs.
+        ' Same as CurrencyCellSettings, except that the zero-display options are set in both cases.
         With objCurency
             .WordWrap = AllowWrap                       ' 行の折り返し
             .DecimalPlaces = DecSize
