@@ -26,7 +26,7 @@ CREATE TABLE [Re見積工事データ] (
     [経費計算指定区分] nvarchar(255),
     [工種番号] nvarchar(255),
     [パターン名称] nvarchar(255),
-    [削除フラグ] int DEFAULT 0,
+    [削除フラグ] bit DEFAULT 0,
     [登録日] datetime,
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
@@ -146,7 +146,7 @@ CREATE TABLE [Re見積明細データ] (
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
     [更新ユーザ] nvarchar(255),
-    [削除フラグ] int DEFAULT 0
+    [削除フラグ] bit DEFAULT 0
 );
 
 CREATE TABLE [Re見積表紙データ１] (
@@ -338,6 +338,7 @@ CREATE TABLE [Re見積表紙データ２] (
     [送信時間] datetime,
     [建物番号] nvarchar(255),
     [建物名称] nvarchar(255),
+    [案件番号] nvarchar(255),
     [登録日] datetime,
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
@@ -359,7 +360,7 @@ CREATE TABLE [Re見積表紙データ３] (
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
     [更新ユーザ] nvarchar(255),
-    [削除フラグ] int DEFAULT 0
+    [削除フラグ] bit DEFAULT 0
 );
 
 CREATE TABLE [Re見積表紙データ４] (
@@ -375,6 +376,24 @@ CREATE TABLE [Re見積表紙データ４] (
     [雑材率] decimal(18,4),
     [その他率] decimal(18,4),
     [利益率] decimal(18,4),
+    [登録日] datetime,
+    [更新日] datetime,
+    [登録ユーザ] nvarchar(255),
+    [更新ユーザ] nvarchar(255),
+    [削除フラグ] bit DEFAULT 0
+);
+
+CREATE TABLE [Re見積表紙データ５] (
+    [見積番号] nvarchar(255),
+    [承認区分] int,
+    [行位置] int,
+    [状態コード] nvarchar(255),
+    [状況フラグ] nvarchar(255),
+    [担当者コード] nvarchar(255),
+    [担当者名] nvarchar(255),
+    [処理日付] datetime,
+    [備考] nvarchar(2000),
+    [コメント] nvarchar(2000),
     [登録日] datetime,
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
@@ -444,7 +463,7 @@ CREATE TABLE [案件情報] (
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
     [更新ユーザ] nvarchar(255),
-    [削除フラグ] int DEFAULT 0
+    [削除フラグ] bit DEFAULT 0
 );
 
 CREATE TABLE [点検見積明細データ] (
@@ -656,7 +675,7 @@ CREATE TABLE [見積明細データ] (
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
     [更新ユーザ] nvarchar(255),
-    [削除フラグ] int DEFAULT 0
+    [削除フラグ] bit DEFAULT 0
 );
 
 CREATE TABLE [見積表紙データ１] (

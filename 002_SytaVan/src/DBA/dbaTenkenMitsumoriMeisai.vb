@@ -824,7 +824,7 @@ Public Class dbaTenkenMitsumoriMeisai
 
         ' Every non-key column is overwritten. Fields left unset on the entity are written as they
         ' stand rather than kept from the stored line.
-        Dim prms(51) As IDataParameter
+        Dim prms(52) As IDataParameter
         prms(0) = Helper.CreateHasSettedParameter("@MitsumoriNo", entity.MitsumoriNo)                   '見積番号
         prms(1) = Helper.CreateHasSettedParameter("@GyoNo", entity.GyoNo)                               '行番号
         prms(2) = Helper.CreateHasSettedParameter("@KojiGyo", entity.KojiGyo)                           '工事行位置
@@ -887,6 +887,7 @@ Public Class dbaTenkenMitsumoriMeisai
         prms(49) = Helper.CreateHasSettedParameter("@TorokuUser", entity.TorokuUser)                    '登録ユーザー
         prms(50) = Helper.CreateHasSettedParameter("@KoshinUser", entity.KoshinUser)                    '更新ユーザー
         prms(51) = Helper.CreateHasSettedParameter("@DelFlg", entity.DelFlg)                            '削除フラグ
+        prms(52) = Helper.CreateHasSettedParameter("@OldIchi", entity.OldIchi)                          '変更前の行番号
 
         Return Helper.ExecuteNonQuery(tran, _
                                       CommandType.Text, _
