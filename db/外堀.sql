@@ -997,7 +997,7 @@ CREATE TABLE [表紙登録_特記事項207] (
 CREATE TABLE [表紙登録_特記事項208] (
     [位置] nvarchar(255),
     [名称] nvarchar(255),
-    [削除フラグ] int DEFAULT 0,
+    [削除フラグ] bit DEFAULT 0,
     [登録日] datetime,
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),

@@ -182,6 +182,13 @@ Namespace DBA
                     clsParam.AttachParameter(ArySearch, "@strName", "%" & strName & "%") ' 文字列を含むという意味の%strName%にする
                 End If
 
+                ' 削除フラグ
+                .Append(" AND ")
+                .Append(vbCrLf)
+                .Append("  (削除フラグ = @bolDelFlg) ")
+                .Append(vbCrLf)
+                clsParam.AttachParameter(ArySearch, "@bolDelFlg", bolDelFlg)
+
                 ' 登録日が指定された場合
                 If strTorokubiST <> Nothing Or strTorokubiEN <> Nothing Then
                     .Append(" AND ")
