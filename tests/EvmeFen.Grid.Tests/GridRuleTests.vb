@@ -1,6 +1,6 @@
 Imports EvmeFen
 
-''' <summary>The rules the grid jobs rest on: whole-row copies, locked cells, MaxLength 0, re-saved initial widths.</summary>
+''' <summary>The rules the grid jobs rest on: whole-row copies, locked cells, MaxLength 0, zeros in currency cells, re-saved initial widths.</summary>
 Public Class GridRuleTests
 
     Private Shared Function Column(spd As FpSpread, c As Integer) As Object()
@@ -13,13 +13,13 @@ Public Class GridRuleTests
         Return copied
     End Function
 
-    ''' <summary>Stops the paste after the first row it is told of.</summary>
+    ''' <summary>Records the rows it is told of and stops the paste at the first.</summary>
     Private Class OneRowOnly
         Inherits SpreadCopy
         Public Rows As New List(Of Integer)
         Public Overrides Function SpreadChange1(ByRef Spr As FpSpread, ByVal intRow As Integer, ByVal intHeight As Integer, ByVal bolMnt As Boolean) As Boolean
             Rows.Add(intRow)
-            Return Rows.Count < 1
+            Return False
         End Function
     End Class
 
