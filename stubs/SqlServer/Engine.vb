@@ -16,7 +16,7 @@ Public Class Engine
     Public Sub New(server As Server, session As Session, file As String)
         _server = server
         _session = session
-        _conn = New SqliteConnection("Data Source=" & If(file, ":memory:") & ";Version=3;Pooling=False")
+        _conn = New SqliteConnection("Data Source=" & If(file, ":memory:") & ";Version=3;Pooling=False;Journal Mode=WAL;Default Timeout=10")
         _conn.Open()
         Run("PRAGMA busy_timeout=10000")
         _schemas(session.Database) = "main"

@@ -59,7 +59,7 @@ Public Class Server
             Dim ddl = Schema.Translate(IO.File.ReadAllText(script))
             Dim temp = file & ".new"
             If IO.File.Exists(temp) Then IO.File.Delete(temp)
-            Using conn As New SqliteConnection("Data Source=" & temp & ";Version=3;Pooling=False")
+            Using conn As New SqliteConnection("Data Source=" & temp & ";Version=3;Pooling=False;Journal Mode=WAL;Default Timeout=10")
                 conn.Open()
                 Using cmd = conn.CreateCommand()
                     cmd.CommandText = "PRAGMA journal_mode=WAL"

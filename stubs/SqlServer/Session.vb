@@ -60,6 +60,8 @@ Public Class Session
         Catch ex As IOException
         Catch ex As SocketException
         Catch ex As ObjectDisposedException
+        Catch ex As Exception
+            Console.Error.WriteLine("session " & Spid & ": " & ex.ToString())
         Finally
             LoggedIn = False
             _server.RemoveSession(Spid)
