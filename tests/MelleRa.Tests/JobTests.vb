@@ -1,7 +1,7 @@
 Imports MelleRa
 Imports MelleRa.DBA
 
-''' <summary>One test a job (shared/inventory/jobs.md M1-M7), through MelleRa's own code.</summary>
+''' <summary>One test a job (shared/inventory/jobs.md M1-M7; M4 in HelperTests), through MelleRa's own code.</summary>
 Public Class JobTests
     Inherits Sandboxed
 
@@ -43,25 +43,6 @@ Public Class JobTests
         Finally
             DbCommon.Connector = DbCommon.ConnectionType.SqlServer
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub M4_ConnectionAndParametersForTheCallers()
-        WriteSection("Honmaru", "127.0.0.1,1433", "sa", "pw")
-        ' The SqlClient-form text opens through SQL Server even where a caller names ODBC.
-        Dim con = Helper.GetConnection("1", "外堀", , DbCommon.ConnectionType.ODBC)
-        Assert.IsType(Of SqlClient.SqlConnection)(con)
-        Assert.Equal(MakingConnection.ConnectionText("1", "外堀"), con.ConnectionString)
-        Assert.Equal(ConnectionState.Closed, con.State)
-        Assert.Equal(con.ConnectionString, Helper.GetConnection().ConnectionString)
-
-        Dim list As New ArrayList
-        Dim pc As New ParamController
-        pc.AttachParameter(list, "@Code", "A1")
-        pc.AttachParameter(list, "@Date", Nothing)
-        Dim params() As IDataParameter = Nothing
-        pc.ConvArrayToParam(list, params)
-        Assert.Equal({"A1", DBNull.Value}, params.Where(Function(p) p IsNot Nothing).Select(Function(p) p.Value))
     End Sub
 
     <Fact>

@@ -63,6 +63,17 @@ Public Class RuleTests
         Assert.Equal(Text("127.0.0.1,6", "px", "pw", "PX"), MakingConnection.ConnectionText("PELRIMEX", "PX", "127.0.0.1,6"))
     End Sub
 
+    <Fact>
+    Public Sub SqlClientTextOpensThroughSqlServerWhateverTheCallerNames()
+        WriteSection("Honmaru", "127.0.0.1,1433", "sa", "pw")
+        ' The SqlClient-form text opens through SQL Server even where a caller names ODBC.
+        Dim con = Helper.GetConnection("1", "外堀", , DbCommon.ConnectionType.ODBC)
+        Assert.IsType(Of SqlClient.SqlConnection)(con)
+        Assert.Equal(MakingConnection.ConnectionText("1", "外堀"), con.ConnectionString)
+        Assert.Equal(ConnectionState.Closed, con.State)
+        Assert.Equal(con.ConnectionString, Helper.GetConnection().ConnectionString)
+    End Sub
+
     <Theory>
     <InlineData("外堀", "外堀")>
     <InlineData("大手門", "大手門")>
