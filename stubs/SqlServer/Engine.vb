@@ -122,19 +122,20 @@ Public Class Engine
                 out.Done(doneToken, status, curCmd, count)
             Catch ex As Exception
                 Dim number = 50000
-                Dim message = ex.Message.Replace(vbCr, " ").Replace(vbLf, " ")
-                If message.Contains("no such table") Then
-                    number = 208
-                ElseIf message.Contains("no such column") Then
-                    number = 207
-                ElseIf message.Contains("UNIQUE constraint") Then
-                    number = 2627
-                ElseIf message.Contains("NOT NULL constraint") Then
-                    number = 515
-                ElseIf message.Contains("syntax error") Then
-                    number = 102
-                ElseIf TypeOf ex Is TranslateException Then
+                Dim message = ex.Message.Replace("SQLite error", "").Replace(vbCr, " ").Replace(vbLf, " ").Trim()
+                Dim name = If(message.Contains(": "), message.Substring(message.LastIndexOf(": ") + 2), message.Substring(message.LastIndexOf(" "c) + 1))
+                If TypeOf ex Is TranslateException Then
                     number = DirectCast(ex, TranslateException).Number
+                ElseIf message.Contains("no such table") Then
+                    number = 208 : message = "Invalid object name '" & name & "'."
+                ElseIf message.Contains("no such column") OrElse message.Contains("has no column named") Then
+                    number = 207 : message = "Invalid column name '" & name.Split(" "c).Last() & "'."
+                ElseIf message.Contains("UNIQUE constraint") Then
+                    number = 2627 : message = "Violation of PRIMARY KEY constraint. Cannot insert duplicate key (" & name & ")."
+                ElseIf message.Contains("NOT NULL constraint") Then
+                    number = 515 : message = "Cannot insert the value NULL into column '" & name & "'; column does not allow nulls."
+                ElseIf message.Contains("syntax error") Then
+                    number = 102 : message = "Incorrect syntax (" & message & ")."
                 End If
                 out.Error(number, 16, message)
                 out.Done(doneToken, TdsWriter.DoneError Or If(rpc, TdsWriter.DoneMore, 0), curCmd, 0)

@@ -31,6 +31,7 @@ Public Module Schema
             Dim constraints As New List(Of String)
             Dim keys As New List(Of String)
             Dim identity = False
+            Dim normalized As New List(Of String)
             For Each d In defs
                 If d(0).Is("CONSTRAINT") OrElse d(0).Is("PRIMARY") OrElse d(0).Is("UNIQUE") OrElse d(0).Is("FOREIGN") OrElse d(0).Is("CHECK") Then
                     constraints.Add(String.Join(" ", d.Where(Function(x) Not x.Is("CLUSTERED") AndAlso Not x.Is("NONCLUSTERED")).Select(Function(x) x.Text)))
@@ -93,12 +94,23 @@ Public Module Schema
                 Dim info = TypeInfo.Parse(TypeInfo.Prefix & type)
                 Dim text = column & " " & TypeInfo.Prefix & type
                 If info IsNot Nothing AndAlso info.Kind = "nvarchar" Then text &= " COLLATE TSQLCI"
+                If info IsNot Nothing AndAlso info.Kind <> "nvarchar" AndAlso info.Kind <> "decimal" Then
+                    normalized.Add(column & " = tsql_norm('" & info.Kind & "', " & column & ")")
+                End If
                 If notNull Then text &= " NOT NULL"
                 If defaultValue IsNot Nothing Then text &= " DEFAULT " & defaultValue
                 columns.Add(text)
             Next
             If keys.Count > 0 Then constraints.Insert(0, If(identity, "UNIQUE", "PRIMARY KEY") & " (" & String.Join(", ", keys) & ")")
             output.Add("CREATE TABLE " & Translator.Quote(name) & " (" & String.Join(", ", columns.Concat(constraints)) & ")")
+            ' SQL Server converts what is written to a column's type; these triggers store a
+            ' datetime as "yyyy-MM-dd HH:mm:ss.fff", a bit as 0/1 and an empty text in a number as 0.
+            If normalized.Count > 0 Then
+                Dim table = Translator.Quote(name)
+                Dim body = " BEGIN UPDATE " & table & " SET " & String.Join(", ", normalized) & " WHERE rowid = NEW.rowid; END"
+                output.Add("CREATE TRIGGER " & Translator.Quote(name & "_insert") & " AFTER INSERT ON " & table & body)
+                output.Add("CREATE TRIGGER " & Translator.Quote(name & "_update") & " AFTER UPDATE ON " & table & body)
+            End If
         Next
         Return String.Join(";" & vbLf, output)
     End Function

@@ -1,7 +1,7 @@
 ' Stand-in for SQL Server: the functions and the collation SQLite lacks, registered for every
 ' connection: GETDATE(), ROUND(x, d, f), CONVERT(type, x[, style]), LIKE that ignores case, width
 ' and trailing spaces, the TSQLCI collation that does the same for = and ORDER BY on text columns,
-' and tsql_objkey for OBJECT_ID. Datetimes are stored as text "yyyy-MM-dd HH:mm:ss.fff".
+' tsql_objkey for OBJECT_ID and tsql_norm for the triggers that store values as SQL Server converts them. Datetimes are stored as text "yyyy-MM-dd HH:mm:ss.fff".
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 
@@ -17,7 +17,7 @@ Public Module SqlFunctions
     Public Sub Register()
         For Each type In {GetType(GetDateFunction), GetType(Round3Function), GetType(Convert2Function),
                           GetType(Convert3Function), GetType(Like2Function), GetType(Like3Function),
-                          GetType(CaseInsensitiveCollation), GetType(ObjectKeyFunction)}
+                          GetType(CaseInsensitiveCollation), GetType(ObjectKeyFunction), GetType(NormalizeFunction)}
             SqliteFunction.RegisterFunction(type)
         Next
     End Sub
@@ -212,5 +212,31 @@ Public Class ObjectKeyFunction
         Dim parts = CStr(args(0)).Split("."c).Select(Function(p) p.Trim().Trim("["c, "]"c, """"c)).ToList()
         Dim database = If(parts.Count >= 3 AndAlso parts(parts.Count - 3) <> "", parts(parts.Count - 3), CStr(args(1)))
         Return (database & "|" & parts.Last()).ToLowerInvariant()
+    End Function
+End Class
+
+''' <summary>tsql_norm(kind, value): the value as SQL Server would store it in a column of that
+''' kind (datetime as "yyyy-MM-dd HH:mm:ss.fff", bit as 0/1, '' in a number as 0).</summary>
+<SqliteFunction(Name:="tsql_norm", Arguments:=2, FuncType:=FunctionType.Scalar)>
+Public Class NormalizeFunction
+    Inherits SqliteFunction
+    Public Overrides Function Invoke(args As Object()) As Object
+        Dim value = args(1)
+        If value Is Nothing OrElse TypeOf value Is DBNull Then Return DBNull.Value
+        Select Case CStr(args(0))
+            Case "datetime"
+                If TypeOf value Is String Then
+                    Dim d = SqlFunctions.ToDate(value)
+                    If d.HasValue Then Return d.Value.ToString(SqlFunctions.DateFormat, Globalization.CultureInfo.InvariantCulture)
+                End If
+            Case "bit"
+                Try
+                    Return If(CBool(Engine.ConvertValue("bit", value)), 1L, 0L)
+                Catch ex As Exception
+                End Try
+            Case Else
+                If TypeOf value Is String AndAlso CStr(value).Trim() = "" Then Return 0L
+        End Select
+        Return value
     End Function
 End Class

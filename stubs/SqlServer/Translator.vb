@@ -109,7 +109,8 @@ Public Module Translator
                 While i < n AndAlso Char.IsWhiteSpace(sql(i))
                     i += 1
                 End While
-                list.Add(New Tok(TokKind.Space, sql.Substring(start, i - start)))
+                ' SQLite reads a full-width space as part of a name; SQL Server as a space.
+                list.Add(New Tok(TokKind.Space, New String(sql.Substring(start, i - start).Select(Function(w) If(AscW(w) > 127, " "c, w)).ToArray())))
             ElseIf c = "-"c AndAlso nx = "-"c Then
                 While i < n AndAlso sql(i) <> vbLf
                     i += 1

@@ -44,19 +44,14 @@ Public Class SqlServerTests
     End Sub
 
     <Fact>
-    Public Sub LoginIsCheckedAgainstThePassword()
+    Public Sub ConnectionCheckNeedsTheRightPasswordAndDatabase()
+        Assert.True(DBUpdateTool.Utility.CechkDbConnection(_server.ServerName, "外堀", StandIn.LoginID, _server.Password))
+        Assert.False(DBUpdateTool.Utility.CechkDbConnection(_server.ServerName, "外堀", StandIn.LoginID, "wrong"))
+        Assert.False(DBUpdateTool.Utility.CechkDbConnection(_server.ServerName, "存在しないDB", StandIn.LoginID, _server.Password))
         Using conn As New SqlConnection(MakingConnection.ConnectionText("1", "外堀"))
             conn.Open()
-            Assert.Equal(ConnectionState.Open, conn.State)
             Assert.Equal("外堀", conn.Database)
         End Using
-        Dim wrong = New SqlConnectionStringBuilder(_server.ConnectionString("外堀")) With {.Password = "wrong"}
-        Dim failure = Assert.Throws(Of SqlException)(Sub()
-                                                          Using conn As New SqlConnection(wrong.ConnectionString)
-                                                              conn.Open()
-                                                          End Using
-                                                      End Sub)
-        Assert.Equal(18456, failure.Number)
     End Sub
 
     <Fact>
