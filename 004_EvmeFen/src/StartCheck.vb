@@ -14,10 +14,14 @@ Public Class StartCheck
         For Each proc As Process In System.Diagnostics.Process.GetProcesses()
             ' Exact, case-sensitive match on ProcessName, which has no .exe extension, so the bare
             ' name must be passed.
-            If execProcName.Equals(proc.ProcessName) Then
-                ret = True
-                Exit For
-            End If
+            Try
+                If execProcName.Equals(proc.ProcessName) Then
+                    ret = True
+                    Exit For
+                End If
+            Catch ex As InvalidOperationException
+                ' Mono reads the name after the list is taken: a process that has exited since is skipped.
+            End Try
         Next
         ' The user is told here, before False is returned.
         If ret = False Then
