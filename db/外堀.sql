@@ -430,7 +430,12 @@ CREATE TABLE [工種名称マスタ] (
 CREATE TABLE [工種関連分類マスタ] (
     [工事コード] nvarchar(255),
     [行位置] int,
-    [大中分類コード] nvarchar(255)
+    [大中分類コード] nvarchar(255),
+    [登録日] datetime,
+    [登録ユーザ] nvarchar(255),
+    [更新日] datetime,
+    [更新ユーザ] nvarchar(255),
+    [削除フラグ] bit DEFAULT 0
 );
 
 CREATE TABLE [承認管理グループマスタ] (

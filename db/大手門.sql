@@ -991,7 +991,7 @@ CREATE TABLE [品目規格マスタ] (
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
     [更新ユーザ] nvarchar(255),
-    [削除フラグ] int DEFAULT 0,
+    [削除フラグ] bit DEFAULT 0,
     [お気に入り] bit,
     [お気に入り小分類] bit
 );
