@@ -1,6 +1,6 @@
 ' Stand-in for SQL Server: the program's start. It reads the port, login, password, data folder
 ' and script folder from its .config, then from --port/--login/--password/--data/--scripts, and
-' serves TDS on 127.0.0.1 until it is killed.
+' serves TDS on 127.0.0.1 until it is killed (or, given --parent PID, until that process ends).
 Imports System.Configuration
 
 Public Module Program
@@ -24,6 +24,21 @@ Public Module Program
                                  If(settings.ContainsKey("password"), settings("password"), ""),
                                  Path.GetFullPath(If(settings.ContainsKey("data"), settings("data"), "sqldata")),
                                  Path.GetFullPath(If(settings.ContainsKey("scripts"), settings("scripts"), "db")))
+        If settings.ContainsKey("parent") Then
+            Dim parent = CInt(settings("parent"))
+            Dim watch As New Threading.Thread(Sub()
+                                                  Do
+                                                      Threading.Thread.Sleep(1000)
+                                                      Try
+                                                          If Process.GetProcessById(parent).HasExited Then Exit Do
+                                                      Catch ex As ArgumentException
+                                                          Exit Do
+                                                      End Try
+                                                  Loop
+                                                  Environment.Exit(0)
+                                              End Sub) With {.IsBackground = True}
+            watch.Start()
+        End If
         server.Run()
         Return 0
     End Function

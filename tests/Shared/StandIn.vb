@@ -50,8 +50,8 @@ Public NotInheritable Class StandIn
         probe.Stop()
 
         Dim exe = Path.Combine(Path.GetDirectoryName(GetType(StandIn).Assembly.Location), "SqlServer.exe")
-        Dim info As New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --login {2} --password {3} --data ""{4}"" --scripts ""{5}""",
-                                                              exe, Port, LoginID, Password, DataFolder, scriptFolder)) With {
+        Dim info As New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --login {2} --password {3} --data ""{4}"" --scripts ""{5}"" --parent {6}",
+                                                              exe, Port, LoginID, Password, DataFolder, scriptFolder, Process.GetCurrentProcess().Id)) With {
             .UseShellExecute = False}
         _process = Process.Start(info)
         Dim deadline = Date.Now.AddSeconds(60)
