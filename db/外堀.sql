@@ -488,8 +488,7 @@ CREATE TABLE [点検経費計算管理ファイル] (
     [登録日] datetime,
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
-    [更新ユーザ] nvarchar(255),
-    [位置] nvarchar(255)
+    [更新ユーザ] nvarchar(255)
 );
 
 CREATE TABLE [総括登録_メーカ] (
@@ -630,7 +629,7 @@ CREATE TABLE [自動処理明細ファイル] (
     [更新日] datetime,
     [登録ユーザ] nvarchar(255),
     [更新ユーザ] nvarchar(255),
-    [削除フラグ] int DEFAULT 0
+    [削除フラグ] bit DEFAULT 0
 );
 
 CREATE TABLE [自動処理管理ファイル] (

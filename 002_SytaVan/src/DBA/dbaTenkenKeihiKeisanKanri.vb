@@ -101,7 +101,7 @@ Namespace DBA
                 End If
 
                 .Append("Order By ").Append(ControlChars.CrLf)
-                .Append("	位置   ").Append(ControlChars.CrLf)
+                .Append("	行位置   ").Append(ControlChars.CrLf)
             End With
             Return sql.ToString
         End Function

@@ -167,7 +167,7 @@ Public Class dbaTenkenKeihiKeisanMeisaiFile
     ''' </summary>
     Public Overloads Function Insert(ByVal tran As IDbTransaction, ByVal entity As Entity.entityTenkenKeihikeisanMeisaiFile) As Integer
 
-        Dim prm(11) As IDataParameter
+        Dim prm(12) As IDataParameter
         prm(0) = Helper.CreateHasSettedParameter("@MeisaiTsunagiKbn", entity.MeisaiTsunagiKbn)
         prm(1) = Helper.CreateHasSettedParameter("@GyoNo", entity.GyoNo)
         prm(2) = Helper.CreateHasSettedParameter("@Sentaku", entity.Sentaku)
@@ -189,6 +189,8 @@ Public Class dbaTenkenKeihiKeisanMeisaiFile
         prm(9) = Helper.CreateHasSettedParameter("@TorokuUser", entity.TorokuUser)
         prm(10) = Helper.CreateHasSettedParameter("@KoshinUser", entity.KoshinUser)
         prm(11) = Helper.CreateHasSettedParameter("@OldIchi", entity.OldIchi)
+        ' A new line is not deleted.
+        prm(12) = Helper.CreateHasSettedParameter("@DelFlg", 0)
 
         Return Helper.ExecuteNonQuery(tran, CommandType.Text, CreateInsertSQL(), prm)
 
