@@ -77,6 +77,9 @@ Public Module PickLists
         Assert.Equal({"東棟"}, Names(br.SelectListData2(Nothing, False, Nothing, Nothing, Nothing, Nothing, "佐", Nothing), 2))
         Assert.Equal({"西棟"}, Names(br.SelectListData2(Nothing, False, Nothing, Nothing, Nothing, Nothing, Nothing, "鈴"), 2))
         Assert.Null(br.SelectListData2("北", False, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
+        Dim deleted As entityMast = br.SelectUserEntity("東館"), kept As entityMast = br.SelectUserEntity("西棟")
+        Assert.Equal({True, False}, {CBool(deleted.DelFlg), CBool(kept.DelFlg)})
+        Assert.Equal({"佐藤", "鈴木", "2024/06/01"}, {deleted.TorokuUser, kept.KoshinUser, kept.TorokuBi.ToString("yyyy/MM/dd")})
         Clear(br)
     End Sub
 
