@@ -115,23 +115,34 @@ Public Module Catalog
             rows("sys_sysprocesses").Add({s.Spid, server.DatabaseId(s.Database), s.HostName, s.ProgramName, s.LoginName, "sleeping", s.LoginTime, "AWAITING COMMAND"})
         Next
 
-        For Each definition In Tables
-            Dim name = definition.Substring(0, definition.IndexOf("("c))
-            Using cmd = conn.CreateCommand()
+        ' one savepoint around the whole refresh: inside or outside the caller's transaction
+        Using cmd = conn.CreateCommand()
+            cmd.CommandText = "SAVEPOINT tsql_catalog"
+            cmd.ExecuteNonQuery()
+            For Each definition In Tables
+                Dim name = definition.Substring(0, definition.IndexOf("("c))
+                cmd.Parameters.Clear()
                 cmd.CommandText = "DROP TABLE IF EXISTS temp." & name & "; CREATE TEMP TABLE " & definition
                 cmd.ExecuteNonQuery()
+                If rows(name).Count = 0 Then Continue For
+                Dim width = rows(name)(0).Length
+                cmd.CommandText = "INSERT INTO temp." & name & " VALUES (" & String.Join(", ", Enumerable.Range(0, width).Select(Function(k) "@p" & k)) & ")"
+                For k = 0 To width - 1
+                    cmd.Parameters.Add(New SqliteParameter("@p" & k))
+                Next
                 For Each row In rows(name)
-                    cmd.Parameters.Clear()
-                    cmd.CommandText = "INSERT INTO temp." & name & " VALUES (" & String.Join(", ", Enumerable.Range(0, row.Length).Select(Function(k) "@p" & k)) & ")"
-                    For k = 0 To row.Length - 1
+                    For k = 0 To width - 1
                         Dim v = row(k)
                         If TypeOf v Is Date Then v = CDate(v).ToString("yyyy-MM-dd HH:mm:ss.fff")
-                        cmd.Parameters.AddWithValue("@p" & k, If(v, DBNull.Value))
+                        cmd.Parameters(k).Value = If(v, DBNull.Value)
                     Next
                     cmd.ExecuteNonQuery()
                 Next
-            End Using
-        Next
+            Next
+            cmd.Parameters.Clear()
+            cmd.CommandText = "RELEASE tsql_catalog"
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     Private Function TableNames(conn As SqliteConnection, schema As String) As List(Of String)

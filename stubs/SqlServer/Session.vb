@@ -232,9 +232,14 @@ Public Class Session
                 Case 5 ' begin
                     _engine.Begin()
                     BeganTransaction()
-                Case 7, 8 ' commit, rollback
-                    reader.Unicode(reader.Byte())
+                Case 7, 8 ' commit, rollback (to a savepoint when named)
+                    Dim name = TransactionName(reader)
                     Dim flags = If(reader.More, reader.Byte(), 0)
+                    If request = 8 AndAlso name <> "" Then
+                        _engine.RollbackTo(name)
+                        _out.Done(&HFD, 0, 0, 0)
+                        Return
+                    End If
                     If request = 7 Then _engine.Commit() Else _engine.Rollback()
                     _out.EnvChangeBinary(If(request = 7, 9, 10), New Byte() {}, BitConverter.GetBytes(_transaction))
                     _transaction = 0
@@ -243,7 +248,7 @@ Public Class Session
                         BeganTransaction()
                     End If
                 Case 9 ' save
-                    _engine.Save(reader.Unicode(reader.Byte()))
+                    _engine.Save(TransactionName(reader))
                 Case Else
                     _out.Error(8509, 16, "The transaction manager request is not supported.")
                     _out.Done(&HFD, TdsWriter.DoneError, 0, 0)
@@ -255,6 +260,13 @@ Public Class Session
             _out.Done(&HFD, TdsWriter.DoneError, 0, 0)
         End Try
     End Sub
+
+    ''' <summary>A transaction name: its length byte counts characters in MS-TDS, bytes from the
+    ''' managed client; what is left of the message tells which.</summary>
+    Private Shared Function TransactionName(reader As TdsReader) As String
+        Dim n = reader.Byte()
+        Return reader.Unicode(If(n * 2 > reader.Remaining, n \ 2, n))
+    End Function
 
     Private Sub BeganTransaction()
         _transaction = Interlocked.Increment(_lastTransaction)

@@ -16,6 +16,12 @@ Public Class TdsReader
         End Get
     End Property
 
+    Public ReadOnly Property Remaining As Integer
+        Get
+            Return _data.Length - _at
+        End Get
+    End Property
+
     Public Function Peek() As Integer
         Return _data(_at)
     End Function
