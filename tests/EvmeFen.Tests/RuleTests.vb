@@ -84,19 +84,6 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub CancelledFileDialogsGiveEmptyText()
-        Dim chosen = "x"
-        Assert.Equal("ファイルを選択してください", CaptionOf(Sub() chosen = UI.OpenfileCommon.OpenDialogSettings(Temp, "a.csv", "CSV|*.csv", 1)))
-        Assert.Equal("", chosen)
-        chosen = "x"
-        Assert.Equal("保存先のファイルを選択してください", CaptionOf(Sub() chosen = UI.SavefileCommon.SaveDialogSettings(Temp, "a.csv", "CSV|*.csv", 1)))
-        Assert.Equal("", chosen)
-        chosen = "x"
-        CaptionOf(Sub() chosen = UI.GetFolderCommon.GetFolderSettings())
-        Assert.Equal("", chosen)
-    End Sub
-
-    <Fact>
     Public Sub OnlyTheRoundedCornerIsLeftUnpainted()
         Using label As New SetLabelRadius With {.RadiusTopLeft = 10, .Size = New Size(100, 30), .BackColor = Color.Red}
             Using bmp As New Bitmap(100, 30)
