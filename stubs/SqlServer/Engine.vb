@@ -11,7 +11,7 @@ Public Class Engine
     Private ReadOnly _session As Session
     Private ReadOnly _conn As SqliteConnection
     Private ReadOnly _schemas As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-    Private _textColumns As HashSet(Of String)
+    Private _columns As Dictionary(Of String, HashSet(Of String))
 
     Public Sub New(server As Server, session As Session, file As String)
         _server = server
@@ -82,7 +82,7 @@ Public Class Engine
             Try
                 Dim t = Translator.Translate(statements(i), New TranslateContext With {
                     .Database = _session.Database, .Schemas = _schemas, .Parameters = parameters,
-                    .TextColumns = AddressOf TextColumns})
+                    .TextColumns = Function() ColumnsOf("nvarchar"), .BitColumns = Function() ColumnsOf("bit")})
                 curCmd = t.CurCmd
                 If t.Catalog Then Catalog.Refresh(_conn, _server, _session.Database, _schemas)
                 Dim count As Long = 0
@@ -118,7 +118,7 @@ Public Class Engine
                         End If
                     End Using
                 End Using
-                If t.SchemaChange Then _textColumns = Nothing
+                If t.SchemaChange Then _columns = Nothing
                 out.Done(doneToken, status, curCmd, count)
             Catch ex As Exception
                 Dim number = 50000
@@ -151,24 +151,27 @@ Public Class Engine
         End If
     End Sub
 
-    ''' <summary>Names of the text columns of every attached database (for + between strings).</summary>
-    Private Function TextColumns() As HashSet(Of String)
-        If _textColumns Is Nothing Then
-            Dim names As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    ''' <summary>Names of the columns of one kind (nvarchar, bit) in every attached database.</summary>
+    Private Function ColumnsOf(kind As String) As HashSet(Of String)
+        If _columns Is Nothing Then
+            _columns = New Dictionary(Of String, HashSet(Of String))
             For Each schema In _schemas.Values
                 Using cmd = _conn.CreateCommand()
                     cmd.CommandText = "SELECT p.name, p.type FROM " & Translator.Quote(schema) & ".sqlite_master m, pragma_table_info(m.name, '" & schema.Replace("'", "''") & "') p WHERE m.type = 'table'"
                     Using r = cmd.ExecuteReader()
                         While r.Read()
                             Dim type = TypeInfo.Parse(CStr(r.GetValue(1)))
-                            If type IsNot Nothing AndAlso type.Kind = "nvarchar" Then names.Add(CStr(r.GetValue(0)))
+                            If type Is Nothing Then Continue While
+                            If Not _columns.ContainsKey(type.Kind) Then _columns(type.Kind) = New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+                            _columns(type.Kind).Add(CStr(r.GetValue(0)))
                         End While
                     End Using
                 End Using
             Next
-            _textColumns = names
         End If
-        Return _textColumns
+        Dim names As HashSet(Of String) = Nothing
+        If _columns.TryGetValue(kind, names) Then Return names
+        Return New HashSet(Of String)
     End Function
 
     Private Shared Function ToSqlite(value As Object) As Object

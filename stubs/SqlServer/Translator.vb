@@ -59,6 +59,7 @@ Public Class TranslateContext
     Public Schemas As Dictionary(Of String, String)
     Public Parameters As Dictionary(Of String, Object)
     Public TextColumns As Func(Of HashSet(Of String))
+    Public BitColumns As Func(Of HashSet(Of String))
 End Class
 
 Public Class Translated
@@ -381,6 +382,11 @@ Public Module Translator
             ElseIf tok.IsSym("+") AndAlso (IsText(t, PrevSig(t, i), False, ctx) OrElse IsText(t, nx, True, ctx) OrElse
                                            (IsStringParam(Tk(PrevSig(t, i), t), ctx) AndAlso IsStringParam(Tk(nx, t), ctx))) Then
                 t(i) = New Tok(TokKind.Sym, "||")
+            ElseIf IsStringParam(tok, ctx) AndAlso IsBitComparison(t, i, ctx) Then
+                ' bit column = @p with a text value: SQL Server converts 'True'/'False' to 1/0.
+                t.InsertRange(i, {New Tok(TokKind.Word, "(CASE lower("), tok, New Tok(TokKind.Word, ") WHEN 'true' THEN 1 WHEN 'false' THEN 0 ELSE ")})
+                t.Insert(i + 4, New Tok(TokKind.Word, " END)"))
+                i += 4
             End If
             i += 1
         End While
@@ -404,6 +410,15 @@ Public Module Translator
     Private Function IsStringParam(tok As Tok, ctx As TranslateContext) As Boolean
         Dim value As Object = Nothing
         Return tok.Kind = TokKind.Param AndAlso ctx.Parameters.TryGetValue(tok.Text, value) AndAlso TypeOf value Is String
+    End Function
+
+    ''' <summary>Whether the parameter at i is compared (= or &lt;&gt;) with a bit column that no table has as text.</summary>
+    Private Function IsBitComparison(t As List(Of Tok), i As Integer, ctx As TranslateContext) As Boolean
+        Dim other As Tok = Nothing
+        If Tk(PrevSig(t, i), t).IsSym("=") OrElse Tk(PrevSig(t, i), t).IsSym("<>") Then other = Tk(PrevSig(t, PrevSig(t, i)), t)
+        If Tk(NextSig(t, i), t).IsSym("=") OrElse Tk(NextSig(t, i), t).IsSym("<>") Then other = Tk(NextSig(t, NextSig(t, i)), t)
+        Return other IsNot Nothing AndAlso other.IsName AndAlso ctx.BitColumns IsNot Nothing AndAlso
+            ctx.BitColumns().Contains(other.Name) AndAlso Not ctx.TextColumns().Contains(other.Name)
     End Function
 
     ''' <summary>Whether the operand of + that ends (forward = False) or starts at index i is text.</summary>
