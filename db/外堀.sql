@@ -381,7 +381,7 @@ CREATE TABLE [可変式テーブル] (
     [コード] nvarchar(255),
     [小数点以下桁数] int,
     [説明] nvarchar(2000),
-    [クリア] nvarchar(255),
+    [クリア] bit,
     [ロウ] decimal(18,4)
 );
 
