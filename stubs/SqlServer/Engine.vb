@@ -7,6 +7,7 @@ Public Class Engine
     Implements IDisposable
 
     Private Shared ReadOnly Invariant As CultureInfo = CultureInfo.InvariantCulture
+    Private Shared ReadOnly StoredDate As New Text.RegularExpressions.Regex("^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d\.\d{3}$")
     Private ReadOnly _server As Server
     Private ReadOnly _session As Session
     Private ReadOnly _conn As SqliteConnection
@@ -198,22 +199,26 @@ Public Class Engine
             Else
                 ' An expression: its type follows its values; SQL Server gives it no name.
                 If c.Name.Contains("(") Then c.Name = ""
-                Dim kind = "int"
-                Dim seen = False
+                Dim text = False, dates = False, reals = False, numbers = False, big = False
                 For Each row In rows
                     Dim v = row(i)
                     If v Is Nothing OrElse TypeOf v Is DBNull Then Continue For
-                    seen = True
-                    If TypeOf v Is String OrElse TypeOf v Is Byte() Then
-                        kind = "nvarchar"
-                        Exit For
+                    If TypeOf v Is String AndAlso StoredDate.IsMatch(CStr(v)) Then
+                        dates = True ' GETDATE(), MAX(a datetime column)
+                    ElseIf TypeOf v Is String OrElse TypeOf v Is Byte() Then
+                        text = True
                     ElseIf TypeOf v Is Double Then
-                        kind = "float"
-                    ElseIf kind = "int" AndAlso (CLng(v) > Integer.MaxValue OrElse CLng(v) < Integer.MinValue) Then
-                        kind = "bigint"
+                        reals = True
+                    Else
+                        numbers = True
+                        big = big OrElse CLng(v) > Integer.MaxValue OrElse CLng(v) < Integer.MinValue
                     End If
                 Next
-                c.Kind = If(seen, kind, "nvarchar")
+                If text OrElse (dates AndAlso (reals OrElse numbers)) OrElse Not (dates OrElse reals OrElse numbers) Then
+                    c.Kind = "nvarchar"
+                Else
+                    c.Kind = If(dates, "datetime", If(reals, "float", If(big, "bigint", "int")))
+                End If
             End If
             If c.Kind = "nvarchar" AndAlso Not c.IsMax Then
                 c.IsMax = rows.Any(Function(row) TypeOf row(i) Is String AndAlso CStr(row(i)).Length > 4000)

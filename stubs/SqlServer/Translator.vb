@@ -378,7 +378,9 @@ Public Module Translator
                 t(i) = New Tok(TokKind.Word, "(SELECT object_id FROM sys_allobjects WHERE objkey = tsql_objkey")
                 result.Catalog = True
             ElseIf tok.Is("SCOPE_IDENTITY") OrElse (tok.Kind = TokKind.Param AndAlso tok.Text.Equals("@@IDENTITY", StringComparison.OrdinalIgnoreCase)) Then
-                t(i) = New Tok(TokKind.Word, If(tok.Kind = TokKind.Param, "last_insert_rowid()", "last_insert_rowid"))
+                ' NULL until the session has inserted into an IDENTITY column
+                Dim last = If(tok.Kind = TokKind.Param OrElse Not Tk(nx, t).IsSym("("), i, MatchParen(t, nx))
+                Replace(t, i, last, New Tok(TokKind.Word, "NULLIF(last_insert_rowid(), 0)"))
             ElseIf tok.IsSym("+") AndAlso (IsText(t, PrevSig(t, i), False, ctx) OrElse IsText(t, nx, True, ctx) OrElse
                                            (IsStringParam(Tk(PrevSig(t, i), t), ctx) AndAlso IsStringParam(Tk(nx, t), ctx))) Then
                 t(i) = New Tok(TokKind.Sym, "||")
