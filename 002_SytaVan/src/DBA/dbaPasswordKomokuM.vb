@@ -124,7 +124,7 @@ Public Class dbaPasswordKomokuM
         parameters(1) = CreateHasSettedParameter("Hyoji", strHyoji)
 
         '一覧データの取得
-        Cnt = ExecuteNonQuery(GetConnection("1", "外堀", "", ConnectionType.OleDb), System.Data.CommandType.Text, CreateCountSQL(strTabNo, strHyoji), parameters)
+        Cnt = CInt(ExecuteScalar(GetConnection("1", "外堀", "", ConnectionType.OleDb), System.Data.CommandType.Text, CreateCountSQL(strTabNo, strHyoji), parameters))
 
         'データ件数の取得
         If IsNothing(Cnt) Then

@@ -93,7 +93,7 @@ Public Class dbaPasswordKomokuSetM
         parameters(1) = CreateHasSettedParameter("Hyoji", strHyoji)
 
         '一覧データの取得
-        Cnt = ExecuteNonQuery(GetConnection("1", "外堀", "", ConnectionType.OleDb), System.Data.CommandType.Text, CreateCountSQL(strTabNo, strHyoji), parameters)
+        Cnt = CInt(ExecuteScalar(GetConnection("1", "外堀", "", ConnectionType.OleDb), System.Data.CommandType.Text, CreateCountSQL(strTabNo, strHyoji), parameters))
 
         If IsNothing(Cnt) Then
             Return 0
