@@ -35,6 +35,13 @@ Public Class ItemMasterTests
         Assert.Equal({"5.5"}, Col(br.SelectListData51("C", "先頭が", "", "", "", "", "", "", "", "", "", "", "中分類コード <> 'C1'", Db), "規格名称"))
         Assert.Null(br.SelectListData6(Db))
 
+        ' Each item of a group comes once per installation location of its 施工区分.
+        Dim basyo As New brSecchiBasyoMaster
+        basyo.RegistData1(L(New entitySecchiBasyoMaster With {.SekoKubun = "01", .GyoIchi = 2, .SecchiBasyoMeisyo = "壁"},
+                            New entitySecchiBasyoMaster With {.SekoKubun = "01", .GyoIchi = 1, .SecchiBasyoMeisyo = "天井"}), L(), Db)
+        Assert.Equal({"天井", "壁", "天井", "壁"}, Col(br.SelectListData31("C1", "1", Db), "設置場所名称"))
+        basyo.DeleteData0(L(New entitySecchiBasyoMaster With {.SekoKubun = "01"}), Db)
+
         Dim columns = br.SelectSystemData(Db, "品目規格マスタ")
         Assert.Equal("ユニークコード", columns.Rows(0)("カラム名"))
         Assert.Equal("decimal", columns.Rows(0)("データ型"))
