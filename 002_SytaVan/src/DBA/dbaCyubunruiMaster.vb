@@ -480,7 +480,7 @@ Namespace DBA
             ' No match gives Nothing, so the converter below always sees at least one row.
             If ds.Tables(0).Rows.Count = 0 Then Return Nothing
 
-            Return ConvertDataSetToEntity1(ds.Tables(0))
+            Return ConvertDataSetToEntity2(ds.Tables(0))
         End Function
 
         ''' <summary>
