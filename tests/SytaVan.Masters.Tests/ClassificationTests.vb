@@ -24,15 +24,22 @@ Public Class ClassificationTests
         Assert.Equal("電気", dai.SelectUserEntity1("D1").DaiBunruiMeisyo)
         Assert.Equal(1, dai.SelectListData2("D1", "", "", False, "2024/04/01", "2024/04/01", "", "", "", "").Rows.Count)
         Assert.NotNull(link.SelectUserEntity1("K1", "C3"))
+        Assert.Equal("照明", cyu.SelectUserEntity1("D1", "C2").CyuBunruiMeisyo)
+        Assert.Null(cyu.SelectUserEntity1("D9", "C2"))
+        Assert.Equal("8", cyu.SelectUserEntity3("C2").ZeiRitsu)
 
         ' 削除フラグ first, then the purge that removes flagged rows only; the key may change on update.
         cyu.RegistData1(L(), L(New entityCyubunruiMaster With {.DaibunruiCode = "D1", .CyuBunruiCode = "C9", .CyuBunruiCode2 = "C3", .CyuBunruiMeisyo = "盤", .Hyoji = 0, .Okiniiri = 0, .DelFlg = 1}))
         cyu.DeleteData1(L(New entityCyubunruiMaster With {.CyuBunruiCode = "C1"}, New entityCyubunruiMaster With {.CyuBunruiCode = "C9"}))
         Assert.Equal({"C1", "C2"}, Col(cyu.SelectListData("D1"), "中分類コード"))
+        cyu.DeleteData0(L(New entityCyubunruiMaster With {.CyuBunruiCode = "C1"}))
+        Assert.Equal({"C2"}, Col(cyu.SelectListData("D1"), "中分類コード"))
         link.DeleteData0(L(New entityKosyuKanrenBunrui With {.KosyuCode = "K1"}))
         Assert.Null(cyu.SelectListData3("K1"))
         cyu.DeleteDataALL()
         Assert.Null(cyu.SelectListData())
+        dai.DeleteData1(L(New entityDaibunruiMaster With {.DaibunruiCode = "D1"}))
+        Assert.NotNull(dai.SelectListData())
         dai.DeleteData0(L(New entityDaibunruiMaster With {.DaibunruiCode = "D1"}))
         Assert.Null(dai.SelectListData())
     End Sub

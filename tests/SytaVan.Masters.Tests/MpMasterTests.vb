@@ -39,12 +39,18 @@ Public Class MpMasterTests
         Assert.Equal({"A社", "B電機"}, Col(maker.SelectListData(), "メーカー名"))
         Assert.Equal({"器具"}, Col(dai.SelectListData2("器", False, "2024/05/01", "", "", "", "", ""), "大分類名"))
         Assert.Equal("1", cyu.SelectUserEntity("VVF").Ichi)
+        Assert.Equal("2", dai.SelectUserEntity("器具").Ichi)
+        Assert.Equal({"B電機"}, Col(maker.SelectListData2("電機", False, "", "", "", "", "u", ""), "メーカー名"))
         maker.DeleteData(L(b))
         dai.DeleteData2(L(Mast("1", "")))
         Assert.Equal({"A社"}, Col(maker.SelectListData(), "メーカー名"))
         Assert.Equal({"器具"}, Col(dai.SelectListData(), "大分類名"))
-        cyu.DeleteDataALL()
+        cyu.DeleteData2(L(Mast("1", "")))
         Assert.Null(cyu.SelectListData())
+        maker.DeleteData2(L(Mast("1", "")))
+        Assert.Null(maker.SelectListData())
+        dai.DeleteDataALL()
+        Assert.Null(dai.SelectListData())
     End Sub
 
     <Fact>
