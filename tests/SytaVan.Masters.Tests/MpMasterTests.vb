@@ -50,7 +50,10 @@ Public Class MpMasterTests
         maker.DeleteData2(L(Mast("1", "")))
         Assert.Null(maker.SelectListData())
         dai.DeleteDataALL()
+        maker.RegistData(L(Mast("1", "C社")), L())
+        maker.DeleteDataALL()
         Assert.Null(dai.SelectListData())
+        Assert.Null(maker.SelectListData())
     End Sub
 
     <Fact>
