@@ -67,7 +67,7 @@ Public Class RuleTests
         br.RegistData2(List(New entityMitsumoriHyoshi2 With {.MitsumoriNo = "R4-1", .DelFlg = 1, .KoshinUser = "PC9"}))
 
         Assert.Equal({"R4-2"}, Find(br, "strMitsumori_F", "R4-", "strMitsumori_T", "R4-9"))
-        Assert.Equal({"R4-1", "R4-2"}, Find(br, "strMitsumori_F", "R4-", "strMitsumori_T", "R4-9", "bolDelFlg", True))
+        Assert.Equal({"R4-1"}, Find(br, "strMitsumori_F", "R4-", "strMitsumori_T", "R4-9", "bolDelFlg", True))
         Assert.DoesNotContain("R4-1", Numbers(br.SelectListData5("")))
 
         br.DeleteData(List(br.SelectDataEntity("R4-1"), br.SelectDataEntity("R4-2")))

@@ -10,7 +10,8 @@ Namespace DBA
         ''' search's arguments. Each item is a kind and a column: R a range of text (_F, _T), N a
         ''' range of numbers, D a range of dates compared as yyyy/mm/dd, T a text and its match mode
         ''' (含む, 含まない, 空白検索 or 完全一致, as in CreateListDataSQL2), B a flag and I a number the
-        ''' column must equal when given, X the delete flag (False leaves deleted estimates out), M
+        ''' column must equal when given, X the delete flag the estimate must have (as in every other
+        ''' list of the program, deleted and live estimates are never listed together), M
         ''' a text that the 品目名称 and 規格名称 of one of the estimate's lines must contain, L the
         ''' login staff code and the order-approval flag of SelectListData1C. A column of 案件情報 is
         ''' matched on the estimate's 案件番号. A bound or value left empty adds nothing.
@@ -124,9 +125,8 @@ Namespace DBA
                         End If
                         n += 1
                     Case "X"
-                        If Not CBool(args(n)) Then
-                            conds.Add("(" & expr & " = 0 OR " & expr & " Is Null)")
-                        End If
+                        conds.Add(expr & " = " & p)
+                        ctl.AttachParameter(alParams, p, CBool(args(n)))
                         n += 1
                     Case "M"
                         If v <> "" Then
