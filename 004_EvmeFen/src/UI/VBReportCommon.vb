@@ -403,7 +403,7 @@ Public Class VBReportCommon
                                                     Optional ByVal strFooterR As String = "", _
                                                     Optional ByVal vbScale As Integer = 100)
 
-        ' Only header and footer are written; page size, scale and centring are not touched.
+        ' The same as VBReportBeginSettings_HORZ except that centring is not touched.
         With vbr
             'ページ設定を開始します
             .Page.Start(strSheet, strPage)
@@ -416,6 +416,7 @@ Public Class VBReportCommon
             intEnd = .GetVarNamePos(strEnd).Y + 1
 
             'ページ動作設定
+            .Page.Attr.Size(vbOrient, vbScale, vbPaper)
             .Page.Attr.Header(strHeaderL, strHeaderC, strHeaderR)
             .Page.Attr.Footer(strFooterL, strFooterC, strFooterR)
         End With
