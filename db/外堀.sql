@@ -373,8 +373,7 @@ CREATE TABLE [労務名称マスタ] (
     [登録ユーザ] nvarchar(255),
     [更新日] datetime,
     [更新ユーザ] nvarchar(255),
-    [削除フラグ] bit DEFAULT 0,
-    [工種名称] nvarchar(255)
+    [削除フラグ] bit DEFAULT 0
 );
 
 CREATE TABLE [可変式テーブル] (

@@ -168,7 +168,7 @@ Public Class JobTests
     Public Sub J10_DetailLinesUpdatedRenumberedCopiedAndDeleted()
         Dim br As New brMitsumoriMeisai
         Dim line = Function(no As String, gyo As Decimal, name As String) New entityMitsumoriMeisai With {
-            .MitsumoriNo = no, .KojiGyo = 1, .GyoNo = gyo, .HinmokuName = name, .DelFlg = 0}
+            .MitsumoriNo = no, .KojiGyo = 1, .GyoNo = gyo, .HinmokuName = name, .ShizaiMasterCode = "M-" & name, .DelFlg = 0}
         br.RegistData(List(line("J10-1", 1D, "配管"), line("J10-1", 2D, "弁"), line("J10-1", 3D, "保温")), List())
         Dim moved = line("J10-1", 2.5D, "弁")
         moved.OldIchi = 2
@@ -178,6 +178,7 @@ Public Class JobTests
         Dim lines = br.SelectListData("J10-1")
         Assert.Equal({"配管", "弁", "保温"}, Column(lines, "品目名称"))
         Assert.Equal({"1", "2", "3"}, Column(lines, "行番号").Select(Function(v) CDec(v).ToString("0")))
+        Assert.Equal("M-配管", br.SelectUserEntity("J10-1", "1", "1").ShizaiMasterCode)
 
         br.CopyData("J10-1", "J10-2", "1", "5")                            ' the lines of 工事行 1 into another estimate's 工事行 5
         Assert.Equal({"5", "5", "5"}, Column(br.SelectListData("J10-2"), "工事行位置"))
@@ -233,9 +234,14 @@ Public Class JobTests
         Dim reKoji As New brReMitsumoriKoji
         reKoji.RegistData(List(New entityMitsumoriKoji With {.MitsumoriNo = "J13-1", .GyoIchi = 1D, .KojiName = "設備", .DelFlg = 0}), List(), False)
         Dim reMeisai As New brReMitsumoriMeisai
-        reMeisai.RegistData(List(New entityMitsumoriMeisai With {.MitsumoriNo = "J13-1", .KojiGyo = 1, .GyoNo = 4D, .HinmokuName = "ポンプ", .DelFlg = 0},
+        reMeisai.RegistData(List(New entityMitsumoriMeisai With {.MitsumoriNo = "J13-1", .KojiGyo = 1, .GyoNo = 4D, .HinmokuName = "ポンプ", .ShizaiMasterCode = "M-ポンプ", .DelFlg = 0},
                                  New entityMitsumoriMeisai With {.MitsumoriNo = "J13-1", .KojiGyo = 1, .GyoNo = 7D, .HinmokuName = "配管", .DelFlg = 0}), List())
         reMeisai.RegistData6("J13-1", "1")
+        Assert.Equal("M-ポンプ", reMeisai.SelectUserEntity("J13-1", "0", "1").ShizaiMasterCode)
+        Dim reSettings As New brReMitsumoriHyoshi1
+        reSettings.RegistData(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "J13-1"}), List())
+        reSettings.RegistData4(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "J13-1", .MeisaiCard = True}))
+        Assert.True(reSettings.SelectDataEntity("J13-1").MeisaiCard)
         Dim reSteps As New brReMitsumoriHyoshi5
         reSteps.RegistData(List(New entityMitsumoriHyoshi5 With {.MitsumoriNo = "J13-1", .SyoninKbn = 0, .GyoIchi = 1, .TantoCD = "A01", .DelFlg = 0}), List())
         Assert.Equal("A01", reSteps.SelectDataEntity("J13-1", 0, 1).TantoCD)

@@ -56,8 +56,8 @@ Public Class RuleTests
         For Each no In {"R3-1", "R3-2"}
             br.RegistData6(List(New entityMitsumoriHyoshi2 With {.MitsumoriNo = no, .BukkenKoshinBi = If(no = "R3-1", New Date(2024, 6, 1, 23, 0, 0), New Date(2024, 6, 2))}))
         Next
-        ' 物件更新日 strictly after the day given
-        Assert.Equal({"R3-2"}, Numbers(br.SelectListData5("2024/06/01")).Where(Function(n) n.StartsWith("R3")))
+        ' 物件更新日 from the day given on
+        Assert.Equal({"R3-1", "R3-2"}, Numbers(br.SelectListData5("2024/06/01")).Where(Function(n) n.StartsWith("R3")))
     End Sub
 
     <Fact>

@@ -160,6 +160,9 @@ Public Class JobTests
         rates.RegistData1(New ArrayList From {
             New entityPatternSyosaiSettei With {.PatternCode = code, .CyuBunruiCode = "B02", .KijyunTankaMitsumoriRitsu = 0.9D},
             New entityPatternSyosaiSettei With {.PatternCode = code, .CyuBunruiCode = "A01", .KijyunTankaMitsumoriRitsu = 0.8D, .ZatsuzaiRitsu = 0.05D}}, New ArrayList)
+        rates.RegistData1(New ArrayList From {New entityPatternSyosaiSettei With {.PatternCode = 0, .CyuBunruiCode = "A01"}}, New ArrayList)
+        Assert.Equal(code, rates.SelectUserEntity0().PatternCode)                  ' the highest pattern code
+        rates.DeleteData1(New ArrayList From {New entityPatternSyosaiSettei With {.PatternCode = 0}})
         labour.RegistData1(New ArrayList From {
             New entityPatternRoumuTanka With {.PatternCode = code, .RoumuKubun = "2", .RoumuMeisyo = "配管工", .RoumuTankaMitsumori = 22000},
             New entityPatternRoumuTanka With {.PatternCode = code, .RoumuKubun = "1", .RoumuMeisyo = "電工", .RoumuTankaMitsumori = 20000}}, New ArrayList)

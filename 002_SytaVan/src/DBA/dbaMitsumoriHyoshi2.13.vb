@@ -388,10 +388,9 @@ Namespace DBA
                     .Append(" AND " & vbCrLf)
                     ' CONVERT style 111 renders the date as yyyy/mm/dd and drops any time part.
                     ' The comparison is then between strings, so @strRevDate_F must use the same
-                    ' zero-padded yyyy/mm/dd form for string order to match date order. The test
-                    ' is strictly greater, so rows last updated on the given day itself are not
-                    ' listed.
-                    .Append("   ((SUBSTRING(CONVERT(varchar(10), 見積表紙データ２.物件更新日, 111), 1, 10)) > @strRevDate_F) " & vbCrLf)
+                    ' zero-padded yyyy/mm/dd form for string order to match date order. The given
+                    ' day itself is included.
+                    .Append("   ((SUBSTRING(CONVERT(varchar(10), 見積表紙データ２.物件更新日, 111), 1, 10)) >= @strRevDate_F) " & vbCrLf)
                 End If
                 .Append("Order By            " & vbCrLf)
                 .Append("	見積番号         " & vbCrLf)

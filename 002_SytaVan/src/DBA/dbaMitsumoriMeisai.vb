@@ -280,12 +280,9 @@ Namespace DBA
                 .SyufukuGenkaTanka = Converter.ConvNullToString(dr("主副原価単価"), "0")
                 ''' <param name="主副見積単価"></param>
                 .SyufukuMitsumoriTanka = Converter.ConvNullToString(dr("主副見積単価"), "0")
-                ''' <param name="建設物価単価設定位置"></param>
-                .KensetsuBukkaIchi = Converter.ConvNullToString(dr("建設物価単価設定位置"), "")
-                ''' <param name="建設物価コード"></param>
-                .KensetsuBukkaCode = Converter.ConvNullToString(dr("建設物価コード"), "")
-                ''' <param name="建設物価単価"></param>
-                .KensetsuBukkaTanka = Converter.ConvNullToString(dr("建設物価単価"), 0)
+                .ShizaiMasterMeisyo = Converter.ConvNullToString(dr("資材マスタ名称"), "")
+                .ShizaiMasterCode = Converter.ConvNullToString(dr("資材マスタコード"), "")
+                .UniqueCode = Converter.ConvNullToString(dr("ユニークコード"), "")
                 ''' <param name="建設物価単価設定位置"></param>
                 .KensetsuBukkaIchi = Converter.ConvNullToString(dr("建設物価単価設定位置"), "")
                 ''' <param name="建設物価コード"></param>

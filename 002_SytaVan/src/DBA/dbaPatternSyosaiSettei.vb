@@ -668,8 +668,7 @@ Public Class dbaPatternSyosaiSettei
         Dim sbSQL As New StringBuilder
 
         With sbSQL
-            ' Sorting by pattern code ascending means TOP 1 returns the lowest pattern code in the
-            ' table. For codes 3, 5 and 9 it returns 3.
+            ' Sorting by pattern code descending means TOP 1 returns the highest pattern code.
             .Append("Select TOP 1        ")
             .Append(vbCrLf)
             .Append(vbTab & "パターンコード  ")
@@ -680,7 +679,7 @@ Public Class dbaPatternSyosaiSettei
             .Append(vbCrLf)
             .Append("Order By ")
             .Append(vbCrLf)
-            .Append(vbTab & "パターンコード ")
+            .Append(vbTab & "パターンコード DESC ")
             .Append(vbCrLf)
         End With
 

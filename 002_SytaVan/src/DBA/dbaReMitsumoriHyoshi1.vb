@@ -1347,6 +1347,7 @@ Namespace DBA
             'パラメータ設定
             sqlParams(0) = CreateHasSettedParameter("@MitsumoriNo", entity.MitsumoriNo)
             sqlParams(4) = CreateHasSettedParameter("@FukugoFlg", entity.FukugoFlg)
+            sqlParams(7) = CreateHasSettedParameter("@MeisaiCard", entity.MeisaiCard)
             sqlParams(8) = CreateHasSettedParameter("@MeisaiJyoken1", entity.MeisaiJyoken1)
             sqlParams(9) = CreateHasSettedParameter("@MeisaiJyoken2", entity.MeisaiJyoken2)
             sqlParams(10) = CreateHasSettedParameter("@MeisaiJyoken3", entity.MeisaiJyoken3)
@@ -1389,9 +1390,11 @@ Namespace DBA
                 .Append(vbCrLf)
                 .Append("SET ")
                 .Append(vbCrLf)
-                ' Only 複合入力フラグ and 明細条件1 to 4 change. 明細条件5 to 9, the dates, the users and the
-                ' delete flag keep their stored values.
+                ' Only 複合入力フラグ, 明細カード表示 and 明細条件1 to 4 change. 明細条件5 to 9, the dates, the
+                ' users and the delete flag keep their stored values.
                 .Append(" 複合入力フラグ   = @FukugoFlg,      ")
+                .Append(vbCrLf)
+                .Append(" 明細カード表示   = @MeisaiCard,      ")
                 .Append(vbCrLf)
                 .Append(" 明細条件1        = @MeisaiJyoken1,  ")
                 .Append(vbCrLf)

@@ -218,9 +218,9 @@ Namespace DBA
                 .SyufukuGenkaTanka = ConvNullToString(dr("主副原価単価"), "0")
                 .SyufukuMitsumoriTanka = ConvNullToString(dr("主副見積単価"), "0")
 
-                .KensetsuBukkaIchi = ConvNullToString(dr("建設物価単価設定位置"), "")
-                .KensetsuBukkaCode = ConvNullToString(dr("建設物価コード"), "")
-                .KensetsuBukkaTanka = ConvNullToString(dr("建設物価単価"), 0)
+                .ShizaiMasterMeisyo = ConvNullToString(dr("資材マスタ名称"), "")
+                .ShizaiMasterCode = ConvNullToString(dr("資材マスタコード"), "")
+                .UniqueCode = ConvNullToString(dr("ユニークコード"), "")
                 .KensetsuBukkaIchi = ConvNullToString(dr("建設物価単価設定位置"), "")
                 .KensetsuBukkaCode = ConvNullToString(dr("建設物価コード"), "")
                 .KensetsuBukkaTanka = ConvNullToString(dr("建設物価単価"), "0")

@@ -700,7 +700,7 @@ Namespace DBA
             Dim sb As New StringBuilder
 
             With sb
-                .Append("SELECT 工種名称 FROM 労務名称マスタ " & vbCrLf)
+                .Append("SELECT 労務名称 FROM 労務名称マスタ " & vbCrLf)
                 .Append("WHERE " & vbCrLf)
                 .Append("	労務区分 = @strCode " & vbCrLf)
             End With
