@@ -561,9 +561,8 @@ Public Class ColumnSetting
                     For Each width2 In widths
                         cw = CInt(worksheet.Columns(w).Width)
                         ' Only Width is refreshed. Font, colour, visibility and border keep their
-                        ' first saved values. The width is written unrounded here, unlike the CInt
-                        ' value used for new entries.
-                        width2.FirstChild.Value = CStr(worksheet.Columns(w).Width)
+                        ' first saved values. The width is rounded with CInt, as for new entries.
+                        width2.FirstChild.Value = CStr(cw)
                     Next
                     w = w + 1
                 Next

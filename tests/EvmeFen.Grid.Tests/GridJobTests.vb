@@ -109,12 +109,12 @@ Public Class GridJobTests
         spd.ActiveSheet.Columns(1).Width = 70
         spd.ActiveSheet.Columns(2).Width = 130
         ColumnSetting.Save_SpreadWidth(spd, "MainCircle", "Estimate", "Detail", "Grid", AppFolder:=Temp)
-        spd.ActiveSheet.Columns(2).Width = 140
+        spd.ActiveSheet.Columns(2).Width = 140.6F                           ' saved again, rounded as when first saved
         ColumnSetting.Save_SpreadWidth(spd, "MainCircle", "Estimate", "Detail", "Grid", AppFolder:=Temp)
 
         Dim other = Grid("FpSpread1", 1, 3)
         ColumnSetting.Load_SpreadWidth(other, "MainCircle", "Estimate", "Detail", "Grid", AppFolder:=Temp)
-        Assert.Equal({50.0F, 70.0F, 140.0F}, Enumerable.Range(0, 3).Select(Function(c) other.ActiveSheet.Columns(c).Width))
+        Assert.Equal({50.0F, 70.0F, 141.0F}, Enumerable.Range(0, 3).Select(Function(c) other.ActiveSheet.Columns(c).Width))
     End Sub
 
 End Class
