@@ -232,12 +232,14 @@ Public Class JobTests
         Assert.Equal({"J13-1"}, Numbers(Search(reCover, "SelectListData1B", New Dictionary(Of String, Object) From {
             {"strKojiName", "作業中"}})))
         Dim reKoji As New brReMitsumoriKoji
-        reKoji.RegistData(List(New entityMitsumoriKoji With {.MitsumoriNo = "J13-1", .GyoIchi = 1D, .KojiName = "設備", .DelFlg = 0}), List(), False)
+        reKoji.RegistData(List(New entityMitsumoriKoji With {.MitsumoriNo = "J13-1", .GyoIchi = 1D, .KojiName = "設備", .DelFlg = 0},
+                               New entityMitsumoriKoji With {.MitsumoriNo = "J13-1", .GyoIchi = 2D, .KojiName = "撤去", .DelFlg = 0}), List(), False)
+        reKoji.DeleteData3(List(New entityMitsumoriKoji With {.MitsumoriNo = "J13-1", .GyoIchi = 2D}))   ' line 2 and after
         Dim reMeisai As New brReMitsumoriMeisai
         reMeisai.RegistData(List(New entityMitsumoriMeisai With {.MitsumoriNo = "J13-1", .KojiGyo = 1, .GyoNo = 4D, .HinmokuName = "ポンプ", .ShizaiMasterCode = "M-ポンプ", .DelFlg = 0},
                                  New entityMitsumoriMeisai With {.MitsumoriNo = "J13-1", .KojiGyo = 1, .GyoNo = 7D, .HinmokuName = "配管", .DelFlg = 0}), List())
         reMeisai.RegistData6("J13-1", "1")
-        Assert.Equal("M-ポンプ", reMeisai.SelectUserEntity("J13-1", "0", "1").ShizaiMasterCode)
+        Assert.Equal("M-ポンプ", reMeisai.SelectUserEntity("J13-1", "1", "1").ShizaiMasterCode)
         Dim reSettings As New brReMitsumoriHyoshi1
         reSettings.RegistData(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "J13-1"}), List())
         reSettings.RegistData4(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "J13-1", .MeisaiCard = True}))
@@ -253,7 +255,7 @@ Public Class JobTests
         Assert.Equal({"設備"}, Column(New brMitsumoriKoji().SelectListData("J13-1"), "工事名称"))
         Dim lines = New brMitsumoriMeisai().SelectListData("J13-1")
         Assert.Equal({"ポンプ", "配管"}, Column(lines, "品目名称"))
-        Assert.Equal({"0", "1"}, Column(lines, "行番号").Select(Function(v) CDec(v).ToString("0")))   ' the working copy numbers from 0
+        Assert.Equal({"1", "2"}, Column(lines, "行番号").Select(Function(v) CDec(v).ToString("0")))   ' numbered from 1, as the live lines are
 
         reCover.DeleteData0()
         Assert.Null(reCover.SelectListData())

@@ -492,14 +492,14 @@ Namespace DBA
             Dim strSQL As New StringBuilder
 
             With strSQL
-                ' Removes every line of the estimate whose row position is strictly greater than
-                ' the one given. For example, with @GyoIchi = 5 the lines at 6, 7 and so on are
-                ' removed, while 1 to 5 remain.
+                ' Removes the given row position of the estimate and every later one, as the live
+                ' 見積工事データ's Delete3 does. With @GyoIchi = 5 the lines at 5, 6 and so on are
+                ' removed, while 1 to 4 remain.
                 .Append("DELETE FROM Re見積工事データ " & vbCrLf)
                 .Append("WHERE " & vbCrLf)
                 .Append(vbTab & "見積番号 = @MitsumoriNo " & vbCrLf)
                 .Append("AND " & vbCrLf)
-                .Append(vbTab & "行位置 > @GyoIchi " & vbCrLf)
+                .Append(vbTab & "行位置 >= @GyoIchi " & vbCrLf)
 
             End With
 

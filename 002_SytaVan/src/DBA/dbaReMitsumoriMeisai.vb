@@ -1677,7 +1677,7 @@ Namespace DBA
         End Function
 
         ''' <summary>
-        ''' Renumbers the section's rows 0, 1, 2 and so on in their current order in one statement.
+        ''' Renumbers the section's rows 1, 2, 3 and so on in their current order in one statement.
         ''' This closes gaps and replaces fractional numbers. Rows of other sections keep their
         ''' numbers.
         ''' </summary>
@@ -1689,10 +1689,9 @@ Namespace DBA
                 .Append("SET    行番号 = 新行番号   " & vbCrLf)
                 .Append("FROM   Re見積明細データ,   " & vbCrLf)
                 .Append(" ( SELECT    " & vbCrLf)
-                ' ROW_NUMBER starts at 1, so subtracting 1 makes the compacted numbers start at 0.
-                ' Example: rows numbered 0, 2 and 5 become 0, 1 and 2, and rows numbered 1 and 3
-                ' become 0 and 1.
-                .Append("      ROW_NUMBER() OVER (ORDER BY 行番号 ) -1 AS 新行番号 ,行番号   " & vbCrLf)
+                ' ROW_NUMBER starts at 1, as the live 見積明細データ's renumbering does. Example: rows
+                ' numbered 0, 2 and 5 become 1, 2 and 3.
+                .Append("      ROW_NUMBER() OVER (ORDER BY 行番号 ) AS 新行番号 ,行番号   " & vbCrLf)
                 .Append("      FROM Re見積明細データ   " & vbCrLf)
                 .Append("      WHERE  見積番号 =  @MitsumoriNo AND 工事行位置 = @KojiGyo   " & vbCrLf)
                 .Append(" ) AS 更新用   " & vbCrLf)
