@@ -29,6 +29,11 @@ Public Class JobTests
         Dim copy = br.SelectDataEntity("J02-2")
         Assert.Equal(1100D, copy.MitsumoriKinZeikomi)
         Assert.Equal("PC2", copy.TorokuUser)
+        copy.NetArariKingaku = 300D : copy.SoshinJikan = New Date(2024, 5, 1)
+        br.RegistData14(List(copy))                                          ' the whole row
+        Assert.Equal(New Date(2024, 5, 1), br.SelectDataEntity("J02-2").SoshinJikan)
+        br.RegistData18("J02-2")                                             ' every total back to 0
+        Assert.Equal({0D, 0D}, {br.SelectDataEntity("J02-2").MitsumoriKinZeikomi, br.SelectDataEntity("J02-2").NetArariKingaku})
 
         ' a customer's code, then its name, changed on every estimate of it
         br.RegistData15(List(New entityMitsumoriHyoshi2 With {.TokuisakiCode = "J02T2", .TokuisakiCode2 = "J02T"}))

@@ -149,6 +149,7 @@ Namespace DBA
                 .Append(" 受注承認状態コード       = @JyucyuSyoninJotaiCD,  " & vbCrLf)
                 .Append(" 送信端末番号             = @SoshinTanmatsuNo,  " & vbCrLf)
                 .Append(" 送信日                   = @SoshinBi,  " & vbCrLf)
+                .Append(" 送信時間                 = @SoshinJikan,  " & vbCrLf)
                 .Append(" 建物番号                 = @TatemonoNo,  " & vbCrLf)
                 .Append(" 建物名称                 = @TatemonoMei,  " & vbCrLf)
                 .Append(" 登録日                   = @TorokuBi,  " & vbCrLf)
@@ -353,7 +354,7 @@ Namespace DBA
                 .Append("   見積表紙データ２.受注承認状態コード, " & vbCrLf)
                 .Append("   見積表紙データ２.送信端末番号, " & vbCrLf)
                 .Append("   見積表紙データ２.送信日, " & vbCrLf)
-                ' 送信時間 is read here, but the full update does not write it.
+                ' 送信時間 is read here and written back by the full update (Update14).
                 .Append("   見積表紙データ２.送信時間, " & vbCrLf)
                 .Append("   案件情報.建物番号, " & vbCrLf)
                 .Append("   案件情報.建物名称, " & vbCrLf)
@@ -743,8 +744,8 @@ Namespace DBA
             With sql
                 .Append("UPDATE 見積表紙データ２ " & vbCrLf)
                 .Append("SET " & vbCrLf)
-                ' Clears the amounts of one quotation to zero. 税率 and every column not listed
-                ' here, including NET粗利金額, keep their values, and 更新日 and 更新ユーザ are not touched.
+                ' Clears all the totals of one quotation to zero, the same columns Update4 writes. 税率
+                ' and every other column keep their values, and 更新日 and 更新ユーザ are not touched.
                 .Append(" 見積金額               =  0,          " & vbCrLf)
                 .Append(" 原価金額               =  0,          " & vbCrLf)
                 .Append(" 粗利金額               =  0,          " & vbCrLf)
@@ -752,6 +753,7 @@ Namespace DBA
                 .Append(" 消費税                  =  0,          " & vbCrLf)
                 .Append(" 見積金額税込         =  0,          " & vbCrLf)
                 .Append(" NET金額               =  0,          " & vbCrLf)
+                .Append(" NET粗利金額           =  0,          " & vbCrLf)
                 .Append(" NET粗利率            =  0           " & vbCrLf)
                 .Append(" WHERE " & vbCrLf)
                 .Append("	見積番号           =  @MitsumoriNo       " & vbCrLf)
