@@ -183,7 +183,11 @@ Public Class JobTests
         Dim lines = br.SelectListData("J10-1")
         Assert.Equal({"配管", "弁", "保温"}, Column(lines, "品目名称"))
         Assert.Equal({"1", "2", "3"}, Column(lines, "行番号").Select(Function(v) CDec(v).ToString("0")))
-        Assert.Equal("M-配管", br.SelectUserEntity("J10-1", "1", "1").ShizaiMasterCode)
+        Dim first = br.SelectUserEntity("J10-1", "1", "1")
+        Assert.Equal("M-配管", first.ShizaiMasterCode)
+        first.HiroiSu = 12D : first.OldIchi = 1
+        br.UpdateData8(List(first))                                        ' the whole line
+        Assert.Equal(12D, br.SelectUserEntity("J10-1", "1", "1").HiroiSu)
 
         br.CopyData("J10-1", "J10-2", "1", "5")                            ' the lines of 工事行 1 into another estimate's 工事行 5
         Assert.Equal({"5", "5", "5"}, Column(br.SelectListData("J10-2"), "工事行位置"))
@@ -290,6 +294,7 @@ Public Class JobTests
         Assert.Equal("複写元", New brMitsumoriHyoshi2().SelectDataEntity("J14-2").KojiName)
         Assert.Equal("標準", New brMitsumoriHyoshi1().SelectDataEntity("J14-2").PaternName)
         Assert.Equal(2D, New brMitsumoriHyoshi3().SelectDataEntity("J14-2", "1").UriTanka)
+        Assert.NotEqual(Date.MinValue, New brMitsumoriHyoshi3().SelectDataEntity("J14-2", "1").TorokuBi)   ' dated when copied
         Assert.Equal("C1", New brMitsumoriHyoshi4().SelectDataEntity("J14-2").DaiBunruiCD)
         Assert.Equal({"設備"}, Column(New brMitsumoriKoji().SelectListData("J14-2"), "工事名称"))
         Assert.Equal({"ポンプ"}, Column(New brMitsumoriMeisai().SelectListData("J14-2"), "品目名称"))

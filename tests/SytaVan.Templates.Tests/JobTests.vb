@@ -17,14 +17,16 @@ Public Class JobTests
     Public Sub J15_TemplatesOfWorkItemsAndOfDetailLinesRegisteredReadAndDeleted()
         Dim kanri As New brHinagataKosyuKanriFile, kosyu As New brHinagataKosyuFile
         kanri.RegistData(New ArrayList From {New entityHinagataKosyuKanriFile With {.GyoNo = 1, .MeisaiTsunagiKubun = 1501,
-            .HinagataMeisyo = "事務所改修", .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"}}, New ArrayList)
+            .HinagataMeisyo = "事務所改修", .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"},
+            New entityHinagataKosyuKanriFile With {.GyoNo = 2, .MeisaiTsunagiKubun = 1500, .HinagataMeisyo = "倉庫新築", .TorokuBi = Day, .KoshinBi = Day}}, New ArrayList)
+        Assert.Equal({"1501", "1500"}, Column(kanri.SelectListData(), "明細つなぎ区分").Where(Function(k) k.StartsWith("150")))   ' in 行番号 order
         kosyu.RegistData1(New ArrayList From {
             New entityHinagataKosyuFile With {.MeisaiTsunagiKubun = 1501, .GyoIchi = 2, .KojiMeisyo = "電気", .BaikaKingaku = 2000},
             New entityHinagataKosyuFile With {.MeisaiTsunagiKubun = 1501, .GyoIchi = 1, .KojiMeisyo = "建築", .BaikaKingaku = 1000}}, New ArrayList)
         Assert.Equal("事務所改修", kanri.SelectUserEntity2("1501").HinagataMeisyo)
         Assert.Equal({"1501"}, Column(kanri.SelectListData2("", "改修"), "明細つなぎ区分"))
         Assert.Equal({"建築", "電気"}, Column(kosyu.SelectListData2("1501"), "工事名称"))
-        kanri.DeleteData1(New ArrayList From {New entityHinagataKosyuKanriFile With {.MeisaiTsunagiKubun = 1501}})
+        kanri.DeleteData1(New ArrayList From {New entityHinagataKosyuKanriFile With {.MeisaiTsunagiKubun = 1501}, New entityHinagataKosyuKanriFile With {.MeisaiTsunagiKubun = 1500}})
         kosyu.DeleteData1(New ArrayList From {New entityHinagataKosyuFile With {.MeisaiTsunagiKubun = 1501}})
         Assert.Null(kanri.SelectListData2("1501"))
         Assert.Null(kosyu.SelectListData2("1501"))

@@ -63,8 +63,8 @@ Namespace DBA
 				.Append("From " & vbCrLf)
 				.Append("	雛形工種管理ファイル " & vbCrLf)
 				.Append("Order By " & vbCrLf)
-				' Rows are sorted by 明細つなぎ区分 first, so 行番号 order holds only within each 明細つなぎ区分.
-				.Append("	明細つなぎ区分, 行番号 " & vbCrLf)
+				' Rows come back in 行番号 order, the display order, as in the other 管理 lists.
+				.Append("	行番号 " & vbCrLf)
 			End With
 			Return stb.ToString
 		End Function
@@ -135,8 +135,7 @@ Namespace DBA
 					' also acts as a wildcard.
 					clsParam.AttachParameter(ArySearch, "@strMeisyo", "%" & strMeisyo & "%")
 				End If
-				' Only 行番号 orders the filtered list, unlike the unfiltered list, which sorts by
-				' 明細つなぎ区分 first.
+				' The filtered list is in 行番号 order, like the unfiltered list.
 				.Append("   ORDER BY " & vbCrLf)
 				.Append("   行番号     " & vbCrLf)
 

@@ -578,15 +578,16 @@ Public Class dbaMitsumoriHyoshi3
             ' column order.
             .Append("INSERT INTO 見積表紙データ３ " & vbCrLf)
             .Append(" SELECT              " & vbCrLf)
-            ' Only the estimate number changes. Dates, users and the delete flag are copied as
-            ' they are, so soft-deleted rows are copied too and stay soft-deleted.
+            ' Only the estimate number changes and both dates take the server time of the copy.
+            ' Users and the delete flag are copied as they are, so soft-deleted rows are copied
+            ' too and stay soft-deleted.
             .Append("	@DMitsumoriNo AS 見積番号,    " & vbCrLf)
             .Append("	労務区分,       " & vbCrLf)
             .Append("	労務名称,       " & vbCrLf)
             .Append("	原労務単価,     " & vbCrLf)
             .Append("	売労務単価,     " & vbCrLf)
-            .Append("	登録日,         " & vbCrLf)
-            .Append("	更新日,         " & vbCrLf)
+            .Append("	GETDATE() 登録日,           " & vbCrLf)
+            .Append("	GETDATE() 更新日,           " & vbCrLf)
             .Append("	登録ユーザ,     " & vbCrLf)
             .Append("	更新ユーザ,     " & vbCrLf)
             .Append("	削除フラグ      " & vbCrLf)

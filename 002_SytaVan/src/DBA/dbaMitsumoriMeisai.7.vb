@@ -204,6 +204,7 @@ Namespace DBA
                 .Append(" 規格コード   = @KikakuCode, " & vbCrLf)
                 .Append(" 規格名称   = @KikakuName, " & vbCrLf)
                 .Append(" 単位名称   = @TaniName, " & vbCrLf)
+                .Append(" 拾出数量   = @HiroiSu, " & vbCrLf)
                 .Append(" 原価数量補給率   = @GenkaSuHokyu, " & vbCrLf)
                 .Append(" 原価数量端数調整桁   = @GenkaSuHasuKeta, " & vbCrLf)
                 .Append(" 原価数量端数調整方法   = @GenkaSuCyosei, " & vbCrLf)
