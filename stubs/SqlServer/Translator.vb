@@ -94,6 +94,21 @@ Public Module Translator
         Return """" & name.Replace("""", """""") & """"
     End Function
 
+    ''' <summary>The index just past the closing character of a quoted run from i, a doubled close standing for itself.</summary>
+    Private Function PastClose(sql As String, i As Integer, close As Char) As Integer
+        While i < sql.Length
+            If sql(i) = close Then
+                If i + 1 < sql.Length AndAlso sql(i + 1) = close Then
+                    i += 2
+                    Continue While
+                End If
+                Return i + 1
+            End If
+            i += 1
+        End While
+        Return i
+    End Function
+
     Private Function IsWordChar(c As Char) As Boolean
         Return Char.IsLetterOrDigit(c) OrElse c = "_"c OrElse c = "#"c OrElse c = "$"c OrElse (AscW(c) > 127 AndAlso Not Char.IsWhiteSpace(c))
     End Function
@@ -122,33 +137,10 @@ Public Module Translator
                 i = If(close < 0, n, close + 2)
                 list.Add(New Tok(TokKind.Space, " "))
             ElseIf c = "'"c OrElse ((c = "N"c OrElse c = "n"c) AndAlso nx = "'"c) Then
-                i += If(c = "'"c, 1, 2)
-                While i < n
-                    If sql(i) = "'"c Then
-                        If i + 1 < n AndAlso sql(i + 1) = "'"c Then
-                            i += 2
-                            Continue While
-                        End If
-                        i += 1
-                        Exit While
-                    End If
-                    i += 1
-                End While
+                i = PastClose(sql, i + If(c = "'"c, 1, 2), "'"c)
                 list.Add(New Tok(TokKind.Str, sql.Substring(start, i - start)))
             ElseIf c = "["c OrElse c = """"c Then
-                Dim close = If(c = "["c, "]"c, """"c)
-                i += 1
-                While i < n
-                    If sql(i) = close Then
-                        If i + 1 < n AndAlso sql(i + 1) = close Then
-                            i += 2
-                            Continue While
-                        End If
-                        i += 1
-                        Exit While
-                    End If
-                    i += 1
-                End While
+                i = PastClose(sql, i + 1, If(c = "["c, "]"c, """"c))
                 list.Add(New Tok(TokKind.Quoted, sql.Substring(start, i - start)))
             ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso Char.IsDigit(nx)) Then
                 While i < n AndAlso (Char.IsDigit(sql(i)) OrElse sql(i) = "."c)
