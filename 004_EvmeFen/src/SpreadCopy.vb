@@ -493,8 +493,7 @@ Public Class SpreadCopy
                         txt = New FarPoint.Win.Spread.CellType.TextCellType
                         txt = .Columns(intCol).CellType
                         ' Keeps the first MaxLength characters: "ABCDEFG" with MaxLength 5 becomes
-                        ' "ABCDE"; shorter text is unchanged. MaxLength 0 means no limit.
-                        If txt.MaxLength = 0 Then Return SetValue
+                        ' "ABCDE"; shorter text is unchanged.
                         Return Mid(SetValue, 1, txt.MaxLength)
                     Case Else
                         Return SetValue
@@ -536,7 +535,6 @@ Public Class SpreadCopy
                         txt = New FarPoint.Win.Spread.CellType.TextCellType
                         txt = .Cells(intRow, intCol).CellType
                         ' Same truncation rule as GetPasteValue.
-                        If txt.MaxLength = 0 Then Return SetValue
                         Return Mid(SetValue, 1, txt.MaxLength)
                     Case Else
                         Return SetValue

@@ -66,8 +66,8 @@ Namespace FarPoint.Win.Spread.CellType
 
     Public Class TextCellType
         Inherits EditBaseCellType
-        ''' <summary>0 means no limit.</summary>
-        Public Property MaxLength As Integer
+        ''' <summary>Characters a paste keeps: a positive number unless a caller sets one, as in the library.</summary>
+        Public Property MaxLength As Integer = 255
         Public Property CharacterSet As CharacterSet = CharacterSet.AllIME
     End Class
 
@@ -144,22 +144,16 @@ Namespace FarPoint.Win.Spread.CellType
         Public Property Orientation As FarPoint.Win.RadioOrientation
     End Class
 
-    ''' <summary>Header renderer: face colours of a header cell.</summary>
+    ''' <summary>Header renderer; the stand-in draws plain headers.</summary>
     Public Class EnhancedRowHeaderRenderer
         Inherits FarPoint.Win.FpButton
-        Public ReadOnly Property Colors As Color()
-
         Public Sub New(c1 As Color, c2 As Color, c3 As Color, c4 As Color, c5 As Color, c6 As Color)
-            Colors = {c1, c2, c3, c4, c5, c6}
         End Sub
     End Class
 
-    ''' <summary>Sheet corner renderer: face colours of the corner cell.</summary>
+    ''' <summary>Sheet corner renderer; the stand-in draws a plain corner.</summary>
     Public Class EnhancedCornerRenderer
-        Public ReadOnly Property Colors As Color()
-
         Public Sub New(c1 As Color, c2 As Color, c3 As Color)
-            Colors = {c1, c2, c3}
         End Sub
     End Class
 

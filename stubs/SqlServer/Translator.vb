@@ -1,5 +1,5 @@
 ' Stand-in for SQL Server: turns the T-SQL the program sends into SQLite. Only what SQLite can't
-' take is rewritten (see shared/inventory/sql-dialect.md): N'..', 'True'/'False', TOP n, dbo. and
+' take is rewritten: N'..', 'True'/'False', TOP n, dbo. and
 ' three-part names, sys.* catalog names, CONVERT's type argument, OBJECT_ID, SCOPE_IDENTITY, + between
 ' strings, UPDATE ... FROM with the target repeated and qualified SET targets, sp_rename, and
 ' parameter names written in another case.

@@ -2,7 +2,7 @@ Imports EvmeFen
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>One test a grid job (shared/inventory/jobs.md E9, E13, E14), through EvmeFen's helpers on a real FpSpread.</summary>
+''' <summary>One test a grid job, through EvmeFen's helpers on a real FpSpread.</summary>
 Public Class GridJobTests
 
     ''' <summary>ColumnSetting's XML goes under a temporary folder, and so does the folder it makes in LocalApplicationData.</summary>

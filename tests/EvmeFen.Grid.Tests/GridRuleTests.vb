@@ -1,6 +1,6 @@
 Imports EvmeFen
 
-''' <summary>The rules the grid jobs rest on: whole-row copies, locked cells, MaxLength 0, zeros in currency cells, re-saved initial widths.</summary>
+''' <summary>The rules the grid jobs rest on: whole-row copies, locked cells, a text cell's own MaxLength, zeros in currency cells, re-saved initial widths.</summary>
 Public Class GridRuleTests
 
     Private Shared Function Column(spd As FpSpread, c As Integer) As Object()
@@ -76,7 +76,7 @@ Public Class GridRuleTests
     End Sub
 
     <Fact>
-    Public Sub MaxLengthZeroMeansNoLimit()
+    Public Sub PasteIntoATextCellWhoseMaxLengthNobodySetKeepsTheText()
         Dim source = GridJobTests.Grid("FpSpread1", 1, 1)
         source.ActiveSheet.Cells(0, 0).Value = "ABCDEFG"
         source.ActiveSheet.AddSelection(0, 0, 1, 1)
@@ -84,13 +84,13 @@ Public Class GridRuleTests
         Dim copied = Copy(source, code)
 
         Dim byColumn = GridJobTests.Grid("FpSpread1", 1, 1)
-        UI.SpreadCommonNew.TextColumnSettings(byColumn.ActiveSheet.Columns(0))
+        byColumn.ActiveSheet.Columns(0).CellType = New TextCellType()
         GridJobTests.Click(byColumn, 0, 0)
         Call New SpreadCopy().PasteMethod(byColumn, code, copied, 20, False)
         Assert.Equal("ABCDEFG", byColumn.ActiveSheet.Cells(0, 0).Value)
 
         Dim byCell = GridJobTests.Grid("FpSpread2", 1, 1)
-        UI.SpreadCommonNew.TextCellSettings(byCell.ActiveSheet.Cells(0, 0), "")
+        byCell.ActiveSheet.Cells(0, 0).CellType = New TextCellType()
         GridJobTests.Click(byCell, 0, 0)
         Call New SpreadCopy().PasteMethod2(byCell, code, copied, 20, 9D, False)
         Assert.Equal("ABCDEFG", byCell.ActiveSheet.Cells(0, 0).Value)

@@ -1,7 +1,7 @@
 Imports System.Text
 Imports EvmeFen
 
-''' <summary>One test a job (shared/inventory/jobs.md E1-E8, E10-E12), through EvmeFen's own code.</summary>
+''' <summary>One test a job, through EvmeFen's own code.</summary>
 Public Class JobTests
     Inherits Sandboxed
 

@@ -1,7 +1,7 @@
 Imports MelleRa
 Imports MelleRa.DBA
 
-''' <summary>One test a job (shared/inventory/jobs.md M1-M7; M4 in HelperTests), through MelleRa's own code.</summary>
+''' <summary>One test a job (the one through Helper on the SQL Server stand-in is in HelperTests), through MelleRa's own code.</summary>
 Public Class JobTests
     Inherits Sandboxed
 

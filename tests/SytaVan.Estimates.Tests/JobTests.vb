@@ -1,4 +1,4 @@
-''' <summary>One test a job (shared/inventory/jobs.md J01-J14), through SytaVan's BR classes as a caller uses them.</summary>
+''' <summary>One test a job, through SytaVan's BR classes as a caller uses them.</summary>
 <Collection("大手門")>
 Public Class JobTests
 

@@ -1,4 +1,4 @@
-''' <summary>One test a job (shared/inventory/jobs.md J15-J26), through SytaVan's BR classes as a caller uses them.</summary>
+''' <summary>One test a job, through SytaVan's BR classes as a caller uses them.</summary>
 <Collection("外堀")>
 Public Class JobTests
 
