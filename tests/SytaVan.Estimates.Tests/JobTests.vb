@@ -15,6 +15,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J01_WorkingCopySearchFindsARow()
+        Dim re As New brReMitsumoriHyoshi2
+        Dim working = Cover("J01-R1", "作業中の改修")
+        working.KojiKubun2Name = "改修" : working.MitsumoriKinZeikomi = 1100D
+        re.RegistData(List(working), List())
+        Dim found = Search(re, "SelectListData1", New Dictionary(Of String, Object) From {{"strKojiName", "作業中の改修"}})
+        Assert.Equal({"J01-R1"}, Numbers(found))
+        Assert.Equal("改修", found.Rows(0)("工事区分２名称"))
+        Assert.Equal(1100D, CDec(found.Rows(0)("見積金額税込")))
+    End Sub
+
+    <Fact>
     Public Sub J02_CoverRegisteredUpdatedCopiedAndDeleted()
         Dim br As New brMitsumoriHyoshi2
         Dim first = Cover("J02-1", "本社改修")

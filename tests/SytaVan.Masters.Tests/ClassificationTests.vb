@@ -58,6 +58,13 @@ Public Class ClassificationTests
     End Sub
 
     <Fact>
+    Public Sub J28_WorkTypeLinkReadsBackItsPosition()
+        Dim link As New brKosyuKanrenBunrui
+        link.RegistData1(L(New entityKosyuKanrenBunrui With {.KosyuCode = "K28", .GyoIchi = 2, .CyuBunruiCode = "C28"}), L())
+        Assert.Equal(2, link.SelectUserEntity1("K28", "C28").GyoIchi)
+    End Sub
+
+    <Fact>
     Public Sub J29_LabourTypesAreListedByKubun()
         Dim br As New brRoumuSyurui
         br.RegistData1(L(New entityRoumuSyurui With {.RoumuKubun = "R2", .RoumuMeisyo = "電工", .DelFlg = 0},

@@ -218,6 +218,19 @@ Public Class JobTests
         Assert.Null(remarks2.SelectListData())
     End Sub
 
+    <Fact>
+    Public Sub J24_RemarkSavedBackKeepsItsPosition()
+        Dim remarks As New brMitsumoriMeisaiBiko
+        remarks.RegistData1(New ArrayList From {
+            New entityMitsumoriMeisaiBiko With {.GyoIchi = 81, .BikoMeisyo = "J24養生", .BugakariCyoseiRitsu = 1D, .TankaCyoseiRitsu = "1", .DelFlg = 0, .TorokuBi = Day, .KoshinBi = Day},
+            New entityMitsumoriMeisaiBiko With {.GyoIchi = 82, .BikoMeisyo = "J24足場", .BugakariCyoseiRitsu = 1D, .TankaCyoseiRitsu = "1", .DelFlg = 0, .TorokuBi = Day, .KoshinBi = Day}}, New ArrayList)
+        Dim scaffold = remarks.SelectUserEntity("J24足場")
+        scaffold.BikoMeisyo = "J24足場（仮設）"
+        remarks.RegistData1(New ArrayList, New ArrayList From {scaffold})
+        Assert.Equal(82, remarks.SelectUserEntity("J24足場（仮設）").GyoIchi)
+        remarks.DeleteData1(New ArrayList From {remarks.SelectUserEntity("J24養生"), scaffold})
+    End Sub
+
     Friend Shared Function Status(code As String, name As String, color As String, Optional delFlg As Integer = 0) As entityJyokyo
         Return New entityJyokyo With {.JyokyoCode = code, .JyokyoCode2 = code, .Jyokyo = name, .HyojiColor = color, .DelFlg = delFlg,
             .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"}

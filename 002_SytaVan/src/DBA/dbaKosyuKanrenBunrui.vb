@@ -70,6 +70,7 @@ Namespace DBA
             With ent
                 dr = dt.Rows(0)
                 .KosyuCode = ConvNullToString(dr.Item("工事コード"), "")
+                .GyoIchi = ConvNullToString(dr.Item("行位置"), "0")
                 .CyuBunruiCode = ConvNullToString(dr.Item("大中分類コード"), "")
                 ' Formatting to "yyyy/MM/dd" and parsing back drops the time of day, so a stored
                 ' 13:45 becomes midnight of the same day. A null date leaves the property

@@ -49,6 +49,25 @@ Namespace DBA
         Private Const SearchTail2 As String =
             "D 登録日|D 更新日|T 登録ユーザ|T 更新ユーザ|X 削除フラグ|D 物件登録日|D 物件更新日|T 物件登録ユーザ|" &
             "T 物件更新ユーザ|N 見積金額税込|M 品目名称 + 規格名称"
+        ' The columns every search returns, in the order brReMitsumoriHyoshi2.SelectListData1 retypes them
+        ' by position (見積金額税込 last, as SelectListData5 lists it); 案件番号, which it leaves out, after them.
+        Private Const SearchColumns As String =
+            "H.見積番号, H.見積管理番号, H.見積日付, H.担当者コード, H.担当者名, H.見積種類, H.更新日付, H.得意先コード, H.得意先名称, " &
+            "H.得意先名称2, H.得意先担当者, H.工事名, H.工事名２, H.施工場所, H.工期, H.工期開始, H.工期終了, H.支払条件, H.有効期限, " &
+            "H.備考１, H.備考２, H.備考３, H.備考４, H.備考５, H.備考検索ワーク, H.見積金額, H.原価金額, H.粗利金額, H.粗利率, H.税率, " &
+            "H.消費税, H.NET金額, H.NET粗利金額, H.NET粗利率, H.現在使用端末番号, H.部門コード, H.部門名称, H.工事区分１, H.工事区分１名称, " &
+            "H.工事区分２, H.工事区分２名称, H.契約金額, H.契約日, H.構造, H.用途, H.地上階数, H.地下階数, H.高さ, H.棟屋, H.棟数, " &
+            "H.戸数, H.敷地面積, H.建設面積, H.延床面積, H.建蔽率, H.坪原価, H.坪提出, H.入札日, H.入札金額, H.落札日, H.落札金額, " &
+            "H.落札会社, H.特記事項101, H.特記事項102, H.特記事項103, H.特記事項104, H.特記事項105, H.特記事項106, H.特記事項107, " &
+            "H.特記事項108, H.特記事項109, H.特記事項110, H.特記事項201, H.特記事項202, H.特記事項203, H.特記事項204, " &
+            "H.特記事項205, H.特記事項206, H.特記事項207, H.特記事項208, H.特記事項209, H.特記事項210, H.メモ01, H.メモ02, " &
+            "H.メモ03, H.メモ04, H.メモ05, H.メモ06, H.メモ07, H.メモ08, H.メモ09, H.メモ10, H.見積仕様01, H.見積仕様02, " &
+            "H.見積仕様03, H.見積仕様04, H.見積仕様05, H.見積仕様06, H.見積仕様07, H.見積仕様08, H.見積仕様09, H.見積仕様10, " &
+            "H.チェック0, H.チェック1, H.チェック2, H.チェック3, H.工事データ有無, H.工事番号, H.工事台帳登録日, H.状況コード, H.状況, " &
+            "H.代表見積, H.見積承認申請担当者コード, H.見積承認申請日付, H.見積承認設定コード, H.見積承認状態コード, H.受注承認申請担当者コード, " &
+            "H.受注承認申請日付, H.受注承認設定コード, H.受注承認状態コード, H.送信端末番号, H.送信日, H.送信時間, H.建物番号, H.建物名称, H.登録日, " &
+            "H.更新日, H.登録ユーザ, H.更新ユーザ, H.削除フラグ, H.物件登録日, H.物件更新日, H.物件登録ユーザ, H.物件更新ユーザ, H.見積金額税込, " &
+            "H.案件番号"
 
         ''' <summary>SelectListData1の検索SQL作成</summary>
         Private Function CreateListDataSQL1(ByVal ParamArray args() As Object) As String
@@ -77,7 +96,7 @@ Namespace DBA
             Dim sql As New StringBuilder
             Dim n As Integer = 0
 
-            sql.Append("Select H.* From " & strTable & " H " & vbCrLf)
+            sql.Append("Select " & SearchColumns & " From " & strTable & " H " & vbCrLf)
             sql.Append("Where H.見積番号 <> '' " & vbCrLf)
             For Each item As String In strLayout.Split("|"c)
                 Dim kind As String = item.Substring(0, 1)

@@ -483,6 +483,7 @@ Public Class dbaMitsumoriMeisaiBiko
             ' SelectUserData1 ensures.
             dr = dt.Rows(0)
             .No = Converter.ConvNullToString(dr("No"), "")
+            .GyoIchi = Converter.ConvNullToString(dr("行位置"), "0")
             .BikoMeisyo = Converter.ConvNullToString(dr("備考名称"), "")
             .BugakariCyoseiRitsu = Converter.ConvNullToString(dr("歩掛り調整率"), "")
             .TankaCyoseiRitsu = Converter.ConvNullToString(dr("単価調整率"), "")
