@@ -393,7 +393,8 @@ Public Class Converter
         ' Copying a byte count that ends inside a double-byte character leaves part of that
         ' character. The checks below drop the last character in that case.
         Array.Copy(e.GetBytes(strMoji), 0, batByte, 0, intByte)
-        Dim str As String = e.GetString(batByte)
+        ' Mono decodes that part as "・" and a NUL; without the NUL it is as on Windows.
+        Dim str As String = e.GetString(batByte).TrimEnd(ChrW(0))
 
         intCutByte = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(str)
 
@@ -401,9 +402,6 @@ Public Class Converter
         If intTotalByte = 1 Then
             '1バイトは全部）
             Return str
-        ElseIf Asc(Microsoft.VisualBasic.Right(str, 1)) = 0 Then
-            '末尾がNULLの場合（文字列が途中で切れる場合）
-            Return str.Substring(0, str.Length - 1)
         ElseIf intCheckByte = intCutByte - 1 Then
             '末尾が全角文字の場合
             Return str.Substring(0, str.Length - 1)

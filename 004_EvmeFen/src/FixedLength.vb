@@ -39,16 +39,14 @@ Public Class FixedLength
         ReDim byteArr(Length - 1)
         ' Start - 1 turns the 1-based position into the array offset.
         Array.Copy(sj.GetBytes(str), Start - 1, byteArr, 0, Length)
-        Dim returnStr As String = sj.GetString(byteArr)
+        ' Mono decodes a cut double-byte character as "・" and a NUL; without the NUL it is as on Windows.
+        Dim returnStr As String = sj.GetString(byteArr).TrimEnd(ChrW(0))
 
         ' 実取得サイズを算出
-        realLength = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(returnStr) - Start + 1
+        realLength = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(returnStr)
 
         ' A cut inside a double-byte character leaves a broken last character, which is removed.
-        If Asc(Microsoft.VisualBasic.Right(returnStr, 1)) = 0 Then
-            ' 取得範囲の文字バイト数に終端文字が入っている場合
-            Return returnStr.Substring(0, returnStr.Length - 1)
-        ElseIf Length = realLength - 1 Then
+        If Length = realLength - 1 Then
             ' 次の文字が、２バイト文字の場合は取得する
             Return returnStr.Substring(0, returnStr.Length - 1)
         Else

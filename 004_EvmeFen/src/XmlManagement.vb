@@ -328,13 +328,13 @@ Public Class XmlManagement
     Public Shared Function GetCurrentDirProgramData(ByVal AppName As String, Optional ByVal DirName As String = "", Optional ByVal strCompanyName As String = "\石田データサービス(株)\") As String
 
         Dim AppData As String
-        AppData = "C:" & "\ProgramData"
+        AppData = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
 
         Dim StrRtn As String = String.Empty
         Dim stTmp As String = String.Empty
 
-        ' strCompanyName is appended as given, so it must begin with "\". The root is fixed at
-        ' C:\ProgramData.
+        ' strCompanyName is appended as given, so it must begin with "\". The root is
+        ' CommonApplicationData, C:\ProgramData on Windows.
         StrRtn = AppData & strCompanyName
         If AppName <> "" Then
             StrRtn = StrRtn & "\" & AppName & "\"

@@ -7,8 +7,8 @@
  * Mono hands the strings over as UTF-8 (Ansi and Auto alike on Linux). Files are read and written
  * for real: "[section]" headers and "key=value" lines, names matched without regard to case,
  * values trimmed and stripped of one pair of surrounding quotes. A path written the Windows way
- * ("C:\dir\file.ini") has its drive letter dropped and its backslashes turned into slashes, as
- * MONO_IOMAP does for managed code.
+ * ("C:\dir\file.ini") has its drive letter dropped and its backslashes turned into slashes
+ * (MONO_IOMAP turns the backslashes of managed code's paths into slashes but keeps "C:").
  */
 #include <ctype.h>
 #include <stdio.h>

@@ -12,9 +12,24 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub E1_ByteCutInsideADoubleByteCharacterDropsIt()
+        Assert.Equal("あい", Converter.CutByte("あいうえお", 5))
+    End Sub
+
+    <Fact>
     Public Sub E2_StringsCutByShiftJisBytesAndCsvFields()
         Assert.Equal("あい", FixedLength.MidB("abあいう", 3, 4))
         Assert.Equal({"a", "b,c", ""}, UI.GetCsvString.SplitCSVString("a,""b,c"","))
+    End Sub
+
+    <Fact>
+    Public Sub E2_MidBCutInsideADoubleByteCharacterDropsIt()
+        Assert.Equal("あ", FixedLength.MidB("あいう", 1, 3))
+    End Sub
+
+    <Fact>
+    Public Sub E2_MidBFromALaterStartDropsTheCutCharacter()
+        Assert.Equal("あ", FixedLength.MidB("ABCあいう", 4, 3))
     End Sub
 
     <Fact>
@@ -73,6 +88,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub E8_ProgramDataFolderHoldsAFile()
+        ' The company name climbs from the root (/usr/share on Mono) into the run's folder.
+        Dim dir = XmlManagement.GetCurrentDirProgramData("Job8", , "\..\.." & Temp.Replace("/", "\") & "\")
+        File.WriteAllText(dir & "Job8.xml", "<Job8 />")
+        Assert.True(File.Exists(Path.Combine(Temp, "Job8", "Job8.xml")))
+    End Sub
+
+    <Fact>
     Public Sub E10_RegistryValuesAreRead()
         Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\mirizo(株)\本丸EX")
             key.SetValue("ServerName", "127.0.0.1")
@@ -127,6 +150,17 @@ Public Class JobTests
             Assert.Equal({"A", "C"}, tabs.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text))
             pages.ChangeTabPageVisible(1, True)
             Assert.Equal({"A", "B", "C"}, tabs.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub E12_ComboClearedForAValueNotInTheList()
+        Using form As New Form()
+            Dim combo As New ComboBox()
+            form.Controls.Add(combo)
+            UI.DropDownListManager.CreateWeatherComboList(combo)
+            UI.DropDownListManager.SetSelectedDropDownListIndex(combo, "9")
+            Assert.Equal(-1, combo.SelectedIndex)
         End Using
     End Sub
 

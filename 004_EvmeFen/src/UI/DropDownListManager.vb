@@ -45,8 +45,9 @@ Public Class DropDownListManager
             Next
 
             ' Without a match the last tried item would stay selected, so the selection is cleared
-            ' here.
+            ' here. On a bound ComboBox Mono's first -1 selects item 0; the second clears it.
             If Not ret.Equals(Value) Then
+                ddl.SelectedIndex = -1
                 ddl.SelectedIndex = -1
             End If
         End If
