@@ -55,10 +55,10 @@ Public Class frmMain
 
         Catch ex As Exception
             MessageBox.Show("自動処理管理ファイル" & vbCrLf & ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            TransactionCode = 0
         Finally
 
-            ' If the lookup throws, TransactionCode keeps its starting 1, so the form shows the
-            ' already-updated state.
+            ' If the lookup throws, TransactionCode is set to 0, so the form offers the update.
             If TransactionCode = 0 Then
                 Me.BackColor = Color.DarkGreen
                 Me.Label1.Text = "データベースは更新されていません" & vbNewLine & "更新ボタンを押して下さい"
@@ -90,16 +90,16 @@ Public Class frmMain
                 Conn.Open()
                 Dim cmd As New SqlCommand(strSQL1, Conn)
                 Dim rows As Integer = cmd.ExecuteNonQuery()
+                ' The closing state is set only after a successful rename; a failure is reported
+                ' by the message box below.
+                Me.BackColor = Color.Blue
+                Me.Label1.Text = "データベースが更新されました！"
+                Me.btnUpdate.Text = "閉じる"
 
             Catch ex As Exception
                 MessageBox.Show("自動処理管理ファイル" & vbCrLf & ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 Conn.Close()
-                ' The closing state is set after every attempt; a failure is reported only by the
-                ' message box above.
-                Me.BackColor = Color.Blue
-                Me.Label1.Text = "データベースが更新されました！"
-                Me.btnUpdate.Text = "閉じる"
             End Try
 
         End If

@@ -72,6 +72,22 @@ Public Class JobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AFailedUpdateKeepsAskingForIt()
+        Using own = StandIn.Start()
+            Using shown As New ShownForm
+                ' The column is renamed elsewhere after the window opened, so the window's rename fails.
+                Using conn As New SqlClient.SqlConnection(own.ConnectionString("外堀")), cmd As New SqlClient.SqlCommand("EXEC sp_rename '自動処理管理ファイル.ﾊﾟﾀｰﾝ名称', 'パターン名称', 'COLUMN'", conn)
+                    conn.Open()
+                    cmd.ExecuteNonQuery()
+                End Using
+                shown.Button.PerformClick()
+                Assert.Single(shown.Boxes)
+                Assert.Equal({"データベースは更新されていません" & vbNewLine & "更新ボタンを押して下さい", "更　新"}, {shown.Label1.Text, shown.Button.Text})
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>
     ''' frmMain shown as the program shows it (Show raises Load). A timer closes the message boxes
     ''' that open meanwhile (under Xvfb) and keeps their text.
