@@ -129,10 +129,10 @@ Public Class brMitsumoriShiyoKanri
                 Next
 
                 For Each entity As entityMitsumoriShiyoKanri In regArray
-                    ' InsCnt is overwritten on each insert, so the result is only the last
-                    ' Insert's value. For example, three inserts that each return 1 give 1, and an
+                    ' InsCnt adds up each insert's result, so the result is the total of all
+                    ' Insert values. For example, three inserts that each return 1 give 3, and an
                     ' empty regArray gives 0.
-                    InsCnt = TranDB.Insert(tx, entity)
+                    InsCnt += TranDB.Insert(tx, entity)
                 Next
 
             End Using
