@@ -97,7 +97,7 @@ Namespace DBA
     End Class
     Public Class OracleConnector
         Implements ICusomDataAccessor
-        Dim factory As Global.System.Data.SqlClient.SqlClientFactory
+        Dim factory As Global.System.Data.Common.DbProviderFactory = System.Data.Common.DbProviderFactories.GetFactory("System.Data.OracleClient")
         Public Function CreateAdapter() As System.Data.IDbDataAdapter Implements MelleRa.ICusomDataAccessor.CreateAdapter
             Return factory.CreateDataAdapter()
         End Function
