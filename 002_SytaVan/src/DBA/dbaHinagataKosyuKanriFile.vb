@@ -300,7 +300,7 @@ Namespace DBA
 			AryParam(6) = Helper.CreateHasSettedParameter("@KoshinUser", entity.KoshinUser)
 
 			'　更新件数を返す
-			Return CInt(Helper.ExecuteScalar(tran, CommandType.Text, CreateInsertSQL1(), AryParam))
+			Return Helper.ExecuteNonQuery(tran, CommandType.Text, CreateInsertSQL1(), AryParam)
 		End Function
 
 		'処理概要：ユーザーデータを追加する
