@@ -94,6 +94,15 @@ Public Class ItemMasterTests
     End Sub
 
     <Fact>
+    Public Sub J30_BothPriceBookCodesAreLinkedAtOnce()
+        br.RegistData1(L(Item(1, "C1", 1, 1, "A", "a")), L(), Db)
+        br.RegistData6("", "1", "KB1", "", False, Db)
+        br.RegistData6("", "1", "KB2", "SS2", True, Db)
+        Dim linked = br.SelectUserEntity("", "S1", "", Db)
+        Assert.Equal({"KB1", "SS2"}, {linked.KensetsuBukkaCode, linked.SekisanShiryoCode})
+    End Sub
+
+    <Fact>
     Public Sub MaxNumbering_IsTheHighestCodeOrZeroWhenEmpty()
         Assert.Equal(0D, br.SelectMaxUniqueCode(Db))
         Assert.Equal(0D, br.SelectMaxSyobunruiNarabi("C1", Db))

@@ -1591,6 +1591,11 @@ Namespace DBA
                                ByVal strMasterDBName As String, _
                                Optional ByVal strServerName As String = "") As Integer
 
+            '建設物価マスタコード・積算資料マスタコードともに空の場合は更新項目がない
+            If strKensetsuBukkaCode = "" AndAlso strSekisanShiryoCode = "" Then
+                Return 0
+            End If
+
             Dim oParam(3) As IDataParameter
 
             oParam(0) = Helper.CreateHasSettedParameter("@ShizaiMasterCode", strShizaiMasterCode)                                                           '資材マスタコード
@@ -1629,6 +1634,15 @@ Namespace DBA
                 ElseIf strSekisanShiryoCode = "" Then
                     '建設物価マスタコードのみ入力されている場合
                     .Append("	建設物価マスタコード = @KensetsuBukkaCode " & vbCrLf)                                                                       '建設物価マスタコードを更新する
+                Else
+                    '両方入力されている場合
+                    If bolMisetteiUpdate = True Then
+                        .Append("	建設物価マスタコード = CASE WHEN 建設物価マスタコード IS NULL OR 建設物価マスタコード = '' THEN @KensetsuBukkaCode ELSE 建設物価マスタコード END, " & vbCrLf)
+                        .Append("	積算資料マスタコード = CASE WHEN 積算資料マスタコード IS NULL OR 積算資料マスタコード = '' THEN @SekisanShiryoCode ELSE 積算資料マスタコード END " & vbCrLf)
+                    Else
+                        .Append("	建設物価マスタコード = @KensetsuBukkaCode, " & vbCrLf)
+                        .Append("	積算資料マスタコード = @SekisanShiryoCode " & vbCrLf)
+                    End If
                 End If
 
                 .Append("WHERE                                       " & vbCrLf)
@@ -1652,6 +1666,10 @@ Namespace DBA
                         '建設物価マスタコードのみ入力されている場合
                         .Append("	( 建設物価マスタコード IS NULL OR   " & vbCrLf)
                         .Append("	  建設物価マスタコード = '' )   " & vbCrLf)
+                    Else
+                        '両方入力されている場合
+                        .Append("	( 建設物価マスタコード IS NULL OR 建設物価マスタコード = '' OR   " & vbCrLf)
+                        .Append("	  積算資料マスタコード IS NULL OR 積算資料マスタコード = '' )   " & vbCrLf)
                     End If
                 End If
 
