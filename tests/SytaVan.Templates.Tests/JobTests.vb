@@ -266,6 +266,15 @@ Public Class JobTests
         PickLists.RoundTrip(name)
     End Sub
 
+    <Fact>
+    Public Sub J21_CoverPickListEntryRegisteredWithoutAnUpdateDate()
+        Dim br As New brHyoshiToroku_TokkiJikou03
+        PickLists.Clear(br)
+        br.RegistData(New ArrayList From {New entityMast With {.Ichi = "1", .Meisyo = "新規", .TorokuBi = Day, .TorokuUser = "PC1"}}, New ArrayList)
+        Assert.Equal(Date.MinValue, br.SelectUserEntity("新規").KoshinBi)
+        PickLists.Clear(br)
+    End Sub
+
     <Theory, InlineData("brSokatsuToroku_Biko"), InlineData("brSokatsuToroku_Maker")>
     Public Sub J22_SummaryPickListRegisteredListedUpdatedAndDeleted(name As String)
         PickLists.RoundTrip(name)

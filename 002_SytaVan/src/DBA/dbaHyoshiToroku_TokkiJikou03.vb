@@ -401,7 +401,11 @@ Public Class dbaHyoshiToroku_TokkiJikou03
         Param(1) = CreateHasSettedParameter("Name", entity.Meisyo)
         Param(2) = CreateHasSettedParameter("DelFlg", entity.DelFlg)
         Param(3) = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        Param(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = DateTime.MinValue Then
+            Param(4) = CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            Param(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         Param(5) = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         Param(6) = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
