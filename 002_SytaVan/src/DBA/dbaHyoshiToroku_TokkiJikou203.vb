@@ -411,8 +411,16 @@ Namespace DBA
             prms(0) = Helper.CreateHasSettedParameter("Ichi", CType(entity.Ichi, String))
             prms(1) = Helper.CreateHasSettedParameter("Name", CType(entity.Meisyo, String))
             prms(2) = Helper.CreateHasSettedParameter("DelFlg", CType(entity.DelFlg, Integer))
-            prms(3) = Helper.CreateHasSettedParameter("TorokuBi", CType(entity.TorokuBi, Date))
-            prms(4) = Helper.CreateHasSettedParameter("KoshinBi", CType(entity.KoshinBi, Date))
+            If entity.TorokuBi = Nothing Then
+                prms(3) = Helper.CreateHasSettedParameter("TorokuBi", DBNull.Value)
+            Else
+                prms(3) = Helper.CreateHasSettedParameter("TorokuBi", CType(entity.TorokuBi, Date))
+            End If
+            If entity.KoshinBi = Nothing Then
+                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", CType(entity.KoshinBi, Date))
+            End If
             prms(5) = Helper.CreateHasSettedParameter("TorokuUser", CType(entity.TorokuUser, String))
             prms(6) = Helper.CreateHasSettedParameter("KoshinUser", CType(entity.KoshinUser, String))
 
