@@ -425,8 +425,8 @@ Public Class dbaHyoshiToroku_TokkiJikou206
         Dim param As IDataParameter() = {CreateHasSettedParameter("Ichi", entity.Ichi), _
                                          CreateHasSettedParameter("Name", entity.Meisyo), _
                                          CreateHasSettedParameter("DelFlg", entity.DelFlg), _
-                                         CreateHasSettedParameter("TorokuBi", entity.TorokuBi), _
-                                         CreateHasSettedParameter("KoshinBi", entity.KoshinBi), _
+                                         CreateHasSettedParameter("TorokuBi", If(Date.Compare(entity.TorokuBi, Date.MinValue) = 0, CObj(DBNull.Value), CObj(entity.TorokuBi))), _
+                                         CreateHasSettedParameter("KoshinBi", If(Date.Compare(entity.KoshinBi, Date.MinValue) = 0, CObj(DBNull.Value), CObj(entity.KoshinBi))), _
                                          CreateHasSettedParameter("TorokuUser", entity.TorokuUser), _
                                          CreateHasSettedParameter("KoshinUser", entity.KoshinUser)}
         ' The return value is the number of rows inserted.
