@@ -447,7 +447,7 @@ Namespace DBA
                 paramter(1) = MelleRa.DBA.Helper.CreateHasSettedParameter("Name", .Meisyo)
                 paramter(2) = MelleRa.DBA.Helper.CreateHasSettedParameter("DelFlg", .DelFlg)
                 paramter(3) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuBi", .TorokuBi)
-                paramter(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", .KoshinBi)
+                paramter(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", If(.KoshinBi = Nothing, CObj(DBNull.Value), CObj(.KoshinBi)))
                 paramter(5) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuUser", .TorokuUser)
                 paramter(6) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinUser", .KoshinUser)
             End With
