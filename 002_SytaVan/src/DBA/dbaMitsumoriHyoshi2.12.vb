@@ -173,7 +173,7 @@ Namespace DBA
                         .Append(vbTab & "受注承認状態コード = '02' " & vbCrLf)
                     Case Else
                         .Append("And " & vbCrLf)
-                        .Append(vbTab & "見積承認状態コード = '02' OR 受注承認状態コード = '02' " & vbCrLf)
+                        .Append(vbTab & "(見積承認状態コード = '02' OR 受注承認状態コード = '02') " & vbCrLf)
                 End Select
 
                 .Append("Order By            " & vbCrLf)
