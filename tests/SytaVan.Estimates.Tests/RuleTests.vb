@@ -61,6 +61,15 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub SendTimeKeepsItsTimeOfDay()
+        Dim sent = New Date(2024, 5, 1, 14, 30, 15)
+        Dim live = Cover("R7-1")
+        live.SoshinJikan = sent
+        Call New brMitsumoriHyoshi2().RegistData(List(live), List())
+        Assert.Equal(sent, New brMitsumoriHyoshi2().SelectDataEntity("R7-1").SoshinJikan)
+    End Sub
+
+    <Fact>
     Public Sub DeleteFlagHidesAnEstimateUntilItIsRemoved()
         Dim br As New brMitsumoriHyoshi2
         br.RegistData(List(Cover("R4-1"), Cover("R4-2")), List())

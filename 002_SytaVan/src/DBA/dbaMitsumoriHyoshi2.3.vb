@@ -166,7 +166,7 @@ Namespace DBA
                 .JyucyuSyoninJotaiCD = EvmeFen.Converter.ConvNullToString(dataRow("受注承認状態コード"), "")
                 .SoshinTanmatsuNo = EvmeFen.Converter.ConvNullToString(dataRow("送信端末番号"), "")
                 If Not IsDBNull(dataRow("送信日")) Then .SoshinBi = EvmeFen.Converter.ConvDateToString(CDate(dataRow("送信日")), "yyyy/MM/dd", CStr(DateTime.MinValue))
-                If Not IsDBNull(dataRow("送信時間")) Then .SoshinJikan = EvmeFen.Converter.ConvDateToString(CDate(dataRow("送信時間")), "yyyy/MM/dd", CStr(DateTime.MinValue))
+                If Not IsDBNull(dataRow("送信時間")) Then .SoshinJikan = EvmeFen.Converter.ConvDateToString(CDate(dataRow("送信時間")), "yyyy/MM/dd HH:mm:ss", CStr(DateTime.MinValue))
                 .TatemonoNo = EvmeFen.Converter.ConvNullToString(dataRow("建物番号"), "")
                 .TatemonoMei = EvmeFen.Converter.ConvNullToString(dataRow("建物名称"), "")
                 If Not IsDBNull(dataRow("登録日")) Then .TorokuBi = EvmeFen.Converter.ConvDateToString(CDate(dataRow("登録日")), "yyyy/MM/dd", CStr(DateTime.MinValue))
