@@ -64,6 +64,14 @@ Public Class SettingsTests
         Assert.Equal({"2"}, Col(kojiya.SelectListData("帳票"), "Ichi"))
     End Sub
 
+    <Fact>
+    Public Sub J41_NoTerminalGetsNoPrintSettings()
+        Dim hyojun As New brMitsumoriInsatsuHyojunMaster
+        hyojun.RegistData(L(New entityMitsumoriInsatsuHyojunMaster With {.TanmatsuNo = "PC03", .Busu = 1}), L())
+        Assert.Null(hyojun.SelectUserEntity(""))
+        hyojun.DeleteData(L(New entityMitsumoriInsatsuHyojunMaster With {.TanmatsuNo = "PC03"}))
+    End Sub
+
     Private Shared Function Label(item As String, standard As String, shown As String, order As Integer) As entityHyojiMeisyo
         Return New entityHyojiMeisyo With {.SysNo = "1", .DisplayNo = "10", .ControlNo = "grid", .ItemNo = item, .StandardItemName = standard,
             .IndicationItemName = shown, .ColName = "col" & item, .IndicationOrder = order, .IndicationDivision = True, .ColumnWidth = 80, .FontSize = 9D}

@@ -108,8 +108,11 @@ Namespace DBA
 
             '引数格納
             Dim prm As IDataParameter = CreateHasSettedParameter("@TanmatsuNo", strTanmatsuNo)
-            ' Uses the list SQL, so an empty or Nothing strTanmatsuNo returns the first row of the
-            ' whole table by 端末番号 and not Nothing.
+            ' Uses the list SQL, which drops the filter for an empty or Nothing strTanmatsuNo, so
+            ' that case returns Nothing here without querying.
+            If strTanmatsuNo = "" Then
+                Return Nothing
+            End If
             Dim cnt As IDbConnection = GetConnection("1", "外堀", "", ConnectionType.SqlServer)
             Dim cct As CommandType = CommandType.Text
             Dim sql As String = CreateListDataSQL(strTanmatsuNo)
