@@ -107,6 +107,14 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub LinesFlaggedWithoutAnUpdateDate()
+        Dim work As New brMitsumoriKoji
+        work.RegistData(List(New entityMitsumoriKoji With {.MitsumoriNo = "R9-1", .GyoIchi = 1D, .DelFlg = 0}), List(), False)
+        work.RegistData2(List(New entityMitsumoriKoji With {.MitsumoriNo = "R9-1", .DelFlg = 1, .KoshinUser = "PC9"}))
+        Assert.True(CBool(work.SelectListData("R9-1").Rows(0)("削除フラグ")))
+    End Sub
+
+    <Fact>
     Public Sub FailingRegistDataLeavesNoRow()
         Dim br As New brMitsumoriHyoshi2
         Assert.Throws(Of InvalidCastException)(Sub() br.RegistData(List(Cover("R6-1"), "not a cover"), List()))

@@ -726,7 +726,11 @@ Namespace DBA
 
             prm(0) = Helper.CreateHasSettedParameter("MitsumoriNo", entity.MitsumoriNo)
             prm(1) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            prm(2) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Date.MinValue Then
+                prm(2) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                prm(2) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             prm(3) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
             Return Helper.ExecuteNonQuery(tran, CommandType.Text, CreateUpdateSQL2(), prm)
