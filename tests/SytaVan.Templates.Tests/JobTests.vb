@@ -127,6 +127,17 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J18_SpecificationTemplateWithoutDatesReadAndRenamed()
+        Dim kanri As New brMitsumoriShiyoKanri
+        kanri.RegistData(New ArrayList From {New entityMitsumoriShiyoKanri With {.GyoNo = 28, .MeisaiTsunagiKbn = 2801, .PatternMei = "日付なし"}}, New ArrayList)
+        Dim head = kanri.SelectUserEntity("28")
+        head.PatternMei = "日付なし改"
+        kanri.RegistData(New ArrayList, New ArrayList From {head})
+        Assert.Equal("日付なし改", kanri.SelectUserEntity("28").PatternMei)
+        kanri.DeleteData(New ArrayList From {head})
+    End Sub
+
+    <Fact>
     Public Sub J19_InspectionCostPatternsListedByLinePositionUpdatedAndDeleted()
         Dim kanri As New brTenkenKeihiKeisanKanri, lines As New brTenkenKeihiKeisanMeisaiFile
         Dim regular As New entityTenkenKeihikeisanKanri With {.ID = 1901, .Gyoichi = 2, .PatternMei = "定期点検", .HasuKeta = "10", .HasuHoho = "切捨",

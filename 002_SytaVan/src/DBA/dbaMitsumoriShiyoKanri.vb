@@ -107,8 +107,13 @@ Namespace DBA
 				.GyoNo = CInt(Converter.ConvNullToString(dr("行番号"), "0"))
 				.MeisaiTsunagiKbn = CInt(Converter.ConvNullToString(dr("明細つなぎ区分"), "0"))
 				.PatternMei = Converter.ConvNullToString(dr("パターン名称"), "")
-				.TorokuBi = CDate(Converter.ConvNullToString(dr("登録日"), ""))
-				.KoshinBi = CDate(Converter.ConvNullToString(dr("更新日"), ""))
+				' A NULL date column leaves the default Date value, which Insert treats as unset.
+				If IsDBNull(dr("登録日")) = False Then
+					.TorokuBi = CDate(Converter.ConvNullToString(dr("登録日"), ""))
+				End If
+				If IsDBNull(dr("更新日")) = False Then
+					.KoshinBi = CDate(Converter.ConvNullToString(dr("更新日"), ""))
+				End If
 				.TorokuUser = Converter.ConvNullToString(dr("登録ユーザ"), "")
 				.KoshinUser = Converter.ConvNullToString(dr("更新ユーザ"), "")
 
@@ -295,7 +300,11 @@ Namespace DBA
 			params(0) = Helper.CreateHasSettedParameter("@GyoNo", entity.GyoNo)
 			params(1) = Helper.CreateHasSettedParameter("@MeisaiTsunagiKbn", entity.MeisaiTsunagiKbn)
 			params(3) = Helper.CreateHasSettedParameter("@PatternMei", entity.PatternMei)
-			params(4) = Helper.CreateHasSettedParameter("@TorokuBi", entity.TorokuBi)
+			If entity.TorokuBi <> #12:00:00 AM# Then
+				params(4) = Helper.CreateHasSettedParameter("@TorokuBi", entity.TorokuBi)
+			Else
+				params(4) = Helper.CreateHasSettedParameter("@TorokuBi", DBNull.Value)
+			End If
 
 			If entity.KoshinBi <> #12:00:00 AM# Then
 				params(6) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
