@@ -48,6 +48,13 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub PatternNumberingCountsFromZero()
+        Using dba As New SytaVan.DBA.dbaPatternSettei
+            Assert.Equal(0, dba.GetMaxPatternCD())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StatusListHidesFlaggedRowsAndDeleteTakesOnlyFlaggedOnes()
         Dim br As New brJyokyo
         br.RegistData1(New ArrayList From {JobTests.Status("51", "保留", "Black"), JobTests.Status("52", "中止", "Gray", 1)}, New ArrayList)

@@ -596,7 +596,7 @@ Namespace DBA
             'SQL文を作成
             Dim cmd As String = CreateGetMaxPatternCDSQL()
 
-            ds = CInt(ExecuteScalar(con, CommandType.Text, cmd))
+            ds = CInt(ConvNullToString(ExecuteScalar(con, CommandType.Text, cmd), "0"))
 
             Return ds
         End Function
@@ -606,8 +606,8 @@ Namespace DBA
             With sb
 
                 .Append("Select " & vbCrLf)
-                ' On an empty table MAX yields NULL rather than 0, so CInt here receives no
-                ' number.
+                ' On an empty table MAX yields NULL rather than 0, which GetMaxPatternCD turns
+                ' into 0 before CInt.
                 .Append("   MAX(パターンコード) " & vbCrLf)
                 .Append("From " & vbCrLf)
                 .Append("	パターン設定マスタ        " & vbCrLf)
