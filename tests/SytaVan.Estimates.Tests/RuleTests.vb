@@ -70,6 +70,15 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub HistoryCodesLeftUnsetAreSavedAsNoCode()
+        Dim re As New brReMitsumoriHyoshi1
+        re.RegistData(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "R8-1", .KensetsuBukkaRirekiCode = 3D, .SekisanShiryoRirekiCode = 4D}), List())
+        re.RegistData(List(), List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "R8-1", .PaternName = "改訂"}))
+        Dim working = re.SelectDataEntity("R8-1")
+        Assert.Equal({0D, 0D}, {working.KensetsuBukkaRirekiCode, working.SekisanShiryoRirekiCode})
+    End Sub
+
+    <Fact>
     Public Sub DeleteFlagHidesAnEstimateUntilItIsRemoved()
         Dim br As New brMitsumoriHyoshi2
         br.RegistData(List(Cover("R4-1"), Cover("R4-2")), List())

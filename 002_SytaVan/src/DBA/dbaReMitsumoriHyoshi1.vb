@@ -1010,9 +1010,17 @@ Namespace DBA
 
             sqlParams(24) = CreateHasSettedParameter("@YusenBukkaTanka", entity.YusenBukkaTanka)                '優先物価単価
 
-            sqlParams(25) = CreateHasSettedParameter("@KensetsuBukkaRirekiCode", entity.KensetsuBukkaRirekiCode)        '建設物価履歴コード
+            If entity.KensetsuBukkaRirekiCode = Decimal.MinValue Then                                           '建設物価履歴コード
+                sqlParams(25) = CreateHasSettedParameter("@KensetsuBukkaRirekiCode", DBNull.Value)
+            Else
+                sqlParams(25) = CreateHasSettedParameter("@KensetsuBukkaRirekiCode", entity.KensetsuBukkaRirekiCode)
+            End If
 
-            sqlParams(26) = CreateHasSettedParameter("@SekisanShiryoRirekiCode", entity.SekisanShiryoRirekiCode)        '積算資料履歴コード
+            If entity.SekisanShiryoRirekiCode = Decimal.MinValue Then                                           '積算資料履歴コード
+                sqlParams(26) = CreateHasSettedParameter("@SekisanShiryoRirekiCode", DBNull.Value)
+            Else
+                sqlParams(26) = CreateHasSettedParameter("@SekisanShiryoRirekiCode", entity.SekisanShiryoRirekiCode)
+            End If
 
             sqlParams(27) = CreateHasSettedParameter("@KosyuNoJido", entity.KosyuNoJido)        '工種番号自動
 
