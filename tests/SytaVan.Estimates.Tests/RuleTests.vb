@@ -67,6 +67,10 @@ Public Class RuleTests
         live.SoshinJikan = sent
         Call New brMitsumoriHyoshi2().RegistData(List(live), List())
         Assert.Equal(sent, New brMitsumoriHyoshi2().SelectDataEntity("R7-1").SoshinJikan)
+        Dim working = Cover("R7-R1")
+        working.SoshinJikan = sent
+        Call New brReMitsumoriHyoshi2().RegistData(List(working), List())
+        Assert.Equal(sent, New brReMitsumoriHyoshi2().SelectDataEntity("R7-R1").SoshinJikan)
     End Sub
 
     <Fact>

@@ -181,7 +181,7 @@ Partial Public Class dbaReMitsumoriHyoshi2
                 .SoshinBi = Converter.ConvDateToString(dr("送信日"), "yyyy/MM/dd", DateTime.MinValue)
             End If
             If Not IsDBNull(dr("送信時間")) Then
-                .SoshinJikan = Converter.ConvDateToString(dr("送信時間"), "yyyy/MM/dd", DateTime.MinValue)
+                .SoshinJikan = Converter.ConvDateToString(dr("送信時間"), "yyyy/MM/dd HH:mm:ss", DateTime.MinValue)
             End If
             .TatemonoNo = Converter.ConvNullToString(dr("建物番号"), "")
             .TatemonoMei = Converter.ConvNullToString(dr("建物名称"), "")
