@@ -158,8 +158,8 @@ Namespace DBA
             With strSQL
 
 
-                ' A column in several indexes produces several joined rows from sys.index_columns.
-                ' DISTINCT collapses those that come out identical.
+                ' Only the primary key's index is joined from sys.index_columns, so a column in
+                ' other indexes as well still gives one row.
                 .Append("SELECT DISTINCT b.name AS Table名, a.name AS カラム名, c.name AS データ型, a.column_id AS カラム順, a.max_length AS データ長, a.precision, a.scale,  " + vbCrLf)
                 .Append("       CASE WHEN a.is_nullable = 0 THEN 'Null不可' ELSE 'NUll可' END AS [NULL], CASE WHEN a.is_identity = 0 THEN '×' ELSE '○' END AS オートナンバー, " + vbCrLf)
                 ' default_object_id is 0 when the column has no default. Otherwise the text comes
@@ -168,14 +168,13 @@ Namespace DBA
                 .Append("       e.is_primary_key = 1 THEN 'PK' ELSE '×' END AS 'PK' " + vbCrLf)
                 .Append("FROM   sys.columns AS a LEFT OUTER JOIN " + vbCrLf)
                 .Append("       sys.objects AS b ON a.object_id = b.object_id LEFT OUTER JOIN " + vbCrLf)
-                .Append("       sys.types AS c ON a.system_type_id = c.system_type_id LEFT OUTER JOIN " + vbCrLf)
+                .Append("       sys.types AS c ON a.user_type_id = c.user_type_id LEFT OUTER JOIN " + vbCrLf)
                 .Append("       sys.default_constraints AS d ON a.default_object_id = d.object_id LEFT OUTER JOIN " + vbCrLf)
                 .Append("       sys.indexes AS e ON a.object_id = e.object_id AND e.is_primary_key = 1 LEFT OUTER JOIN " + vbCrLf)
-                .Append("       sys.index_columns AS f ON a.object_id = f.object_id AND a.column_id = f.column_id " + vbCrLf)
-                ' sysname shares its system_type_id with nvarchar, so the join on system_type_id
-                ' alone would report every nvarchar column twice. Excluding 'sysname' leaves one
-                ' type name per column.
-                .Append("WHERE    (b.type = 'U') AND (c.name <> 'sysname') AND (b.name = @TableName) " + vbCrLf)
+                .Append("       sys.index_columns AS f ON a.object_id = f.object_id AND a.column_id = f.column_id AND f.index_id = e.index_id " + vbCrLf)
+                ' Several types can share one system_type_id (sysname and nvarchar, for example),
+                ' so the join uses user_type_id, which gives exactly one type name per column.
+                .Append("WHERE    (b.type = 'U') AND (b.name = @TableName) " + vbCrLf)
                 .Append("ORDER BY Table名, カラム順 " + vbCrLf)
 
             End With
