@@ -128,6 +128,13 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub DetailCodeKeepsItsLeadingZeros()
+        Dim work As New brMitsumoriKoji
+        work.RegistData(List(New entityMitsumoriKoji With {.MitsumoriNo = "R10-1", .GyoIchi = 1D, .MeisaiCode = "007", .DelFlg = 0}), List(), False)
+        Assert.Equal("007", work.SelectUserEntity("R10-1", "1", "007").MeisaiCode)
+    End Sub
+
+    <Fact>
     Public Sub FailingRegistDataLeavesNoRow()
         Dim br As New brMitsumoriHyoshi2
         Assert.Throws(Of InvalidCastException)(Sub() br.RegistData(List(Cover("R6-1"), "not a cover"), List()))

@@ -12,7 +12,7 @@ Public Class entityMitsumoriKoji
     Private _GyoIchi As Decimal = Nothing
     Private _KojiCode As String = String.Empty
     Private _KojiName As String = String.Empty
-    Private _MeisaiCode As Integer = Nothing
+    Private _MeisaiCode As String = "0"
     Private _MitsumoriTanka As Decimal = Nothing
     ''' <summary>
     ''' Not derived from MitsumoriTanka and Suryo. With a unit price of 1,500 and a quantity of 3,
