@@ -5,10 +5,9 @@ Public Class entityPasswordKanriMG
     Public Property ID As String = ""
     Public Property Name As String = ""
 
-    Private _KanriFlg As String = ""
+    Private _KanriFlg As String = "False"
     ''' <summary>
-    ''' Kept as the text "True" or "False". Reading before any set throws, because CBool("") is an
-    ''' InvalidCastException.
+    ''' Kept as the text "True" or "False". Reading before any set returns False.
     ''' </summary>
     Public Property KanriFlg As Boolean
         Get
