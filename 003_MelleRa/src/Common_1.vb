@@ -35,11 +35,10 @@ Public Class MakingConnection2
             ' key yields the empty default.
             Dim sb As New System.Text.StringBuilder(256)
             Dim readDt As String = String.Empty
-            ' Takes the first three characters of the working directory as the drive root. For
-            ' example, "C:\Apps\Bin" gives "C:\", so the ini path becomes
-            ' "C:\ProgramData\ExampleSystems\...". The working directory must start with a
-            ' drive letter for this path to be right.
-            readDt = Microsoft.VisualBasic.Mid(System.IO.Directory.GetCurrentDirectory, 1, 3)
+            ' Takes the root of the common application data folder as the drive root. For
+            ' example, "C:\ProgramData" gives "C:\", so the ini path becomes
+            ' "C:\ProgramData\ExampleSystems\...".
+            readDt = System.IO.Path.GetPathRoot(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData))
             Select Case SystemNo
                 Case "0"
                     GetPrivateProfileString("Reg", "kihon_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kihon_reg.ini")
@@ -107,9 +106,9 @@ Public Class MakingConnection2
                     DB2 = sb.ToString
                     DB = DBName
             End Select
-            ' If server, login or password is empty, the code falls through to the configured
-            ' connection strings below.
-            If ServerName2 = String.Empty Or DB1 = String.Empty Or DB2 = String.Empty Then
+            ' If server, login or password is empty, or the NICE database name is empty, the code
+            ' falls through to the configured connection strings below.
+            If ServerName2 = String.Empty Or DB1 = String.Empty Or DB2 = String.Empty Or (SystemNo = "NICE" And DB = String.Empty) Then
                 blnRet = False
             Else
                 ComboText = "Data Source=" & ServerName2 & ";User ID=" & DB1 & ";Password=" & DB2 & ";Connection Timeout=60;"
@@ -186,7 +185,7 @@ Public Class MakingConnection2
                     ComboText = "Data Source=" & ServerName2 & ";User ID=" & DB1 & ";Password=" & DB2 & ";Connection Timeout=60;"
                     blnRet = True
                 End If
-                Reg.Close()
+                If Reg IsNot Nothing Then Reg.Close()
             Catch ex As Exception
                 blnRet = False
             End Try
@@ -333,7 +332,7 @@ Public Class Utility
         If (rowArray.Length <> 0) Then
             DR = rowArray(0)
             ' Assigning a DBNull value to a String throws InvalidCastException.
-            strWKData = DR("値")
+            If Not IsDBNull(DR("値")) Then strWKData = DR("値")
         End If
 
         Return strWKData

@@ -67,6 +67,15 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub M6_EmptyValueOfTheNamedItem()
+        Dim dt As New DataTable
+        dt.Columns.Add("項目名")
+        dt.Columns.Add("値")
+        dt.Rows.Add("終了日", DBNull.Value)
+        Assert.Equal("", Utility.GetConditionData(dt, "終了日"))
+    End Sub
+
+    <Fact>
     Public Sub M7_AppSettings()
         Assert.Equal("Data Source=127.0.0.1,1;Initial Catalog=外堀;", ConfigSettings.ConnectString("acSotobori"))
         Assert.Equal("templates/sample.xls", ConfigSettings.Sample_TemplatePath)

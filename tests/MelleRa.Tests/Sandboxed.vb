@@ -26,14 +26,14 @@ Public MustInherit Class Sandboxed
         Next
     End Sub
 
-    ''' <summary>The folder MakingConnection2's ini branch reads: the working folder's first three characters, then ProgramData\ExampleSystems.</summary>
+    ''' <summary>The folder MakingConnection2's ini branch reads: the root of CommonApplicationData ("/" on Mono), then ProgramData\ExampleSystems.</summary>
     Protected Shared Function IniFolder() As String
-        Return Mid(Directory.GetCurrentDirectory(), 1, 3) & "ProgramData/ExampleSystems"
+        Return Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)) & "ProgramData/ExampleSystems"
     End Function
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Directory.SetCurrentDirectory(oldDirectory)
-        Dim ini = Mid(Temp, 1, 3) & "ProgramData"
+        Dim ini = Path.GetDirectoryName(IniFolder())
         If Directory.Exists(ini) Then Directory.Delete(ini, True)
         Directory.Delete(Temp, True)
     End Sub
