@@ -10,12 +10,13 @@ Public Class Authority
     Using cont As New System.DirectoryServices.AccountManagement.PrincipalContext( _
         System.DirectoryServices.AccountManagement.ContextType.Machine)
 
-      Dim [user] As System.DirectoryServices.AccountManagement.UserPrincipal = System.DirectoryServices.AccountManagement.UserPrincipal.Current
-      Dim adminGroup As System.DirectoryServices.AccountManagement.GroupPrincipal = _
+      Using [user] As System.DirectoryServices.AccountManagement.UserPrincipal = System.DirectoryServices.AccountManagement.UserPrincipal.Current, _
+          adminGroup As System.DirectoryServices.AccountManagement.GroupPrincipal = _
           System.DirectoryServices.AccountManagement.GroupPrincipal.FindByIdentity(cont, _
           "S-1-5-32-544") '管理グループのSID
 
-      Return [user].IsMemberOf(adminGroup)
+        Return [user].IsMemberOf(adminGroup)
+      End Using
 
     End Using
   End Function

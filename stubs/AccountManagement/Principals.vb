@@ -25,6 +25,7 @@ Public Class PrincipalContext
 End Class
 
 Public MustInherit Class Principal
+    Implements IDisposable
 
     Friend Const AdministratorsSid As String = "S-1-5-32-544"
     Private Shared ReadOnly AdministratorsGroups As String() = {"sudo", "wheel", "admin", "root"}
@@ -49,6 +50,9 @@ Public MustInherit Class Principal
         Dim names = Entries("/etc/group").Select(Function(f) f(0)).ToList()
         Return AdministratorsGroups.FirstOrDefault(Function(n) names.Contains(n))
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
 End Class
 
 Public Class UserPrincipal
