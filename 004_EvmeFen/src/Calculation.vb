@@ -34,9 +34,13 @@ Public Class Calculation
         Dim cd As Double = Math.Pow(10, Digit)
 
         If val > 0 Then
-            Return Math.Ceiling(val * cd) / cd
+            Dim c As Double = Math.Ceiling(val * cd)
+            If (c - 1) / cd >= val Then c -= 1
+            Return c / cd
         Else
-            Return Math.Floor(val * cd) / cd
+            Dim f As Double = Math.Floor(val * cd)
+            If (f + 1) / cd <= val Then f += 1
+            Return f / cd
         End If
     End Function
 

@@ -18,6 +18,11 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub RoundUpKeepsAValueThatHasNoMoreDigits()
+        Assert.Equal({1.1, -1.1}, {Calculation.RoundUp(1.1, 2), Calculation.RoundUp(-1.1, 2)})
+    End Sub
+
+    <Fact>
     Public Sub ByteLengthsOfFullWidthText()
         ' Shift_JIS: full-width characters are 2 bytes, half-width katakana 1.
         Assert.True(LogicalCheck.isByteSize("あいう", 6))
