@@ -184,7 +184,7 @@ Public Class Converter
         ' Example: "1:30" gives 1 + 30 / 60 = 1.5 hours.
         If intMinute > 0 Then intMinute = intMinute / 60    '60分を1時間にする
 
-        dblReturn = intHour + intMinute
+        dblReturn = intHour + intMinute + (intSecond / 3600)
 
         Return dblReturn
     End Function
@@ -385,6 +385,7 @@ Public Class Converter
         Dim intTotalByte As Integer = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(strMoji)
         ' A length of 0, or one past the end, means the whole string.
         If (intByte = 0) OrElse (intByte > intTotalByte) Then intByte = intTotalByte
+        intCheckByte = intByte
 
         Dim intCutByte As Integer
         Dim e As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift-JIS")
@@ -406,8 +407,8 @@ Public Class Converter
             '末尾が全角文字の場合
             Return str.Substring(0, str.Length - 1)
         Else
-            ' Replace removes every "・" in the result, including any that were in the input.
-            Return Replace(str, "・", "")
+            ' The cut ends on a whole character, so the result is returned as it is.
+            Return str
         End If
     End Function
     ''' <summary>

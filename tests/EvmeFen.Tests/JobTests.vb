@@ -17,6 +17,12 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub E1_ByteCutOnWholeCharactersKeepsThemAll()
+        Assert.Equal("A", Converter.CutByte("AB", 1))
+        Assert.Equal("a・", Converter.CutByte("a・b", 3))
+    End Sub
+
+    <Fact>
     Public Sub E2_StringsCutByShiftJisBytesAndCsvFields()
         Assert.Equal("あい", FixedLength.MidB("abあいう", 3, 4))
         Assert.Equal({"a", "b,c", ""}, UI.GetCsvString.SplitCSVString("a,""b,c"","))
