@@ -120,9 +120,9 @@ Public Class FormatString
             Return String.Empty
         End If
 
-        ' Only text of exactly 6 characters is reformatted. CInt drops the leading zero of the
-        ' month, so "04" becomes " 4".
-        If DateString.Length = 6 Then
+        ' Only text of exactly 6 characters whose last two are numeric is reformatted. CInt drops
+        ' the leading zero of the month, so "04" becomes " 4".
+        If DateString.Length = 6 AndAlso IsNumeric(str.Substring(4, 2)) Then
             str = str.Substring(0, 4) & "年" & CInt(str.Substring(4, 2)).ToString().PadLeft(2, " "c) & "月"
         End If
 
