@@ -30,6 +30,7 @@ Public Class GetFontHeight
 
         fnt.Dispose()
         g.Dispose()
+        bmp.Dispose()
 
         Return HEIGHT
 
