@@ -60,8 +60,8 @@ Public Class GetInstallPath
             ' the NullReferenceException that follows is caught and returns the current directory.
             regMS = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strKey)
             strReg = CStr(regMS.GetValue(strValueName))
-            strRegLen = strReg.Length
             regMS.Close()
+            strRegLen = strReg.Length
 
             If Not strRegLen = 0 Then
                 ' The last character is dropped, on the basis that the stored path ends in a
