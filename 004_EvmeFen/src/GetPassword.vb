@@ -41,7 +41,7 @@ Public Class GetPassword
         Dim nonAlphaNumericCharacters As Char() = "!@@$%^^*()_-+=[{]};:>|./?".ToCharArray()
 
         ' Use Crypto service to get random bytes - these are very likely to be printable chars  
-        Dim provider As New System.Security.Cryptography.RNGCryptoServiceProvider()
+        Using provider As New System.Security.Cryptography.RNGCryptoServiceProvider()
 
         ' Get random data  
         provider.GetBytes(iRndBuffer)
@@ -82,6 +82,7 @@ Public Class GetPassword
                 localizedTextCharacters(iRndPos) = nonAlphaNumericCharacters(CInt(BitConverter.ToUInt32(rndBytes, 0) Mod CUInt(nonAlphaNumericCharacters.Length)))
             Next
         End If
+        End Using
 
         ' Set the return value  
         strReturn = New String(localizedTextCharacters)
