@@ -64,11 +64,11 @@ Public Class GetRegistValue
             'レジストリを開く
             regkey = Registry.LocalMachine.OpenSubKey(strName)
             ' If the key is missing, regkey is Nothing and the NullReferenceException below
-            ' returns "". A missing value converts to "" and also returns "". Other
-            ' exceptions, such as access errors, are not caught.
+            ' returns "". A missing value gives Nothing, whose Length throws once the key is
+            ' closed, and also returns "". Other exceptions, such as access errors, are not caught.
             strValueDate = CStr(regkey.GetValue(strValueName)) 'キーに格納された値を取得
-            iLenght = strValueDate.Length 'データの長さを取得
             regkey.Close()
+            iLenght = strValueDate.Length 'データの長さを取得
 
             If iLenght = 0 Then
                 Return ""
