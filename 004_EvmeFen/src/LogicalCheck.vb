@@ -40,7 +40,7 @@ Public Class LogicalCheck
         Dim i As Integer
         For i = 0 To strParam.GetUpperBound(0)
             '長さゼロの文字列が含まれていたら中断
-            If strParam(i).Trim().Length = 0 Then
+            If strParam(i) Is Nothing OrElse strParam(i).Trim().Length = 0 Then
                 index = i
                 Exit For
             End If
@@ -121,7 +121,11 @@ Public Class LogicalCheck
         If lstrCheckTarget.Length = 0 Then Return NumberCheckResult.isNormal
 
         ' A point needs digits on both sides, so "1." and ".5" give NotNumber.
-        lstrPattern = "^-?([0-9][0-9]*(\.[0-9][0-9]*)?)$" 'マイナス記号がついても可
+        If ablnMinusFlg = False Then
+            lstrPattern = "^([0-9][0-9]*(\.[0-9][0-9]*)?)$" '数字
+        Else
+            lstrPattern = "^-?([0-9][0-9]*(\.[0-9][0-9]*)?)$" 'マイナス記号がついても可
+        End If
         lregex = New Regex(lstrPattern)
         If lregex.IsMatch(lstrCheckTarget) = False Then
             Return NumberCheckResult.NotNumber
@@ -298,7 +302,7 @@ Public Class LogicalCheck
 
         If IsNumeric(astr) Then
             Dim lintYear As Integer
-            lintYear = Integer.Parse(astr)
+            If Not Integer.TryParse(astr, lintYear) Then Return False
             '1900~2999年の範囲内であれば西暦とする
             If lintYear >= 1900 And lintYear <= 2999 Then
                 ' The range is inclusive: 1900 and 2999 pass, 1899 and 3000 do not.

@@ -48,6 +48,12 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub E3_MinusDecimalPassesOnlyWhenAllowed()
+        Assert.Equal(LogicalCheck.NumberCheckResult.NotNumber, LogicalCheck.isDecimalString("-1.5", 2, 1))
+        Assert.Equal(LogicalCheck.NumberCheckResult.isNormal, LogicalCheck.isDecimalString("-1.5", 2, 1, True))
+    End Sub
+
+    <Fact>
     Public Sub E4_TaxOnTopAndIncludedAndRounding()
         Assert.Equal(80D, TaxCalculation.Calculation(1000D, 0.08D, "0"))          ' 外税
         Assert.Equal(80D, TaxCalculation.Calculation(1080D, 0.08D, "1"))          ' 内税
