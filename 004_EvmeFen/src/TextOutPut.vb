@@ -73,10 +73,11 @@ Public Class TextOutPut
             Dim strNewFilePath As String = ""
             If System.IO.File.Exists(strFilePath) Then
                 Dim cFileInfo As New System.IO.FileInfo(strFilePath)
-                ' The Double quotient is rounded to a Long, so rollover starts above 100.5 MB:
-                ' 100,500,000 bytes rounds to 100 and stays, while 100,500,001 rounds to 101.
+                ' The Double quotient is rounded to a Long, so with the default limit of 100
+                ' rollover starts above 100.5 MB: 100,500,000 bytes rounds to 100 and stays, while
+                ' 100,500,001 rounds to 101.
                 Dim intMB As Long = cFileInfo.Length / 1000000
-                If intMB > 100 Then
+                If intMB > decMaxMB Then
                     Dim strFileDir As String = System.IO.Path.GetDirectoryName(strFilePath)
                     Dim strFileName As String = System.IO.Path.GetFileNameWithoutExtension(strFilePath)
                     Dim strExt As String = System.IO.Path.GetExtension(strFilePath)
@@ -87,7 +88,7 @@ Public Class TextOutPut
                         If System.IO.File.Exists(strPath) Then
                             Dim cFileInfo2 As New System.IO.FileInfo(strPath)
                             Dim intMB2 As Long = cFileInfo2.Length / 1000000
-                            If intMB2 > 100 Then
+                            If intMB2 > decMaxMB Then
                                 Continue For
                             Else
                                 strNewFilePath = strPath
