@@ -176,6 +176,17 @@ Public Class JobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub E12_ComboSelectedByItsText()
+        Using form As New Form()
+            Dim combo As New ComboBox()
+            form.Controls.Add(combo)
+            UI.DropDownListManager.CreateWeatherComboList(combo)
+            UI.DropDownListManager.SetSelectedDropDownListIndex(combo, "雨", True)
+            Assert.Equal("3", combo.SelectedValue)
+        End Using
+    End Sub
+
     Private Shared Function ReadShared(file As String) As String
         Using reader As New StreamReader(New FileStream(file, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             Return reader.ReadToEnd()

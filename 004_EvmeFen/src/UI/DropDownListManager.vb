@@ -22,12 +22,12 @@ Public Class DropDownListManager
 
     Public Shared Sub SetSelectedDropDownListIndex(ByRef ddl As ComboBox, ByVal Value As String, _
                                                    Optional ByVal TextMaching As Boolean = False)
-        ' IndexOf gives -1 when no item matches, which clears the selection.
+        ' FindStringExact gives -1 when no item matches, which clears the selection.
         If TextMaching Then
 
             'コンボボックス - TextMatching する場合
             'テキストマッチング
-            ddl.SelectedIndex = ddl.Items.IndexOf(Value)
+            ddl.SelectedIndex = ddl.FindStringExact(Value)
 
         Else
 
