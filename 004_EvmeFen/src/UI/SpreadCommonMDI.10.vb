@@ -52,8 +52,7 @@ Partial Public Class SpreadCommonMDI
             ' The range covers every column and every row, so at most one cell keeps an outline
             ' after each move. The cost grows with rows times columns on every call.
             SpreadCommonMDI.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
-            ' The row tested is the old row. The border goes on the new cell.
-            If intRow < .ActiveSheet.RowCount Then 'Check First Time or New Row
+            If intNewRow < .ActiveSheet.RowCount Then 'Check First Time or New Row
                 .ActiveSheet.Cells(intNewRow, intNewColumn).Border = mBorder
             End If
         End With
@@ -76,7 +75,7 @@ Partial Public Class SpreadCommonMDI
             ' Every row border is cleared before the new one is set, so only one row is ever
             ' underlined.
             ClearRowBorderLine(spd, 0, .ActiveSheet.RowCount - 1)
-            If intRow < .ActiveSheet.RowCount Then 'Check First Time or New Row
+            If intNewRow < .ActiveSheet.RowCount Then 'Check First Time or New Row
                 .ActiveSheet.Rows(intNewRow).Border = mBorder
             End If
         End With
@@ -287,7 +286,7 @@ Partial Public Class SpreadCommonMDI
         '//Set Checkbox Column
         With col
             .CellType = _cbCellType
-
+            .Width = colWidth
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
             .Locked = isLocked
@@ -310,6 +309,7 @@ Partial Public Class SpreadCommonMDI
         '//Set Checkbox Column
         With col
             .CellType = _cbCellType
+            If useWidth Then .Width = colWidth
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
             .Locked = isLocked
@@ -521,6 +521,7 @@ Partial Public Class SpreadCommonMDI
 
         With fpColumn
             .CellType = fpCellType
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
@@ -588,6 +589,7 @@ Partial Public Class SpreadCommonMDI
 
         With fpColumn
             .CellType = fpCellType
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
@@ -630,6 +632,7 @@ Partial Public Class SpreadCommonMDI
 
         With fpColumn
             .CellType = fpCellType
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
@@ -668,6 +671,7 @@ Partial Public Class SpreadCommonMDI
 
         With fpColumn
             .CellType = fpCellType
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
