@@ -153,8 +153,10 @@ Partial Public Class SpreadCommonMDI
 
 
                 '行 ロウ  Row Header
-                .RowHeader.Cells.Get(0, 0).Value = "開始"
-                .RowHeader.Cells.Get(1, 0).Value = "終了"
+                If isSetClearRowCount = False Then
+                    .RowHeader.Cells.Get(0, 0).Value = "開始"
+                    .RowHeader.Cells.Get(1, 0).Value = "終了"
+                End If
 
                 'スプレッド列ヘッダー部の設定
 
