@@ -97,6 +97,14 @@ Public Class GridRuleTests
     End Sub
 
     <Fact>
+    Public Sub EditModeStaysOffOnACellWithNoCellType()
+        Dim spd = GridJobTests.Grid("FpSpread1", 2, 2)
+        GridJobTests.Click(spd, 0, 0)
+        UI.SpreadCommonMDIG.SpreadEditSettings(spd)
+        Assert.False(spd.EditModePermanent)
+    End Sub
+
+    <Fact>
     Public Sub InitialWidthsSavedAgainAfterADeleteComeBack()
         Const File = "InitColumnSetting.xml"
         Dim spd = GridJobTests.Grid("FpSpread1", 1, 2)

@@ -83,6 +83,7 @@ Partial Public Class SpreadCommonMDIG
         .Font = New Font("MS Gothic", CSng(FontSize))
       End If
       .BackColor = Color.FromKnownColor(CellColor)
+      .Width = colWidth
     End With
 
   End Sub
@@ -239,7 +240,7 @@ Partial Public Class SpreadCommonMDIG
           End If
         End If
       Else
-        strCell = .Columns(intSpr1Col).CellType.ToString
+        If IsNothing(.Columns(intSpr1Col).CellType) = False Then strCell = .Columns(intSpr1Col).CellType.ToString
         If TypeOf .Columns(intSpr1Col).CellType Is TextCellType Then
           If .Columns(intSpr1Col).Locked = False Then
             ' 入力モードスタート
