@@ -100,7 +100,7 @@ Namespace UI
                     im2.Put(New Keystroke(Keys.PageUp, Keys.None), SpreadActions.None)
                     im2.Put(New Keystroke(Keys.PageDown, Keys.None), SpreadActions.None)
 
-                    im.Put(New Keystroke(Keys.Enter, Keys.None), SpreadActions.None)
+                    im2.Put(New Keystroke(Keys.Enter, Keys.None), SpreadActions.None)
 
 
                 End If
