@@ -130,6 +130,15 @@ Public Class GridRuleTests
         Assert.Equal({Nothing, Nothing}, Column(spd, 1))
     End Sub
 
+    <Fact>
+    Public Sub OutlineMovesToTheNewCellWhenTheRowLeftWasRemoved()
+        Dim spd = GridJobTests.Grid("FpSpread1", 3, 2)
+        spd.ActiveSheet.RemoveRows(2, 1)
+        UI.SpreadCommonMDIG.SetBorderLeaveCell(spd, 2, 1, 1, 1)
+        Dim outline = Assert.IsType(Of FarPoint.Win.LineBorder)(spd.ActiveSheet.Cells(1, 1).Border)
+        Assert.Equal(Color.Orange, outline.Color)
+    End Sub
+
     Private Enum Columns
         Code = 0
         Name = 1

@@ -75,7 +75,7 @@ Partial Public Class SpreadCommonMDIG
             ' Every cell border on the sheet is reset first, so at most one cell keeps the orange
             ' outline.
             SpreadCommonMDIG.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
-            If intRow < .ActiveSheet.RowCount Then
+            If intNewRow < .ActiveSheet.RowCount Then
                 .ActiveSheet.Cells(intNewRow, intNewColumn).Border = borderCell
             End If
         End With
@@ -98,7 +98,7 @@ Partial Public Class SpreadCommonMDIG
         With spd
             ' All row borders are reset first, so only the new row keeps a line.
             Call SpreadCommonMDI.ClearRowBorderLine(spd, 0, .ActiveSheet.RowCount - 1)
-            If intRow < .ActiveSheet.RowCount Then
+            If intNewRow < .ActiveSheet.RowCount Then
                 .ActiveSheet.Rows(intNewRow).Border = borderCell
             End If
         End With
@@ -367,6 +367,7 @@ Partial Public Class SpreadCommonMDIG
         With col
             ' The empty true and false texts by default leave the box with no caption.
             .CellType = cty
+            .Width = colWidth
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
             .Locked = isLocked
@@ -387,6 +388,7 @@ Partial Public Class SpreadCommonMDIG
 
         With col
             .CellType = cty
+            If useWidth Then .Width = colWidth
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
             .Locked = isLocked
@@ -653,6 +655,7 @@ Partial Public Class SpreadCommonMDIG
 
         With fpColumn
             .CellType = c
+            .Width = colWidth
 
             .Locked = isLocked
             .HorizontalAlignment = HAlign
@@ -695,6 +698,7 @@ Partial Public Class SpreadCommonMDIG
 
         With fpColumn
             .CellType = c
+            .Width = colWidth
 
             .Locked = isLocked
             .HorizontalAlignment = HAlign
@@ -770,6 +774,7 @@ Partial Public Class SpreadCommonMDIG
 
         With fpColumn
             .CellType = c
+            .Width = colWidth
 
             .Locked = isLocked
             .HorizontalAlignment = HAlign
@@ -823,6 +828,7 @@ Partial Public Class SpreadCommonMDIG
 
         With fpColumn
             .CellType = c
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
