@@ -365,7 +365,7 @@ Public Class SpreadCommonNew
         Dim Border1 As LineBorder = New LineBorder(Color.Orange, 2)
         With spd
             SpreadCommonNew.ClearCellBorderLine(spd, 0, 0, .ActiveSheet.ColumnCount - 1, .ActiveSheet.RowCount - 1)
-            If intRow < .ActiveSheet.RowCount Then
+            If intNewRow < .ActiveSheet.RowCount Then
                 .ActiveSheet.Cells(intNewRow, intNewColumn).Border = Border1
             End If
         End With
