@@ -82,6 +82,7 @@ Namespace UI
                             .ExcelMode = False
                         Else
                             Dim strValue As String = Converter.ConvNullToString(RegistryRoot.GetValue(""), "")
+                            RegistryRoot.Close()
 
                             ' Only a non-empty default value of the .xls key counts as registered.
                             If strValue <> "" Then
@@ -160,6 +161,7 @@ Namespace UI
                             .ExcelMode = False
                         Else
                             Dim strValue As String = Converter.ConvNullToString(RegistryRoot.GetValue(""), "")
+                            RegistryRoot.Close()
 
                             If strValue <> "" Then
                                 .ExcelMode = True
