@@ -10,8 +10,8 @@ Public Class fraction
     ''' <param name="iDigits">結果の小数点以下の有効桁数。</param>
     ''' <returns>dValue を 0 から離れる方向に丸めた数値。</returns>
     ''' <remarks>
-    ''' Math.Floor を使用し正の数を切り上げる
-    ''' Math.Ceiling を使用し負の数を切り上げる
+    ''' Math.Ceiling を使用し正の数を切り上げる
+    ''' Math.Floor を使用し負の数を切り上げる
     ''' </remarks>
     Public Shared Function ToUpAdjust(ByVal dValue As Double, _
                                       ByVal iDigits As Integer) As Double
@@ -20,11 +20,11 @@ Public Class fraction
         ' Example: iDigits 1 gives dc = 10.
         dc = Math.Pow(10, iDigits)
         If dValue > 0 Then
-            ' Only a remainder of at least 0.1 of the last digit raises the value. 1.05 gives 10.5
-            ' + 0.9, floored to 11, which is 1.1. 1.001 gives 10.91, floored to 10, which is 1.0.
-            Return Math.Floor(dValue * dc + 0.9) / dc
+            ' Any remainder past the last digit raises the value. 1.05 gives 10.5, raised
+            ' to 11, which is 1.1. 1.001 gives 10.01, raised to 11, which is 1.1.
+            Return Math.Ceiling(CDec(dValue * dc)) / dc
         Else
-            Return Math.Ceiling(dValue * dc - 0.9) / dc
+            Return Math.Floor(CDec(dValue * dc)) / dc
         End If
 
     End Function

@@ -23,6 +23,11 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub FractionRoundsUpAnyRemainderPastTheDigit()
+        Assert.Equal({1.1, 1.1, -1.1}, {fraction.ToUpAdjust(1.001, 1), fraction.ToUpAdjust(1.1, 2), fraction.ToUpAdjust(-1.001, 1)})
+    End Sub
+
+    <Fact>
     Public Sub ByteLengthsOfFullWidthText()
         ' Shift_JIS: full-width characters are 2 bytes, half-width katakana 1.
         Assert.True(LogicalCheck.isByteSize("あいう", 6))
