@@ -373,8 +373,13 @@ Public Class dbaCommentMaster
         args(3) = Helper.CreateHasSettedParameter("TorokuBi" _
                                                     , entity.TorokuBi)
 
-        args(4) = Helper.CreateHasSettedParameter("KoshinBi" _
-                                                    , entity.KoshinBi)
+        If entity.KoshinBi = Date.MinValue Then
+            args(4) = Helper.CreateHasSettedParameter("KoshinBi" _
+                                                        , DBNull.Value)
+        Else
+            args(4) = Helper.CreateHasSettedParameter("KoshinBi" _
+                                                        , entity.KoshinBi)
+        End If
 
         args(5) = Helper.CreateHasSettedParameter("TorokuUser" _
                                                     , entity.TorokuUser)
