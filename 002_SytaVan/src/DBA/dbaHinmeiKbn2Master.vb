@@ -483,10 +483,13 @@ Namespace DBA
             iParam(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
             iParam(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             iParam(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            ' Both dates are passed exactly as they are in the entity. Unlike Update, there is no
-            ' conversion of a default date to NULL here.
+            ' As in Update, an update date left at its default is written as NULL.
             iParam(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            iParam(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = CDate(Nothing) Then
+                iParam(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                iParam(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             iParam(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             iParam(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
