@@ -367,10 +367,14 @@ NoData:
         pParam(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
         pParam(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         pParam(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-        ' Unlike in Update, the registration and update dates are passed as they are, without
-        ' converting an unset value to NULL.
+        ' The registration date is passed as it is; as in Update, an unset update date is written
+        ' as NULL.
         pParam(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        pParam(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            pParam(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            pParam(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         pParam(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         pParam(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
         Return Helper.ExecuteNonQuery(tran, CommandType.Text, CreateInsertSQL, pParam)
