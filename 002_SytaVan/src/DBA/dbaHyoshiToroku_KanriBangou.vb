@@ -322,7 +322,11 @@ Public Class dbaHyoshiToroku_KanriBangou
     param(1) = MelleRa.DBA.Helper.CreateHasSettedParameter("Name", entity.Meisyo)
     param(2) = MelleRa.DBA.Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
     param(3) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-    param(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+    If entity.KoshinBi = Nothing Then
+        param(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+    Else
+        param(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+    End If
     param(5) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
     param(6) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
     Return MelleRa.DBA.Helper.ExecuteNonQuery(tran, CommandType.Text, CreateInsertSQL(), param)
