@@ -375,7 +375,11 @@ Namespace DBA
             p(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             p(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
             p(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            p(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = DateTime.MinValue Then
+                p(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                p(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             p(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             p(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
