@@ -333,7 +333,11 @@ Namespace DBA
             sqlParam(1) = CreateHasSettedParameter("Name", entity.Meisyo)
             sqlParam(2) = CreateHasSettedParameter("DelFlg", entity.DelFlg)
             sqlParam(3) = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            sqlParam(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Nothing Then
+                sqlParam(4) = CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                sqlParam(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             sqlParam(5) = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             sqlParam(6) = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
             ' Returns the number of rows affected.
