@@ -414,7 +414,11 @@ Namespace DBA
             params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo) '名称
             params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg) '削除フラグ
             params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi) '登録日
-            params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi) '更新日
+            If entity.KoshinBi = Nothing Then
+                params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value) '更新日
+            Else
+                params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi) '更新日
+            End If
             params(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser) '登録ユーザー
             params(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser) '更新ユーザー
 
