@@ -353,7 +353,11 @@ Namespace DBA
             prmArray(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             prmArray(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
             prmArray(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            prmArray(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Nothing Then
+                prmArray(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                prmArray(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             prmArray(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             prmArray(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
