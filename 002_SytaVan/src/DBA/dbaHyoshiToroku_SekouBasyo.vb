@@ -387,10 +387,14 @@ Public Class dbaHyoshiToroku_SekouBasyo
         params(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
         params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-        ' Both dates are sent exactly as they are in the entity. Unlike Update, an unset date is
-        ' not turned into NULL here.
+        ' The registration date is sent as it is in the entity. As in Update, an unset update date
+        ' is turned into NULL.
         params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            params(4) = Helper.CreateHasSettedParameter("KoshinBi", System.DBNull.Value)
+        Else
+            params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         params(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         params(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
