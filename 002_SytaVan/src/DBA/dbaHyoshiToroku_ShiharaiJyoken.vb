@@ -472,10 +472,14 @@ Namespace DBA
             datas(0) = CreateHasSettedParameter("Ichi", entity.Ichi)
             datas(1) = CreateHasSettedParameter("Name", entity.Meisyo)
             datas(2) = CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            ' Both dates are sent as they stand. Unlike Update, this method does not turn
-            ' Date.MinValue into a null.
+            ' The registration date is sent as it stands. As in Update, an update date of
+            ' Date.MinValue is turned into a null.
             datas(3) = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            datas(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Date.MinValue Then
+                datas(4) = CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                datas(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             datas(5) = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             datas(6) = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
