@@ -319,7 +319,7 @@ Public Class dbaHyoshiToroku_TokkiJikou02
         Dim prmName As System.Data.IDataParameter = MelleRa.DBA.Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         Dim prmFlg As System.Data.IDataParameter = MelleRa.DBA.Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         Dim prmTorBi As System.Data.IDataParameter = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        Dim prmKosBi As System.Data.IDataParameter = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        Dim prmKosBi As System.Data.IDataParameter = If(entity.KoshinBi = Date.MinValue, MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", System.DBNull.Value), MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi))
         Dim prmTorUser As System.Data.IDataParameter = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         Dim prmKosUser As System.Data.IDataParameter = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
