@@ -455,7 +455,11 @@ Namespace DBA
             param(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             param(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
             param(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            param(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Date.MinValue Then
+                param(4) = Helper.CreateHasSettedParameter("KoshinBi", System.DBNull.Value)
+            Else
+                param(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             param(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             param(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
