@@ -488,7 +488,11 @@ Public Class dbaHyoshiToroku_TokkiJikou06
         params(1) = CreateHasSettedParameter("Name", entity.Meisyo)
         params(2) = CreateHasSettedParameter("DelFlg", entity.DelFlg)
         params(3) = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        params(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            params(4) = CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            params(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         params(5) = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         params(6) = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
