@@ -361,7 +361,11 @@ Public Class dbaHyoshiToroku_TokkiJikou08
         Params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         Params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         Params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        Params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = CDate(Date.MinValue) Then
+            Params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            Params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         Params(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         Params(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
