@@ -396,7 +396,11 @@ Public Class dbaHyoshiToroku_TokkiJikou09
         params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         params(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         params(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
