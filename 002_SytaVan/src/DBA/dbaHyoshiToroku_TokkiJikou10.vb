@@ -446,7 +446,11 @@ Public Class dbaHyoshiToroku_TokkiJikou10
         aryParams(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)      '名称
         aryParams(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)    '削除フラグ
         aryParams(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi) '登録日
-        aryParams(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi) '更新日
+        If entity.KoshinBi = Nothing Then
+            aryParams(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value) '更新日
+        Else
+            aryParams(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi) '更新日
+        End If
         aryParams(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser) '登録ユーザ
         aryParams(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser) '更新ユーザ
 
