@@ -465,7 +465,11 @@ Public Class dbaHyoshiToroku_TokkiJikou201
         [paramArray](1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         [paramArray](2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         [paramArray](3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        [paramArray](4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = DateTime.MinValue Then
+            [paramArray](4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            [paramArray](4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         [paramArray](5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         [paramArray](6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
