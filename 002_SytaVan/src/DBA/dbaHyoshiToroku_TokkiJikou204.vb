@@ -405,7 +405,7 @@ Namespace DBA
                 MelleRa.DBA.Helper.CreateHasSettedParameter("Name", entity.Meisyo), _
                 MelleRa.DBA.Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg), _
                 MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi), _
-                MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi), _
+                MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", If(entity.KoshinBi = Nothing, DBNull.Value, entity.KoshinBi)), _
                 MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser), _
                 MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)}
 
