@@ -371,7 +371,11 @@ Public Class dbaHyoshiToroku_TokkiJikou205
         param(1) = CreateHasSettedParameter("Name", entity.Meisyo)
         param(2) = CreateHasSettedParameter("DelFlg", entity.DelFlg)
         param(3) = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        param(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            param(4) = CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            param(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         param(5) = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         param(6) = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
