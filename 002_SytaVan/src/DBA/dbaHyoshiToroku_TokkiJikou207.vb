@@ -331,8 +331,8 @@ Public Class dbaHyoshiToroku_TokkiJikou207
     End Function
 
     ''' <summary>
-    ''' NO is not in the column list, so entity.No is ignored. Dates are passed as they are, with no
-    ''' NULL substitution, unlike Update.
+    ''' NO is not in the column list, so entity.No is ignored. The registration date is passed as
+    ''' it is; an unset update date becomes NULL, as in Update.
     ''' </summary>
     Public Function Insert(ByVal tran As IDbTransaction, ByVal entity As Entity.entityMast) As Integer
 
@@ -341,7 +341,11 @@ Public Class dbaHyoshiToroku_TokkiJikou207
         params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         params(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         params(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
