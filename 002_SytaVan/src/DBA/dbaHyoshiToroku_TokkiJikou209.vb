@@ -429,7 +429,7 @@ Public Class dbaHyoshiToroku_TokkiJikou209
                                           Helper.CreateHasSettedParameter("Name", entity.Meisyo), _
                                           Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg), _
                                           Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi), _
-                                          Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi), _
+                                          If(entity.KoshinBi = Nothing, Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value), Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)), _
                                           Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser), _
                                           Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)}
 
