@@ -479,9 +479,14 @@ Public Class dbaHyoshiToroku_TokkiJikou210
         param(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
         param(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         param(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-        ' Dates are sent as given. Unlike Update, an unset value is not turned into DBNull here.
+        ' The registration date is sent as given. As in Update, an unset update date is turned
+        ' into DBNull.
         param(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        param(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            param(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            param(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         param(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         param(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
         Return Helper.ExecuteNonQuery(tran, CommandType.Text, CreateInsertSQL(), param)
