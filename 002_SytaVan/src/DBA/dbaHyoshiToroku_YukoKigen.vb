@@ -368,14 +368,18 @@ Public Class dbaHyoshiToroku_YukoKigen
     ''' <remarks></remarks>
     Public Function Insert(ByVal tran As IDbTransaction, ByVal entity As entityMast) As Integer
 
-        ' NO is not part of the insert. Dates are passed as given, with no NULL substitution like
-        ' the one in Update.
+        ' NO is not part of the insert. The registration date is passed as given; an unset update
+        ' date becomes NULL, as in Update.
         Dim arParamCm(6) As IDataParameter
         arParamCm(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
         arParamCm(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         arParamCm(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         arParamCm(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        arParamCm(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            arParamCm(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            arParamCm(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         arParamCm(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         arParamCm(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
