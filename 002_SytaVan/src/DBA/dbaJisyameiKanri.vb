@@ -312,9 +312,13 @@ Namespace DBA
             param(3) = CreateHasSettedParameter("ShikibetsuMei", entity.ShikibetsuMei)
             param(4) = CreateHasSettedParameter("Bunrui", entity.Bunrui)
             param(5) = CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            ' Both dates are sent as they are. Only Update turns an unset update date into NULL.
+            ' The registration date is sent as it is. As in Update, an unset update date becomes NULL.
             param(6) = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            param(7) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = CDate(Nothing) Then
+                param(7) = CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                param(7) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             param(8) = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             param(9) = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
