@@ -367,7 +367,7 @@ Public Class dbaMitsumoriMeisaiHinmei
         Dim prmName As IDataParameter = CreateHasSettedParameter("Name", entity.Meisyo)
         Dim prmDelFlg As IDataParameter = CreateHasSettedParameter("DelFlg", entity.DelFlg)
         Dim prmTorokuBi As IDataParameter = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        Dim prmKoshinBi As IDataParameter = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        Dim prmKoshinBi As IDataParameter = If(entity.KoshinBi = DateTime.MinValue, CreateHasSettedParameter("KoshinBi", DBNull.Value), CreateHasSettedParameter("KoshinBi", entity.KoshinBi))
         Dim prmTorokuUser As IDataParameter = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         Dim prmKoshinUser As IDataParameter = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
