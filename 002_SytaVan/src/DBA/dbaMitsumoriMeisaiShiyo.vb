@@ -364,10 +364,14 @@ Namespace DBA
             column(0) = MelleRa.DBA.Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
             column(1) = MelleRa.DBA.Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             column(2) = MelleRa.DBA.Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            ' The dates are sent as the entity holds them. Unlike Update, an unset date is not
-            ' turned into NULL here.
+            ' The registration date is sent as the entity holds it. As in Update, an unset update
+            ' date is turned into NULL.
             column(3) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            column(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = CDate(Nothing) Then
+                column(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                column(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             column(5) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             column(6) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
