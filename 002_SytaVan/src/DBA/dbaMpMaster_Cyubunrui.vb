@@ -360,10 +360,14 @@ Namespace DBA
             params(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
             params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            ' The dates here are passed as they stand. Update, by contrast, turns an empty
-            ' KoshinBi into DBNull.
+            ' The registration date is passed as it stands. As in Update, an empty KoshinBi is
+            ' turned into DBNull.
             params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Nothing Then
+                params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             params(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             params(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
