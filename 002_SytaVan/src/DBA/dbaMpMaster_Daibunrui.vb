@@ -381,7 +381,11 @@ Public Class dbaMpMaster_Daibunrui
         prmArray(1) = CreateHasSettedParameter("Name", entity.Meisyo)
         prmArray(2) = CreateHasSettedParameter("DelFlg", entity.DelFlg)
         prmArray(3) = CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        prmArray(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        If entity.KoshinBi = Nothing Then
+            prmArray(4) = CreateHasSettedParameter("KoshinBi", DBNull.Value)
+        Else
+            prmArray(4) = CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+        End If
         prmArray(5) = CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
         prmArray(6) = CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
