@@ -409,7 +409,11 @@ Public Class dbaMpMaster_Maker
     params(1) = MelleRa.DBA.Helper.CreateHasSettedParameter("Name", entity.Meisyo)
     params(2) = MelleRa.DBA.Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
     params(3) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-    params(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+    If entity.KoshinBi = Nothing Then
+        params(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", System.DBNull.Value)
+    Else
+        params(4) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+    End If
     params(5) = MelleRa.DBA.Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
     params(6) = MelleRa.DBA.Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
