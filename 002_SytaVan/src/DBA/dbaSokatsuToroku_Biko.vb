@@ -389,7 +389,11 @@ Namespace DBA
             para(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             para(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
             para(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            para(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Nothing Then
+                para(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                para(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             para(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             para(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
