@@ -387,7 +387,11 @@ Namespace DBA
             paras(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo) '名称
             paras(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg) '削除フラグ
             paras(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            paras(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Nothing Then
+                paras(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                paras(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             paras(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             paras(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
