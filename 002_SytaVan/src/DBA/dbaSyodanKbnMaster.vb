@@ -470,7 +470,11 @@ Namespace DBA
             prms(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             prms(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
             prms(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            prms(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Date.MinValue Then
+                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             prms(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             prms(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
