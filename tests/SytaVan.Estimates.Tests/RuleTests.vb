@@ -80,6 +80,11 @@ Public Class RuleTests
         re.RegistData(List(), List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "R8-1", .PaternName = "改訂"}))
         Dim working = re.SelectDataEntity("R8-1")
         Assert.Equal({0D, 0D}, {working.KensetsuBukkaRirekiCode, working.SekisanShiryoRirekiCode})
+        Dim br As New brMitsumoriHyoshi1
+        br.RegistData(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "R8-1", .KensetsuBukkaRirekiCode = 3D, .SekisanShiryoRirekiCode = 4D}), List())
+        br.RegistData(List(), List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "R8-1", .PaternName = "改訂"}))
+        Dim live = br.SelectDataEntity("R8-1")
+        Assert.Equal({0D, 0D}, {live.KensetsuBukkaRirekiCode, live.SekisanShiryoRirekiCode})
     End Sub
 
     <Fact>

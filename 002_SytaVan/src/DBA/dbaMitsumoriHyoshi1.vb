@@ -919,12 +919,25 @@ Public Class dbaMitsumoriHyoshi1
         Params(24) = Helper.CreateHasSettedParameter(
                                     "@YusenBukkaTanka",
                                     entity.YusenBukkaTanka)
-        Params(25) = Helper.CreateHasSettedParameter(
-                                    "@KensetsuBukkaRirekiCode",
-                                    entity.KensetsuBukkaRirekiCode)
-        Params(26) = Helper.CreateHasSettedParameter(
-                                    "@SekisanShiryoRirekiCode",
-                                    entity.SekisanShiryoRirekiCode)
+        ' Decimal.MinValue marks a code with no value and is written as NULL, as in Insert.
+        If entity.KensetsuBukkaRirekiCode = Decimal.MinValue Then
+            Params(25) = Helper.CreateHasSettedParameter(
+                                        "@KensetsuBukkaRirekiCode",
+                                        DBNull.Value)
+        Else
+            Params(25) = Helper.CreateHasSettedParameter(
+                                        "@KensetsuBukkaRirekiCode",
+                                        entity.KensetsuBukkaRirekiCode)
+        End If
+        If entity.SekisanShiryoRirekiCode = Decimal.MinValue Then
+            Params(26) = Helper.CreateHasSettedParameter(
+                                        "@SekisanShiryoRirekiCode",
+                                        DBNull.Value)
+        Else
+            Params(26) = Helper.CreateHasSettedParameter(
+                                        "@SekisanShiryoRirekiCode",
+                                        entity.SekisanShiryoRirekiCode)
+        End If
         Params(27) = Helper.CreateHasSettedParameter(
                                     "@KosyuNoJido",
                                     entity.KosyuNoJido)
@@ -1669,12 +1682,24 @@ Public Class dbaMitsumoriHyoshi1
         Params(1) = Helper.CreateHasSettedParameter(
                                     "@YusenBukkaTanka",
                                     entity.YusenBukkaTanka)
-        Params(2) = Helper.CreateHasSettedParameter(
-                                    "@KensetsuBukkaRirekiCode",
-                                    entity.KensetsuBukkaRirekiCode)
-        Params(3) = Helper.CreateHasSettedParameter(
-                                    "@SekisanShiryoRirekiCode",
-                                    entity.SekisanShiryoRirekiCode)
+        If entity.KensetsuBukkaRirekiCode = Decimal.MinValue Then
+            Params(2) = Helper.CreateHasSettedParameter(
+                                        "@KensetsuBukkaRirekiCode",
+                                        DBNull.Value)
+        Else
+            Params(2) = Helper.CreateHasSettedParameter(
+                                        "@KensetsuBukkaRirekiCode",
+                                        entity.KensetsuBukkaRirekiCode)
+        End If
+        If entity.SekisanShiryoRirekiCode = Decimal.MinValue Then
+            Params(3) = Helper.CreateHasSettedParameter(
+                                        "@SekisanShiryoRirekiCode",
+                                        DBNull.Value)
+        Else
+            Params(3) = Helper.CreateHasSettedParameter(
+                                        "@SekisanShiryoRirekiCode",
+                                        entity.SekisanShiryoRirekiCode)
+        End If
 
         '処理実行
         Return Helper.ExecuteNonQuery(
