@@ -697,7 +697,11 @@ Namespace DBA
 
                 params(0) = Helper.CreateHasSettedParameter("MitsumoriNo", .MitsumoriNo)
                 params(1) = Helper.CreateHasSettedParameter("DelFlg", .DelFlg)
-                params(2) = Helper.CreateHasSettedParameter("KoshinBi", .KoshinBi)
+                If .KoshinBi = Date.MinValue Then
+                    params(2) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+                Else
+                    params(2) = Helper.CreateHasSettedParameter("KoshinBi", .KoshinBi)
+                End If
                 params(3) = Helper.CreateHasSettedParameter("KoshinUser", .KoshinUser)
 
             End With
