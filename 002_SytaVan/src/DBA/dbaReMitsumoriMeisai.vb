@@ -1334,7 +1334,11 @@ Namespace DBA
             params(0) = Helper.CreateHasSettedParameter("MitsumoriNo", entity.MitsumoriNo)
             params(1) = Helper.CreateHasSettedParameter("KojiGyo", entity.KojiGyo)
             params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            params(3) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Date.MinValue Then
+                params(3) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                params(3) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             params(4) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
             Return Helper.ExecuteNonQuery( _
