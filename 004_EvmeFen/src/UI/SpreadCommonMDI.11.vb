@@ -571,6 +571,7 @@ Partial Public Class SpreadCommonMDI
 
         With fpColumn
             .CellType = objTextCell
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
@@ -639,6 +640,7 @@ Partial Public Class SpreadCommonMDI
 
         With fpColumn
             .CellType = objCurrCell
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
@@ -687,6 +689,7 @@ Partial Public Class SpreadCommonMDI
 
         With fpColumn
             .CellType = objDateCell
+            .Width = colWidth
             .Locked = isLocked
             .HorizontalAlignment = HAlign
             .VerticalAlignment = VAlign
