@@ -43,6 +43,7 @@ Partial Public Class SpreadCommonMDIG
             ' The cell type is set on the column, so it applies to the column's cells rather than
             ' to one cell.
             .CellType = objText
+            .Width = colWidth
 
             .Locked = isLocked
 
@@ -729,6 +730,7 @@ Partial Public Class SpreadCommonMDIG
 
         With fpColumn
             .CellType = objText
+            .Width = colWidth
 
             .Locked = isLocked
 
@@ -785,6 +787,7 @@ Partial Public Class SpreadCommonMDIG
 
         With fpColumn
             .CellType = objText
+            .Width = colWidth
 
             .Locked = isLocked
 
@@ -860,6 +863,7 @@ Partial Public Class SpreadCommonMDIG
 
         With fpColumn
             .CellType = objCurency
+            .Width = colWidth
             .Locked = isLocked
 
             .HorizontalAlignment = HAlign
