@@ -107,6 +107,7 @@ Public Class VBReportCommon
                     Else
                         '.xls拡張子に関連付けられているアプリケーションがExcelかどうか調べる
                         verCLSID = Converter.ConvNullToString(regkey.GetValue(""), "")
+                        regkey.Close()
                         ' Only emptiness is tested. Any non-empty default value of the .xls key
                         ' turns ExcelMode on, whichever application it names.
                         If verCLSID <> "" Then
@@ -212,6 +213,7 @@ Public Class VBReportCommon
                     Else
                         '.xls拡張子に関連付けられているアプリケーションがExcelかどうか調べる
                         verCLSID = Converter.ConvNullToString(regkey.GetValue(""), "")
+                        regkey.Close()
                         ' Any non-empty default value turns ExcelMode on, and the application it
                         ' names is not checked.
                         If verCLSID <> "" Then
