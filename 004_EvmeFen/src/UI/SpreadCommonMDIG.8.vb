@@ -127,9 +127,8 @@ Partial Public Class SpreadCommonMDIG
                 .RowHeader.VerticalGridLine = isHorizontalGridLine
                 .RowHeader.HorizontalGridLine = isHorizontalGridLine
 
-                ' Rows 0 and 1 of the row header are labelled further down. Those labels sit
-                ' beside data rows only when the two rows kept here exist, that is when
-                ' isSetClearRowCount is False.
+                ' Rows 0 and 1 of the row header are labelled further down, only when the two
+                ' rows kept here exist, that is when isSetClearRowCount is False.
                 If isSetClearRowCount = True Then
                     .RowCount = 0
                 Else
@@ -169,8 +168,10 @@ Partial Public Class SpreadCommonMDIG
                 .DefaultStyle.BackColor = Color.White                           '背景色
                 .DefaultStyle.VerticalAlignment = CellVerticalAlignment.Top     '垂直位置
 
-                .RowHeader.Cells.Get(0, 0).Value = "開始"
-                .RowHeader.Cells.Get(1, 0).Value = "終了"
+                If isSetClearRowCount = False Then
+                    .RowHeader.Cells.Get(0, 0).Value = "開始"
+                    .RowHeader.Cells.Get(1, 0).Value = "終了"
+                End If
                 '------------------------------------------------------------------------ 列ヘッダーの背景色　白で且つ０　で背景色設定 ---------------------------------
                 '組合せ選択用 選択価値の設定用 
                 Dim isSelectionValue As EnhancedRowHeaderRenderer = _
