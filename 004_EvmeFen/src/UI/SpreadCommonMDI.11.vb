@@ -837,7 +837,7 @@ Partial Public Class SpreadCommonMDI
                     End If
                 End If
             Else
-                tgtType = .Columns(ColNo).CellType.ToString
+                If IsNothing(.Columns(ColNo).CellType) = False Then tgtType = .Columns(ColNo).CellType.ToString
 
                 If TypeOf .Columns(ColNo).CellType Is FarPoint.Win.Spread.CellType.TextCellType Then
                     If .Columns(ColNo).Locked = False Then
