@@ -1948,11 +1948,11 @@ Namespace DBA
                 .Append("       e.is_primary_key = 1 THEN 'PK' ELSE '×' END AS 'PK' " & vbCrLf)
                 .Append("FROM   sys.columns AS a LEFT OUTER JOIN " & vbCrLf)
                 .Append("       sys.objects AS b ON a.object_id = b.object_id LEFT OUTER JOIN " & vbCrLf)
-                .Append("       sys.types AS c ON a.system_type_id = c.system_type_id LEFT OUTER JOIN " & vbCrLf)
+                .Append("       sys.types AS c ON a.user_type_id = c.user_type_id LEFT OUTER JOIN " & vbCrLf)
                 .Append("       sys.default_constraints AS d ON a.default_object_id = d.object_id LEFT OUTER JOIN " & vbCrLf)
                 .Append("       sys.indexes AS e ON a.object_id = e.object_id AND e.is_primary_key = 1 LEFT OUTER JOIN " & vbCrLf)
-                .Append("       sys.index_columns AS f ON a.object_id = f.object_id AND a.column_id = f.column_id " & vbCrLf)
-                .Append("WHERE    (b.type = 'U') AND (c.name <> 'sysname') AND (b.name = @Tablename) " & vbCrLf)
+                .Append("       sys.index_columns AS f ON a.object_id = f.object_id AND a.column_id = f.column_id AND f.index_id = e.index_id " & vbCrLf)
+                .Append("WHERE    (b.type = 'U') AND (b.name = @Tablename) " & vbCrLf)
                 .Append("ORDER BY Table名, カラム順 " & vbCrLf)
             End With
 
