@@ -448,10 +448,13 @@ Namespace DBA
             param(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
             param(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
             param(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
-            ' Unlike Update, dates are sent as they are, so an unset date goes in as the Date
-            ' default rather than NULL.
+            ' The registration date is sent as it is. As in Update, an unset update date becomes NULL.
             param(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-            param(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            If entity.KoshinBi = Nothing Then
+                param(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
+            Else
+                param(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
+            End If
             param(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
             param(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
