@@ -64,7 +64,7 @@ Public Class ColumnSetting
         ' Code page 65001 is UTF-8, and its BodyName is written into the XML declaration.
         Dim sEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(65001)
         Dim i As Integer
-        Dim sWidth As String
+        Dim sDisplay As String
         Dim iWidth As Integer
 
         Dim xmlData As XmlDataDocument = New XmlDataDocument
@@ -88,12 +88,12 @@ Public Class ColumnSetting
                 ' CInt rounds to the nearest whole number, halves to even, so a width of 80.5 is
                 ' stored as 80 and 81.5 as 82.
                 iWidth = CInt(.Columns(i).Width)
-                sWidth = ""
+                sDisplay = ""
                 If .Columns(i).Visible Then
                     ' The Boolean becomes the string "True" or "False" when stored in a String.
-                    sWidth = True
+                    sDisplay = True
                 Else
-                    sWidth = False
+                    sDisplay = False
                 End If
 
                 Dim column As XmlElement = xmlData.CreateElement("Column")
@@ -106,7 +106,7 @@ Public Class ColumnSetting
                 column.AppendChild(width)
 
                 width = xmlData.CreateElement("Display")
-                widthText = xmlData.CreateTextNode(sWidth)
+                widthText = xmlData.CreateTextNode(sDisplay)
                 width.AppendChild(widthText)
                 column.AppendChild(width)
 
@@ -188,7 +188,7 @@ Public Class ColumnSetting
         Dim textNode As XmlText
         Dim i As Integer
         Dim iWidth As Integer
-        Dim sWidth As String
+        Dim sDisplay As String
         Dim worksheet As SheetView
         worksheet = Spread.ActiveSheet
         ' Only a program with no entry, or with no child elements, is written; otherwise nothing
@@ -203,11 +203,11 @@ Public Class ColumnSetting
                     'データ設定
                     iWidth = CInt(.Columns(i).Width)
 
-                    sWidth = ""
+                    sDisplay = ""
                     If .Columns(i).Visible Then
-                        sWidth = True
+                        sDisplay = True
                     Else
-                        sWidth = False
+                        sDisplay = False
                     End If
 
                     columnElement = xmlFile.CreateElement("Column")
@@ -219,7 +219,7 @@ Public Class ColumnSetting
                     columnElement.AppendChild(workElement)
 
                     workElement = xmlFile.CreateElement("Display")
-                    textNode = xmlFile.CreateTextNode(sWidth)
+                    textNode = xmlFile.CreateTextNode(sDisplay)
                     workElement.AppendChild(textNode)
                     columnElement.AppendChild(workElement)
 
@@ -279,7 +279,7 @@ Public Class ColumnSetting
     Private Shared Sub CreateXmlFile(ByVal strSystemName As String, ByVal strProgramName As String, ByVal strFullPath As String)
         Dim sEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(65001)
         Dim i As Integer
-        Dim sWidth As String
+        Dim sDisplay As String
         Dim iWidth As Integer
         Dim sBackColor As String
         Dim sFontName As String
@@ -307,7 +307,7 @@ Public Class ColumnSetting
             For i = 0 To .Columns.Count - 1
                 'データ設定
                 iWidth = CInt(.Columns(i).Width)
-                sWidth = ""
+                sDisplay = ""
                 sFontName = ""
                 sFontSize = ""
                 sFontStyle = ""
@@ -330,9 +330,9 @@ Public Class ColumnSetting
                 End If
                 If .Columns(i).Visible Then
                     ' Stored as the text "True" or "False".
-                    sWidth = True
+                    sDisplay = True
                 Else
-                    sWidth = False
+                    sDisplay = False
                 End If
 
                 Dim column As XmlElement = xmlData.CreateElement("Column")
@@ -364,7 +364,7 @@ Public Class ColumnSetting
                 column.AppendChild(width)
 
                 width = xmlData.CreateElement("Display")
-                widthText = xmlData.CreateTextNode(sWidth)
+                widthText = xmlData.CreateTextNode(sDisplay)
                 width.AppendChild(widthText)
                 column.AppendChild(width)
 
@@ -466,7 +466,7 @@ Public Class ColumnSetting
         Dim sBorderLine As String
         Dim i As Integer
         Dim iWidth As Integer
-        Dim sWidth As String
+        Dim sDisplay As String
         Dim worksheet As SheetView
         worksheet = Spread.ActiveSheet
 
@@ -495,11 +495,11 @@ Public Class ColumnSetting
                         End If
                     End If
 
-                    sWidth = ""
+                    sDisplay = ""
                     If .Columns(i).Visible Then
-                        sWidth = True
+                        sDisplay = True
                     Else
-                        sWidth = False
+                        sDisplay = False
                     End If
 
                     columnElement = xmlFile.CreateElement("Column")
@@ -531,7 +531,7 @@ Public Class ColumnSetting
                     columnElement.AppendChild(workElement)
 
                     workElement = xmlFile.CreateElement("Display")
-                    textNode = xmlFile.CreateTextNode(sWidth)
+                    textNode = xmlFile.CreateTextNode(sDisplay)
                     workElement.AppendChild(textNode)
                     columnElement.AppendChild(workElement)
 
@@ -775,7 +775,7 @@ Public Class ColumnSetting
     Public Shared Function GetCurrentDirAppData(ByVal AppName As String, Optional ByVal DirName As String = "", Optional ByVal AddServerName As Boolean = False) As String
         Dim appdata As String
         Dim DataService As String
-        Dim ServerName As String
+        Dim SystemNo As String
         Dim ServerDir As String
         Dim fullpath As String
 
@@ -783,22 +783,22 @@ Public Class ColumnSetting
         fullpath = ""
         '   アプリケーションのキーで基本のパスを取得
         ' AppNameからServerNameを取得する
-        ServerName = ""
+        SystemNo = ""
         ' Maps AppName to the key passed to GetServerName.ServerName. Any unknown name maps to
         ' "0", the same as CommonCircle. The key is used only when AddServerName is True.
         Select Case AppName
             Case "CommonCircle"
-                ServerName = "0"
+                SystemNo = "0"
             Case "MainCircle"
-                ServerName = "1"
+                SystemNo = "1"
             Case "SecondCircle"
-                ServerName = "2"
+                SystemNo = "2"
             Case "Kabuto"
-                ServerName = "3"
+                SystemNo = "3"
             Case "Tatemono"
-                ServerName = "4"
+                SystemNo = "4"
             Case Else
-                ServerName = "0"
+                SystemNo = "0"
         End Select
 
         ' サーバー名追加
@@ -812,7 +812,7 @@ Public Class ColumnSetting
         ' ディレクトリ文字列の初期化
         If AddServerName Then
             'Servername取得と追加
-            ServerDir = "\" & GetServerName.ServerName(ServerName)
+            ServerDir = "\" & GetServerName.ServerName(SystemNo)
             fullpath = appdata & DataService & ServerDir
         Else
             fullpath = appdata & DataService

@@ -261,23 +261,23 @@ Public Class XmlManagement
     ''' </summary>
     Public Shared Function GetCurrentDirAppData(ByVal AppName As String, Optional ByVal DirName As String = "", Optional ByVal AddServerName As Boolean = False) As String
 
-        Dim CommonDirectory As String = ""
+        Dim SystemNo As String = ""
 
         ' The code is only used when AddServerName is True. Unknown names share "0" with
         ' CommonCircle.
         Select Case AppName
             Case "CommonCircle"
-                CommonDirectory = "0"
+                SystemNo = "0"
             Case "MainCircle"
-                CommonDirectory = "1"
+                SystemNo = "1"
             Case "SecondCircle"
-                CommonDirectory = "2"
+                SystemNo = "2"
             Case "Kabuto"
-                CommonDirectory = "3"
+                SystemNo = "3"
             Case "Tatemono"
-                CommonDirectory = "4"
+                SystemNo = "4"
             Case Else
-                CommonDirectory = "0"
+                SystemNo = "0"
         End Select
 
         Dim SvrName As String = ""
@@ -290,7 +290,7 @@ Public Class XmlManagement
         '2010.05.09 共有設定　保存場所変更
         '----------------------------------------
         If AddServerName = True Then
-            SvrName = "\" & GetServerName.ServerName(CommonDirectory)
+            SvrName = "\" & GetServerName.ServerName(SystemNo)
             StrRtn = AppData & AppData1 & SvrName
         Else
             StrRtn = AppData & AppData1
