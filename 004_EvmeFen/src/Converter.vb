@@ -212,11 +212,11 @@ Public Class Converter
         ' Hours are not wrapped at 24. 1500 gives "25:00" and 125 gives "02:05". Padding sets only
         ' a minimum width, so 100 or more hours gives three digits.
         Dim HH As String = CInt(Fix(MinuteVal / 60)).ToString.PadLeft(2, CChar("0"))
-        Dim wkSlash As String = ":"
+        Dim wkColon As String = ":"
 
         Dim MM As String = (MinuteVal Mod 60).ToString.PadLeft(2, CChar("0"))
 
-        strReturn = HH & wkSlash & MM
+        strReturn = HH & wkColon & MM
 
         Return strReturn
     End Function

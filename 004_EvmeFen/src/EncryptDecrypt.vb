@@ -17,17 +17,17 @@ Public Class EncryptDecrypt
 
         ' Key and IV both come only from the password, so DecryptString can build them again. The
         ' same text and password always give the same output.
-        Dim GetReturnKey() As Byte
+        Dim ReturnKey() As Byte
         Dim NewIV() As Byte
 
         'RijndaelManagedオブジェクトを作成
         Dim Rijndael As New RijndaelManaged()
 
         'パスワードから共有キーと初期化ベクタを作成
-        GenerateKeyFromPassword(password, Rijndael.KeySize, GetReturnKey, _
+        GenerateKeyFromPassword(password, Rijndael.KeySize, ReturnKey, _
             Rijndael.BlockSize, NewIV)
         '共有キーと初期化ベクタを設定
-        Rijndael.Key = GetReturnKey
+        Rijndael.Key = ReturnKey
         ' RijndaelManaged defaults to a 256-bit key and 128-bit block, so 32 key bytes and 16 IV
         ' bytes are taken from the derived stream.
         Rijndael.IV = NewIV

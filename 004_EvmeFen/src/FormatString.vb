@@ -166,31 +166,31 @@ Public Class FormatString
 
         ' Full-width digits and separators are narrowed first so the separator checks below can
         ' find them.
-        Dim wkDayLeng As String
+        Dim wkDaySuffix As String
 
         '全て半角全角を半角にする
         Dim strdate As String = StrConv(DateString, VbStrConv.Narrow)
 
         'Default
-        wkDayLeng = "/"
+        wkDaySuffix = "/"
 
         '半角全角の判断
         If strdate.IndexOf("/"c) > 0 Then
             '[/]の場合
-            wkDayLeng = "/01"
+            wkDaySuffix = "/01"
         ElseIf strdate.IndexOf("."c) > 0 Then
             '[.]の場合
-            wkDayLeng = ".01"
+            wkDaySuffix = ".01"
         ElseIf strdate.IndexOf("-"c) > 0 Then
             '[-]の場合
-            wkDayLeng = "-01"
+            wkDaySuffix = "-01"
         End If
 
         ' A separator at position 0 does not count. With no separator found, "/" is appended and
         ' the text is tried as is.
-        If IsDate(strdate & wkDayLeng) Then
+        If IsDate(strdate & wkDaySuffix) Then
             '日付に変換か可能かどうか判定
-            Dim wkdate As String = Date.Parse(strdate & wkDayLeng).ToString("d")
+            Dim wkdate As String = Date.Parse(strdate & wkDaySuffix).ToString("d")
             ' The short date pattern of the current culture is assumed to begin with the seven
             ' characters "yyyy/MM". The output always uses that separator, whatever the input
             ' used.

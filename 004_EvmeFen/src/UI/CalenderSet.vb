@@ -23,11 +23,11 @@ Public Class CalenderSet
         retCalender.Columns.Add("CalYobi", Type.GetType("System.String"))
 
         '取得期間
-        Dim KernelSpan As Integer = endDate.Subtract(startDate).Days
+        Dim daySpan As Integer = endDate.Subtract(startDate).Days
 
         ' Only whole days count and both ends are included: a 2-day span gives 3 rows, and an end
         ' before the start gives none.
-        For i As Integer = 0 To KernelSpan
+        For i As Integer = 0 To daySpan
 
             Dim drCalender As DataRow = retCalender.NewRow()
 

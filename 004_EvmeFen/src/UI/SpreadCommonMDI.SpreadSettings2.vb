@@ -136,8 +136,8 @@ Namespace UI
                     Else
                         .SelectionStyle = FarPoint.Win.Spread.SelectionStyles.Default
                         .SelectionPolicy = FarPoint.Win.Spread.Model.SelectionPolicy.Single
-                        Dim white As Color
-                        .SelectionBackColor = white
+                        Dim emptyColor As Color
+                        .SelectionBackColor = emptyColor
                     End If
                     ' Column widths stay as set and do not resize to bound data.
                     .DataAutoSizeColumns = False
