@@ -6,11 +6,9 @@ Public Class Calculation
     ''' <param name="aintDitigs">少数点以下桁数</param>
     Public Shared Function RoundOff(ByVal adblOffValue As Double, Optional ByVal aintDitigs As Integer = 0) As Double
 
-        Dim ldblTemp As Double = 0.0
         Dim ldblCoefficient As Double = Math.Pow(10, Double.Parse(aintDitigs.ToString))
 
-        ldblTemp = Math.Floor(adblOffValue * ldblCoefficient + 0.5) / ldblCoefficient
-        Return ldblTemp
+        Return Math.Floor(adblOffValue * ldblCoefficient + 0.5) / ldblCoefficient
     End Function
 
     ''' <summary>

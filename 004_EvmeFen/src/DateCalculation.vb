@@ -17,7 +17,6 @@ Public Class DateCalculation
 
         Dim workDate As Date
         Dim calcDate As Date
-        Dim calcString As String
         Dim afterEndMonth As Integer
 
         ' Going one month past, then back by that month's day number, lands on the last day of the
@@ -45,9 +44,7 @@ Public Class DateCalculation
 
         End If
 
-        calcString = Format(calcDate, "yyyy/MM/dd")
-
-        Return calcString
+        Return Format(calcDate, "yyyy/MM/dd")
 
     End Function
 
@@ -57,7 +54,6 @@ Public Class DateCalculation
 
         Dim workDate As Date
         Dim calcDate As Date
-        Dim calcString As String
         Dim afterStartMonth As Integer
 
         ' For a month-end close, the period starts on the 1st of the following month.
@@ -84,9 +80,7 @@ Public Class DateCalculation
 
         End If
 
-        calcString = Format(calcDate, "yyyy/MM/dd")
-
-        Return calcString
+        Return Format(calcDate, "yyyy/MM/dd")
 
     End Function
 
@@ -98,7 +92,6 @@ Public Class DateCalculation
 
         Dim workDate As Date
         Dim calcDate As Date
-        Dim calcString As String
 
         Dim afterStartMonth As Integer = AfterMonth
 
@@ -106,9 +99,7 @@ Public Class DateCalculation
         ' Only year and month are kept, so the day CDate fills in does not matter.
         calcDate = workDate.AddMonths(afterStartMonth)
 
-        calcString = Format(calcDate, "yyyy/MM")
-
-        Return calcString
+        Return Format(calcDate, "yyyy/MM")
 
     End Function
 

@@ -75,8 +75,7 @@ Public Class GetInstallPath
 
         Catch ex As System.NullReferenceException
 
-            Dim regPath As String = System.IO.Directory.GetCurrentDirectory()
-            Return regPath
+            Return System.IO.Directory.GetCurrentDirectory()
 
         End Try
 

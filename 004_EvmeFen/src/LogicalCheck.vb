@@ -242,7 +242,6 @@ Public Class LogicalCheck
         Dim lstrPattern As String = "^([01][0-9]|2[0123]):([0-5][0-9]):([0-5][0-9])$"
         Dim lstrCheckTarget As String = StrConv(astr, VbStrConv.Narrow, 0)
         Dim lwrkDateTime As Date
-        Dim lstrWkDateTime As String
 
         '長さゼロの文字列ならヌル扱い
         If lstrCheckTarget.Length = 0 Then Return True
@@ -284,8 +283,7 @@ Public Class LogicalCheck
 
             'セットされた存在する時間から表示フォーマットに整形して返却
             lwrkDateTime = Date.Parse(lstrCheckTarget) 'String→Date
-            lstrWkDateTime = lwrkDateTime.ToString(astrFormat)
-            astrTimeString = lstrWkDateTime
+            astrTimeString = lwrkDateTime.ToString(astrFormat)
         End If
 
         Return rblnReturn
