@@ -12,7 +12,7 @@ Public Class DropDownListManager
     ''' <summary>
     ''' Columns are set before DataSource so the binding uses them from the start.
     ''' </summary>
-    Public Shared Sub SetDropDownListData(ByRef ddl As ComboBox, ByVal dt As DataTable, Optional ByVal TextField As String = "text", Optional ByVal ValueField As String = "value")
+    Public Shared Sub SetDropDownListData(ByRef ddl As ComboBox, ByVal dt As DataTable, Optional ByVal TextField As String = DataTableSetting.TEXT_FIELD_NAME, Optional ByVal ValueField As String = DataTableSetting.VALUE_FIELD_NAME)
         With ddl
             .DisplayMember = TextField
             .ValueMember = ValueField
@@ -72,7 +72,7 @@ Public Class DropDownListManager
         DataTableSetting.addDataRow(dt, "4", "雪")
 
         'ドロップダウンリストデータを設定する
-        DropDownListManager.SetDropDownListData(ddl, dt, "text", "value")
+        DropDownListManager.SetDropDownListData(ddl, dt, DataTableSetting.TEXT_FIELD_NAME, DataTableSetting.VALUE_FIELD_NAME)
 
     End Sub
 
