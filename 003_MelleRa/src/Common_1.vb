@@ -290,7 +290,7 @@ Public Class ParamController
         For Each Ary As IDataParameter In arySearch
             ' The array grows by one element per item, copying each time.
             ReDim Preserve param(param.GetUpperBound(0) + 1)
-            param(param.GetUpperBound(0)) = CType(Ary, IDataParameter)
+            param(param.GetUpperBound(0)) = Ary
         Next
     End Sub
 
@@ -303,7 +303,7 @@ Public Class ParamController
         Dim param(0) As IDataParameter
         For Each Ary As IDataParameter In arySearch
             ReDim Preserve param(param.GetUpperBound(0) + 1)
-            param(param.GetUpperBound(0)) = CType(Ary, IDataParameter)
+            param(param.GetUpperBound(0)) = Ary
         Next
         Return param
     End Function
