@@ -30,13 +30,11 @@ Namespace DBA
     End Enum
 
     Public Shared Function CreateDatabase() As System.Data.IDbConnection
-      Dim objDataAccess As ICusomDataAccessor = GetConnector()
-      Return objDataAccess.CreateDatabase
+      Return GetConnector().CreateDatabase
     End Function
 
     Public Shared Function CreateCommand() As IDbCommand
-      Dim objDataAccess As ICusomDataAccessor = GetConnector()
-      Return objDataAccess.CreateCommand()
+      Return GetConnector().CreateCommand()
     End Function
 
     ''' <summary>
@@ -49,13 +47,11 @@ Namespace DBA
     End Function
 
     Public Shared Function CreateAdapter() As IDbDataAdapter
-      Dim objDataAccess As ICusomDataAccessor = GetConnector()
-      Return objDataAccess.CreateAdapter()
+      Return GetConnector().CreateAdapter()
     End Function
 
     Public Shared Function CreateParameter() As System.Data.IDataParameter
-      Dim objDataAccess As ICusomDataAccessor = GetConnector()
-      Return objDataAccess.CreateParameter()
+      Return GetConnector().CreateParameter()
     End Function
 
     ''' <summary>
