@@ -24,8 +24,8 @@ Public Class MakingConnection2
         Dim ReturnVal As String
         Dim osVer As OperatingSystem = Environment.OSVersion
         Dim DB As String = String.Empty
-        Dim DB1 As String = String.Empty
-        Dim DB2 As String = String.Empty
+        Dim LoginID As String = String.Empty
+        Dim Password As String = String.Empty
         Dim ServerName2 As String = String.Empty
         ' Only OS major version 6 reads the ini files. Every other version takes the registry
         ' branch below.
@@ -44,41 +44,41 @@ Public Class MakingConnection2
                     GetPrivateProfileString("Reg", "kihon_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kihon_reg.ini")
                     ServerName2 = sb.ToString
                     GetPrivateProfileString("Reg", "kihon_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kihon_reg.ini")
-                    DB1 = sb.ToString
+                    LoginID = sb.ToString
                     GetPrivateProfileString("Reg", "kihon_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kihon_reg.ini")
-                    DB2 = sb.ToString
+                    Password = sb.ToString
                     DB = DBName
                 Case "1"
                     GetPrivateProfileString("Reg", "honmaru_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
                     ServerName2 = sb.ToString
                     GetPrivateProfileString("Reg", "honmaru_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
-                    DB1 = sb.ToString
+                    LoginID = sb.ToString
                     GetPrivateProfileString("Reg", "honmaru_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
-                    DB2 = sb.ToString
+                    Password = sb.ToString
                     DB = DBName
                 Case "2"
                     GetPrivateProfileString("Reg", "ninomaru_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\ninomaru_reg.ini")
                     ServerName2 = sb.ToString
                     GetPrivateProfileString("Reg", "ninomaru_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\ninomaru_reg.ini")
-                    DB1 = sb.ToString
+                    LoginID = sb.ToString
                     GetPrivateProfileString("Reg", "ninomaru_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\ninomaru_reg.ini")
-                    DB2 = sb.ToString
+                    Password = sb.ToString
                     DB = DBName
                 Case "3"
                     GetPrivateProfileString("Reg", "kabuto_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kabuto_reg.ini")
                     ServerName2 = sb.ToString
                     GetPrivateProfileString("Reg", "kabuto_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kabuto_reg.ini")
-                    DB1 = sb.ToString
+                    LoginID = sb.ToString
                     GetPrivateProfileString("Reg", "kabuto_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kabuto_reg.ini")
-                    DB2 = sb.ToString
+                    Password = sb.ToString
                     DB = DBName
                 Case "4"
                     GetPrivateProfileString("Reg", "Tatemono_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\Tatemono_reg.ini")
                     ServerName2 = sb.ToString
                     GetPrivateProfileString("Reg", "Tatemono_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\Tatemono_reg.ini")
-                    DB1 = sb.ToString
+                    LoginID = sb.ToString
                     GetPrivateProfileString("Reg", "Tatemono_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\Tatemono_reg.ini")
-                    DB2 = sb.ToString
+                    Password = sb.ToString
                     DB = DBName
                 ' For NICE the database name comes from the ini file, and the DBName argument
                 ' is ignored.
@@ -86,9 +86,9 @@ Public Class MakingConnection2
                     GetPrivateProfileString("Reg", "eigyou_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
                     ServerName2 = sb.ToString
                     GetPrivateProfileString("Reg", "eigyou_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
-                    DB1 = sb.ToString
+                    LoginID = sb.ToString
                     GetPrivateProfileString("Reg", "eigyou_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
-                    DB2 = sb.ToString
+                    Password = sb.ToString
                     GetPrivateProfileString("Reg", "eigyou_DBName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
                     DB = sb.ToString
                 ' Shizai uses the honmaru login and password. A non-empty ServerName argument
@@ -101,17 +101,17 @@ Public Class MakingConnection2
                         ServerName2 = ServerName
                     End If
                     GetPrivateProfileString("Reg", "honmaru_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
-                    DB1 = sb.ToString
+                    LoginID = sb.ToString
                     GetPrivateProfileString("Reg", "honmaru_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
-                    DB2 = sb.ToString
+                    Password = sb.ToString
                     DB = DBName
             End Select
             ' If server, login or password is empty, or the NICE database name is empty, the code
             ' falls through to the configured connection strings below.
-            If ServerName2 = String.Empty Or DB1 = String.Empty Or DB2 = String.Empty Or (SystemNo = "NICE" And DB = String.Empty) Then
+            If ServerName2 = String.Empty Or LoginID = String.Empty Or Password = String.Empty Or (SystemNo = "NICE" And DB = String.Empty) Then
                 blnRet = False
             Else
-                ComboText = "Data Source=" & ServerName2 & ";User ID=" & DB1 & ";Password=" & DB2 & ";Connection Timeout=60;"
+                ComboText = "Data Source=" & ServerName2 & ";User ID=" & LoginID & ";Password=" & Password & ";Connection Timeout=60;"
                 blnRet = True
             End If
         Else
@@ -132,23 +132,23 @@ Public Class MakingConnection2
                         ' equals String.Empty, so a missing value fails the validity check
                         ' below.
                         ServerName2 = Reg.GetValue("kihon_ServerName")
-                        DB1 = Reg.GetValue("kihon_LoginID")
-                        DB2 = Reg.GetValue("kihon_Password")
+                        LoginID = Reg.GetValue("kihon_LoginID")
+                        Password = Reg.GetValue("kihon_Password")
                         DB = DBName
                     Case "1"
                         ServerName2 = Reg.GetValue("honmaru_ServerName")
-                        DB1 = Reg.GetValue("honmaru_LoginID")
-                        DB2 = Reg.GetValue("honmaru_Password")
+                        LoginID = Reg.GetValue("honmaru_LoginID")
+                        Password = Reg.GetValue("honmaru_Password")
                         DB = DBName
                     Case "2"
                         ServerName2 = Reg.GetValue("ninomaru_ServerName")
-                        DB1 = Reg.GetValue("ninomaru_LoginID")
-                        DB2 = Reg.GetValue("ninomaru_Password")
+                        LoginID = Reg.GetValue("ninomaru_LoginID")
+                        Password = Reg.GetValue("ninomaru_Password")
                         DB = DBName
                     Case "3"
                         ServerName2 = Reg.GetValue("kabuto_ServerName")
-                        DB1 = Reg.GetValue("kabuto_LoginID")
-                        DB2 = Reg.GetValue("kabuto_Password")
+                        LoginID = Reg.GetValue("kabuto_LoginID")
+                        Password = Reg.GetValue("kabuto_Password")
                         DB = DBName
                     ' System 4 reads its ini file under CommonApplicationData even in the
                     ' registry branch.
@@ -159,14 +159,14 @@ Public Class MakingConnection2
                         GetPrivateProfileString("Reg", "Tatemono_ServerName", "", sba, sba.Capacity, readDt1 & "\ExampleSystems\Tatemono_reg.ini")
                         ServerName2 = sba.ToString
                         GetPrivateProfileString("Reg", "Tatemono_LoginID", "", sba, sba.Capacity, readDt1 & "\ExampleSystems\Tatemono_reg.ini")
-                        DB1 = sba.ToString
+                        LoginID = sba.ToString
                         GetPrivateProfileString("Reg", "Tatemono_Password", "", sba, sba.Capacity, readDt1 & "\ExampleSystems\Tatemono_reg.ini")
-                        DB2 = sba.ToString
+                        Password = sba.ToString
                         DB = DBName
                     Case "NICE"
                         ServerName2 = Reg.GetValue("eigyou_ServerName")
-                        DB1 = Reg.GetValue("eigyou_LoginID")
-                        DB2 = Reg.GetValue("eigyou_Password")
+                        LoginID = Reg.GetValue("eigyou_LoginID")
+                        Password = Reg.GetValue("eigyou_Password")
                         DB = Reg.GetValue("eigyou_DBName")
                     Case "Shizai"
                         If ServerName = "" Then
@@ -174,15 +174,15 @@ Public Class MakingConnection2
                         Else
                             ServerName2 = ServerName
                         End If
-                        DB1 = Reg.GetValue("honmaru_LoginID")
-                        DB2 = Reg.GetValue("honmaru_Password")
+                        LoginID = Reg.GetValue("honmaru_LoginID")
+                        Password = Reg.GetValue("honmaru_Password")
                         DB = DBName
                 End Select
                 'レジストリ値が有効かどうか
-                If ServerName2 = String.Empty Or DB1 = String.Empty Or DB2 = String.Empty Or DB = String.Empty Then
+                If ServerName2 = String.Empty Or LoginID = String.Empty Or Password = String.Empty Or DB = String.Empty Then
                     blnRet = False
                 Else
-                    ComboText = "Data Source=" & ServerName2 & ";User ID=" & DB1 & ";Password=" & DB2 & ";Connection Timeout=60;"
+                    ComboText = "Data Source=" & ServerName2 & ";User ID=" & LoginID & ";Password=" & Password & ";Connection Timeout=60;"
                     blnRet = True
                 End If
                 If Reg IsNot Nothing Then Reg.Close()
