@@ -34,75 +34,75 @@ Public Class MakingConnection2
             ' must run before the next call. Values are cut to 255 characters, and a missing
             ' key yields the empty default.
             Dim sb As New System.Text.StringBuilder(256)
-            Dim readDt As String = String.Empty
+            Dim driveRoot As String = String.Empty
             ' Takes the root of the common application data folder as the drive root. For
             ' example, "C:\ProgramData" gives "C:\", so the ini path becomes
             ' "C:\ProgramData\ExampleSystems\...".
-            readDt = System.IO.Path.GetPathRoot(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData))
+            driveRoot = System.IO.Path.GetPathRoot(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData))
             Select Case SystemNo
                 Case "0"
-                    GetPrivateProfileString("Reg", "kihon_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kihon_reg.ini")
+                    GetPrivateProfileString("Reg", "kihon_ServerName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\kihon_reg.ini")
                     ServerName2 = sb.ToString
-                    GetPrivateProfileString("Reg", "kihon_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kihon_reg.ini")
+                    GetPrivateProfileString("Reg", "kihon_LoginID", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\kihon_reg.ini")
                     LoginID = sb.ToString
-                    GetPrivateProfileString("Reg", "kihon_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kihon_reg.ini")
+                    GetPrivateProfileString("Reg", "kihon_Password", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\kihon_reg.ini")
                     Password = sb.ToString
                     DB = DBName
                 Case "1"
-                    GetPrivateProfileString("Reg", "honmaru_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
+                    GetPrivateProfileString("Reg", "honmaru_ServerName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\honmaru_reg.ini")
                     ServerName2 = sb.ToString
-                    GetPrivateProfileString("Reg", "honmaru_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
+                    GetPrivateProfileString("Reg", "honmaru_LoginID", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\honmaru_reg.ini")
                     LoginID = sb.ToString
-                    GetPrivateProfileString("Reg", "honmaru_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
+                    GetPrivateProfileString("Reg", "honmaru_Password", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\honmaru_reg.ini")
                     Password = sb.ToString
                     DB = DBName
                 Case "2"
-                    GetPrivateProfileString("Reg", "ninomaru_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\ninomaru_reg.ini")
+                    GetPrivateProfileString("Reg", "ninomaru_ServerName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\ninomaru_reg.ini")
                     ServerName2 = sb.ToString
-                    GetPrivateProfileString("Reg", "ninomaru_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\ninomaru_reg.ini")
+                    GetPrivateProfileString("Reg", "ninomaru_LoginID", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\ninomaru_reg.ini")
                     LoginID = sb.ToString
-                    GetPrivateProfileString("Reg", "ninomaru_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\ninomaru_reg.ini")
+                    GetPrivateProfileString("Reg", "ninomaru_Password", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\ninomaru_reg.ini")
                     Password = sb.ToString
                     DB = DBName
                 Case "3"
-                    GetPrivateProfileString("Reg", "kabuto_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kabuto_reg.ini")
+                    GetPrivateProfileString("Reg", "kabuto_ServerName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\kabuto_reg.ini")
                     ServerName2 = sb.ToString
-                    GetPrivateProfileString("Reg", "kabuto_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kabuto_reg.ini")
+                    GetPrivateProfileString("Reg", "kabuto_LoginID", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\kabuto_reg.ini")
                     LoginID = sb.ToString
-                    GetPrivateProfileString("Reg", "kabuto_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\kabuto_reg.ini")
+                    GetPrivateProfileString("Reg", "kabuto_Password", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\kabuto_reg.ini")
                     Password = sb.ToString
                     DB = DBName
                 Case "4"
-                    GetPrivateProfileString("Reg", "Tatemono_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\Tatemono_reg.ini")
+                    GetPrivateProfileString("Reg", "Tatemono_ServerName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\Tatemono_reg.ini")
                     ServerName2 = sb.ToString
-                    GetPrivateProfileString("Reg", "Tatemono_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\Tatemono_reg.ini")
+                    GetPrivateProfileString("Reg", "Tatemono_LoginID", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\Tatemono_reg.ini")
                     LoginID = sb.ToString
-                    GetPrivateProfileString("Reg", "Tatemono_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\Tatemono_reg.ini")
+                    GetPrivateProfileString("Reg", "Tatemono_Password", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\Tatemono_reg.ini")
                     Password = sb.ToString
                     DB = DBName
                 ' For NICE the database name comes from the ini file, and the DBName argument
                 ' is ignored.
                 Case "NICE"
-                    GetPrivateProfileString("Reg", "eigyou_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
+                    GetPrivateProfileString("Reg", "eigyou_ServerName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\eigyou_reg.ini")
                     ServerName2 = sb.ToString
-                    GetPrivateProfileString("Reg", "eigyou_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
+                    GetPrivateProfileString("Reg", "eigyou_LoginID", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\eigyou_reg.ini")
                     LoginID = sb.ToString
-                    GetPrivateProfileString("Reg", "eigyou_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
+                    GetPrivateProfileString("Reg", "eigyou_Password", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\eigyou_reg.ini")
                     Password = sb.ToString
-                    GetPrivateProfileString("Reg", "eigyou_DBName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\eigyou_reg.ini")
+                    GetPrivateProfileString("Reg", "eigyou_DBName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\eigyou_reg.ini")
                     DB = sb.ToString
                 ' Shizai uses the honmaru login and password. A non-empty ServerName argument
                 ' replaces only the server.
                 Case "Shizai"
                     If ServerName = "" Then
-                        GetPrivateProfileString("Reg", "honmaru_ServerName", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
+                        GetPrivateProfileString("Reg", "honmaru_ServerName", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\honmaru_reg.ini")
                         ServerName2 = sb.ToString
                     Else
                         ServerName2 = ServerName
                     End If
-                    GetPrivateProfileString("Reg", "honmaru_LoginID", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
+                    GetPrivateProfileString("Reg", "honmaru_LoginID", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\honmaru_reg.ini")
                     LoginID = sb.ToString
-                    GetPrivateProfileString("Reg", "honmaru_Password", "", sb, sb.Capacity, readDt & "ProgramData\ExampleSystems\honmaru_reg.ini")
+                    GetPrivateProfileString("Reg", "honmaru_Password", "", sb, sb.Capacity, driveRoot & "ProgramData\ExampleSystems\honmaru_reg.ini")
                     Password = sb.ToString
                     DB = DBName
             End Select
@@ -154,13 +154,13 @@ Public Class MakingConnection2
                     ' registry branch.
                     Case "4"
                         Dim sba As New System.Text.StringBuilder(256)
-                        Dim readDt1 As String = String.Empty
-                        readDt1 = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData)
-                        GetPrivateProfileString("Reg", "Tatemono_ServerName", "", sba, sba.Capacity, readDt1 & "\ExampleSystems\Tatemono_reg.ini")
+                        Dim commonAppData As String = String.Empty
+                        commonAppData = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData)
+                        GetPrivateProfileString("Reg", "Tatemono_ServerName", "", sba, sba.Capacity, commonAppData & "\ExampleSystems\Tatemono_reg.ini")
                         ServerName2 = sba.ToString
-                        GetPrivateProfileString("Reg", "Tatemono_LoginID", "", sba, sba.Capacity, readDt1 & "\ExampleSystems\Tatemono_reg.ini")
+                        GetPrivateProfileString("Reg", "Tatemono_LoginID", "", sba, sba.Capacity, commonAppData & "\ExampleSystems\Tatemono_reg.ini")
                         LoginID = sba.ToString
-                        GetPrivateProfileString("Reg", "Tatemono_Password", "", sba, sba.Capacity, readDt1 & "\ExampleSystems\Tatemono_reg.ini")
+                        GetPrivateProfileString("Reg", "Tatemono_Password", "", sba, sba.Capacity, commonAppData & "\ExampleSystems\Tatemono_reg.ini")
                         Password = sba.ToString
                         DB = DBName
                     Case "NICE"
