@@ -133,7 +133,7 @@ Public Module Catalog
                 For Each row In rows(name)
                     For k = 0 To width - 1
                         Dim v = row(k)
-                        If TypeOf v Is Date Then v = CDate(v).ToString("yyyy-MM-dd HH:mm:ss.fff")
+                        If TypeOf v Is Date Then v = CDate(v).ToString(SqlFunctions.DateFormat)
                         cmd.Parameters(k).Value = If(v, DBNull.Value)
                     Next
                     cmd.ExecuteNonQuery()

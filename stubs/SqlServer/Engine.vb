@@ -177,7 +177,7 @@ Public Class Engine
 
     Private Shared Function ToSqlite(value As Object) As Object
         If value Is Nothing Then Return DBNull.Value
-        If TypeOf value Is Date Then Return CDate(value).ToString("yyyy-MM-dd HH:mm:ss.fff", Invariant)
+        If TypeOf value Is Date Then Return CDate(value).ToString(SqlFunctions.DateFormat, Invariant)
         If TypeOf value Is Decimal Then
             Dim d = CDec(value)
             If d = Decimal.Truncate(d) AndAlso Math.Abs(d) < 9.0E+18D Then Return CLng(d)
