@@ -251,7 +251,7 @@ Public Class JobTests
         Dim reCover As New brReMitsumoriHyoshi2
         reCover.RegistData(List(Cover("J13-1", "作業中の工事")), List())
         Assert.Equal({"J13-1"}, Numbers(Search(reCover, "SelectListData1B", New Dictionary(Of String, Object) From {
-            {"strKojiName", "作業中"}})))
+            {"strMitsumori_F", "J13-1"}, {"strMitsumori_T", "J13-1"}, {"strKojiName", "作業中"}})))
         Dim reKoji As New brReMitsumoriKoji
         reKoji.RegistData(List(New entityMitsumoriKoji With {.MitsumoriNo = "J13-1", .GyoIchi = 1D, .KojiName = "設備", .DelFlg = 0},
                                New entityMitsumoriKoji With {.MitsumoriNo = "J13-1", .GyoIchi = 2D, .KojiName = "撤去", .DelFlg = 0}), List(), False)
