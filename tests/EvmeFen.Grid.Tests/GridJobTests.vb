@@ -37,7 +37,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub E13_GridSetUpWithKeyMapsAndACurrencyColumn()
+    Public Sub GridSetUpWithKeyMapsAndACurrencyColumn()
         Dim spd = Grid("FpSpread1", 3, 3)
         UI.SpreadCommonMDI.SpreadSettings(spd)
         Assert.Equal(0, spd.ActiveSheet.RowCount)
@@ -52,7 +52,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub E13_InsertedRowIsUndone()
+    Public Sub InsertedRowIsUndone()
         Dim spd = Grid("FpSpread1", 3, 1)
         Dim action As New SpreadInsertAction(spd.ActiveSheet, 1)
         Assert.True(action.PerformUndoAction(spd))
@@ -64,7 +64,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub E13_CornerCellPaintsItsOwnText()
+    Public Sub CornerCellPaintsItsOwnText()
         Dim look As New FarPoint.Win.Spread.Appearance With {.BackColor = Color.White, .ForeColor = Color.Black, .Font = New Font(FontFamily.GenericSansSerif, 10)}
         Dim corner = Paint(New SpreadCornerCell("No."), look, "sheet value")
         Dim plain = Paint(New GeneralCellType(), look, "No.")
@@ -86,7 +86,7 @@ Public Class GridJobTests
     End Function
 
     <Fact>
-    Public Sub E14_PasteOfTwoCellsFillsTheTargetAndKeepsToMaxLength()
+    Public Sub PasteOfTwoCellsFillsTheTargetAndKeepsToMaxLength()
         Dim source = Grid("FpSpread1", 3, 2)
         source.ActiveSheet.Cells(0, 0).Value = "ABCDEFG"
         source.ActiveSheet.Cells(1, 0).Value = "XY"
@@ -103,7 +103,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub E9_ColumnWidthsSavedAndLoadedComeBack()
+    Public Sub ColumnWidthsSavedAndLoadedComeBack()
         Dim spd = Grid("FpSpread1", 1, 3)
         spd.ActiveSheet.Columns(0).Width = 50
         spd.ActiveSheet.Columns(1).Width = 70

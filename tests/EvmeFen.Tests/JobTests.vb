@@ -6,40 +6,40 @@ Public Class JobTests
     Inherits Sandboxed
 
     <Fact>
-    Public Sub E1_DateInTheJapaneseCalendar()
+    Public Sub DateInTheJapaneseCalendar()
         Assert.Equal("R01年05月01日", Converter.ConvDateToJpDate(New Date(2019, 5, 1)))
         Assert.Equal("H31年04月30日", Converter.ConvDateToJpDate(New Date(2019, 4, 30)))
     End Sub
 
     <Fact>
-    Public Sub E1_ByteCutInsideADoubleByteCharacterDropsIt()
+    Public Sub ByteCutInsideADoubleByteCharacterDropsIt()
         Assert.Equal("あい", Converter.CutByte("あいうえお", 5))
     End Sub
 
     <Fact>
-    Public Sub E1_ByteCutOnWholeCharactersKeepsThemAll()
+    Public Sub ByteCutOnWholeCharactersKeepsThemAll()
         Assert.Equal("A", Converter.CutByte("AB", 1))
         Assert.Equal("a・", Converter.CutByte("a・b", 3))
     End Sub
 
     <Fact>
-    Public Sub E2_StringsCutByShiftJisBytesAndCsvFields()
+    Public Sub StringsCutByShiftJisBytesAndCsvFields()
         Assert.Equal("あい", FixedLength.MidB("abあいう", 3, 4))
         Assert.Equal({"a", "b,c", ""}, UI.GetCsvString.SplitCSVString("a,""b,c"","))
     End Sub
 
     <Fact>
-    Public Sub E2_MidBCutInsideADoubleByteCharacterDropsIt()
+    Public Sub MidBCutInsideADoubleByteCharacterDropsIt()
         Assert.Equal("あ", FixedLength.MidB("あいう", 1, 3))
     End Sub
 
     <Fact>
-    Public Sub E2_MidBFromALaterStartDropsTheCutCharacter()
+    Public Sub MidBFromALaterStartDropsTheCutCharacter()
         Assert.Equal("あ", FixedLength.MidB("ABCあいう", 4, 3))
     End Sub
 
     <Fact>
-    Public Sub E3_NumberTextIsNarrowedAndItsDigitsCounted()
+    Public Sub NumberTextIsNarrowedAndItsDigitsCounted()
         Assert.Equal(LogicalCheck.NumberCheckResult.isNormal, LogicalCheck.isNumberString("１,２３４", 4))
         Assert.Equal(LogicalCheck.NumberCheckResult.DecimalLimitOver, LogicalCheck.isDecimalString("12.345", 2, 2))
         Assert.True(Validation.IsNumeric("-1,234.5"))
@@ -48,20 +48,20 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E3_MinusDecimalPassesOnlyWhenAllowed()
+    Public Sub MinusDecimalPassesOnlyWhenAllowed()
         Assert.Equal(LogicalCheck.NumberCheckResult.NotNumber, LogicalCheck.isDecimalString("-1.5", 2, 1))
         Assert.Equal(LogicalCheck.NumberCheckResult.isNormal, LogicalCheck.isDecimalString("-1.5", 2, 1, True))
     End Sub
 
     <Fact>
-    Public Sub E4_TaxOnTopAndIncludedAndRounding()
+    Public Sub TaxOnTopAndIncludedAndRounding()
         Assert.Equal(80D, TaxCalculation.Calculation(1000D, 0.08D, "0"))          ' 外税
         Assert.Equal(80D, TaxCalculation.Calculation(1080D, 0.08D, "1"))          ' 内税
         Assert.Equal(1.24D, Rounding.ToHalfAdjust(1.235D, 2))
     End Sub
 
     <Fact>
-    Public Sub E5_ClosingDatesAndCalendar()
+    Public Sub ClosingDatesAndCalendar()
         Assert.Equal("2024/02/29", DateCalculation.EndDate(31, "2024/01", 1))
         Assert.Equal("2024/03/01", DateCalculation.StartDate(31, "2024/01", 1))
         Dim cal = UI.CalenderSet.SelectCalender(New Date(2024, 12, 30), New Date(2025, 1, 1))
@@ -69,7 +69,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E6_EncryptThenDecrypt()
+    Public Sub EncryptThenDecrypt()
         Dim secret = EncryptDecrypt.EncryptString("本丸パスワード", "key")
         Assert.NotEqual("本丸パスワード", secret)
         Assert.Equal("本丸パスワード", EncryptDecrypt.DecryptString(secret, "key"))
@@ -77,7 +77,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E7_LogEntriesAndTextLinesAreWritten()
+    Public Sub LogEntriesAndTextLinesAreWritten()
         Dim msg = "entry " & Guid.NewGuid().ToString()
         EvmeFen.Logging.Error(msg)
         Dim logDir = Path.GetDirectoryName(New Microsoft.VisualBasic.Logging.FileLogTraceListener().FullLogFileName)
@@ -92,7 +92,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E8_SettingIsCreatedSavedAndLoaded()
+    Public Sub SettingIsCreatedSavedAndLoaded()
         Assert.Equal("", XmlManagement.Load_ConditionValue("", "", "Honmaru", "LoginID", "", "Job8.xml"))
         Assert.True(File.Exists(XmlManagement.GetCurrentDirAppData("") & "Job8.xml"))
         XmlManagement.Save_ConditionValue("", "", "Honmaru", "LoginID", "sa", "", "Job8.xml")
@@ -100,7 +100,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E8_ProgramDataFolderHoldsAFile()
+    Public Sub ProgramDataFolderHoldsAFile()
         ' The company name climbs from the root (/usr/share on Mono) into the run's folder.
         Dim dir = XmlManagement.GetCurrentDirProgramData("Job8", , "\..\.." & Temp.Replace("/", "\") & "\")
         File.WriteAllText(dir & "Job8.xml", "<Job8 />")
@@ -108,7 +108,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E10_RegistryValuesAreRead()
+    Public Sub RegistryValuesAreRead()
         Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\mirizo(株)\本丸EX")
             key.SetValue("ServerName", "127.0.0.1")
         End Using
@@ -120,7 +120,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E10_ServerNameOsVersionAndRunningProcess()
+    Public Sub ServerNameOsVersionAndRunningProcess()
         XmlManagement.Save_ConditionValue("", "", "Honmaru", "ServerName", "127.0.0.1,1433", "", "DataBaseChange.xml")
         Assert.Equal("127.0.0.1,1433", GetServerName.ServerName("1"))
         Assert.Equal("0.0", UI.GetOSVersion.GetWindowsVersion())
@@ -128,14 +128,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E10_AdministratorsMemberFollowsTheMachinesGroups()
+    Public Sub AdministratorsMemberFollowsTheMachinesGroups()
         Dim groups = Run("id", "-Gn").Split(" "c)
         Dim expected = Run("id", "-u") = "0" OrElse groups.Contains("sudo") OrElse groups.Contains("wheel")
         Assert.Equal(expected, Authority.IsAdministratorsMember())
     End Sub
 
     <Fact>
-    Public Sub E11_IniValueWrittenAndRead()
+    Public Sub IniValueWrittenAndRead()
         Dim ini = Path.Combine(Temp, "honmaru_reg.ini")
         Assert.NotEqual(0, UI.GetIniFileCommon.WritePrivateProfileString("Reg", "honmaru_ServerName", "127.0.0.1,1433", ini))
         UI.GetIniFileCommon.WritePrivateProfileString("Reg", "Port", "1433", ini)
@@ -147,7 +147,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E12_ComboSelectedByValueAndTabPagesHidden()
+    Public Sub ComboSelectedByValueAndTabPagesHidden()
         Using form As New Form()
             Dim combo As New ComboBox()
             Dim tabs As New TabControl()
@@ -166,7 +166,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E12_ComboClearedForAValueNotInTheList()
+    Public Sub ComboClearedForAValueNotInTheList()
         Using form As New Form()
             Dim combo As New ComboBox()
             form.Controls.Add(combo)
@@ -177,7 +177,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub E12_ComboSelectedByItsText()
+    Public Sub ComboSelectedByItsText()
         Using form As New Form()
             Dim combo As New ComboBox()
             form.Controls.Add(combo)
