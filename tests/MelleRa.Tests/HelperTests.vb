@@ -12,7 +12,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub M4_HelperRunsSqlInAndOutOfATransaction()
+    Public Sub HelperRunsSqlInAndOutOfATransaction()
         Dim kbn = Guid.NewGuid().ToString("N")
         Dim insert = "INSERT INTO [パスワード詳細設定マスタ] ([内容], [コード], [区分]) VALUES (@内容, @コード, @区分)"
 

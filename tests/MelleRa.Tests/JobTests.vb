@@ -6,13 +6,13 @@ Public Class JobTests
     Inherits Sandboxed
 
     <Fact>
-    Public Sub M1_TextFromDataBaseChangeXml()
+    Public Sub ConnectionTextFromDataBaseChangeXml()
         WriteSection("Honmaru", "127.0.0.1,1433", "sa", "pw")
         Assert.Equal("Data Source=127.0.0.1,1433;User ID=sa;Password=pw;Connection Timeout=60;Initial Catalog=外堀;", MakingConnection.ConnectionText("1", "外堀"))
     End Sub
 
     <Fact>
-    Public Sub M2_TextWithoutDataBaseChangeXml()
+    Public Sub ConnectionTextWithoutDataBaseChangeXml()
         ' PELRIMEX's own file, then the ini file of system "1" (this kernel is 6.x), then app.config.
         WriteSection("PELRIMEX", "127.0.0.1,1434", "px", "pw", "DataBaseChangePELRIMEX.xml")
         Assert.Equal("Data Source=127.0.0.1,1434;User ID=px;Password=pw;Connection Timeout=60;Initial Catalog=PX;", MakingConnection.ConnectionText("PELRIMEX", "PX"))
@@ -25,7 +25,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub M3_ObjectsOfEachConnector()
+    Public Sub ObjectsOfEachConnector()
         ' OleDb is left out: Mono has no OLE DB provider (its OleDbFactory.Instance is Nothing).
         Dim expected = {
             (DbCommon.ConnectionType.SqlServer, "SqlConnection", "SqlCommand", "SqlDataAdapter", "SqlParameter"),
@@ -46,7 +46,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub M5_SqlTextHelpers()
+    Public Sub SqlTextHelpers()
         Assert.Equal("a = 1 AND", SqlCommon.JoinAND("a = 1"))
         Assert.Equal("'O''Neil'", SqlCommon.NullStrConvForVC("O'Neil"))
         Assert.Equal("1,2", SqlCommon.ArrayToSQLString(New ArrayList From {"1", "", " 2 "}))
@@ -56,7 +56,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub M6_ValueOfTheNamedItem()
+    Public Sub ValueOfTheNamedItem()
         Dim dt As New DataTable
         dt.Columns.Add("項目名")
         dt.Columns.Add("値")
@@ -67,7 +67,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub M6_EmptyValueOfTheNamedItem()
+    Public Sub EmptyValueOfTheNamedItem()
         Dim dt As New DataTable
         dt.Columns.Add("項目名")
         dt.Columns.Add("値")
@@ -76,7 +76,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub M7_AppSettings()
+    Public Sub AppSettings()
         Assert.Equal("Data Source=127.0.0.1,1;Initial Catalog=外堀;", ConfigSettings.ConnectString("acSotobori"))
         Assert.Equal("templates/sample.xls", ConfigSettings.Sample_TemplatePath)
         Assert.Equal("-", ConfigSettings.SafeConfigString("appSettings", "Empty", "-"))
