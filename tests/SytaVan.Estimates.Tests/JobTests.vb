@@ -6,7 +6,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J01_SearchListsTheMatchingEstimates()
+    Public Sub SearchListsTheMatchingEstimates()
         Dim br As New brMitsumoriHyoshi2
         br.RegistData(List(Cover("J01-1", "本社ビル改修"), Cover("J01-2", "倉庫新築"), Cover("J01-3", "本社ビル空調")), List())
         Assert.Equal({"J01-1", "J01-3"}, Numbers(Search(br, "SelectListData1B", New Dictionary(Of String, Object) From {
@@ -15,7 +15,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J01_WorkingCopySearchFindsARow()
+    Public Sub WorkingCopySearchFindsARow()
         Dim re As New brReMitsumoriHyoshi2
         Dim working = Cover("J01-R1", "作業中の改修")
         working.KojiKubun2Name = "改修" : working.MitsumoriKinZeikomi = 1100D
@@ -27,7 +27,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J02_CoverRegisteredUpdatedCopiedAndDeleted()
+    Public Sub CoverRegisteredUpdatedCopiedAndDeleted()
         Dim br As New brMitsumoriHyoshi2
         Dim first = Cover("J02-1", "本社改修")
         first.TokuisakiCode = "J02T"
@@ -63,7 +63,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J03_LockTakenAndAllWorkingCopyLocksCleared()
+    Public Sub LockTakenAndAllWorkingCopyLocksCleared()
         Dim br As New brMitsumoriHyoshi2
         br.RegistData(List(Cover("J03-1")), List())
         br.RegistData3(List(New entityMitsumoriHyoshi2 With {.MitsumoriNo = "J03-1", .ShiyoTanmatsu = "PC7"}))
@@ -78,7 +78,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J04_ApprovalStepsAndPendingEstimates()
+    Public Sub ApprovalStepsAndPendingEstimates()
         Dim steps As New brMitsumoriHyoshi5
         Dim stepOf = Function(gyo As Integer, tanto As String, jotai As String) New entityMitsumoriHyoshi5 With {
             .MitsumoriNo = "J04-1", .SyoninKbn = 0, .GyoIchi = gyo, .TantoCD = tanto, .JyotaiCD = jotai, .JyokyoFlg = "0", .DelFlg = 0}
@@ -100,7 +100,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J05_ProjectAndItsRepresentativeEstimate()
+    Public Sub ProjectAndItsRepresentativeEstimate()
         Dim anken As New brAnkenJyoho
         anken.RegistData(List(New entityAnkenJyoho With {.AnkenNo = "J05", .TatemonoMei = "本館", .NyusatsuKin = 5000D,
             .RakusatsuKaisya = "落札社", .Toki01 = "特記"}), List())
@@ -124,7 +124,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J06_CalculationSettingsRegisteredAndOneColumnUpdated()
+    Public Sub CalculationSettingsRegisteredAndOneColumnUpdated()
         Dim br As New brMitsumoriHyoshi1
         br.RegistData(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = "J06-1", .PaternName = "標準", .ShizaiCD = "M1"}), List())
         br.UpdateValue("J06-1", "パターン名称", "特注")
@@ -136,7 +136,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J07_LabourRatesPerEstimate()
+    Public Sub LabourRatesPerEstimate()
         Dim br As New brMitsumoriHyoshi3
         Dim rate = Function(kbn As String, tanka As Decimal) New entityMitsumoriHyoshi3 With {
             .MitsumoriNo = "J07-1", .RomuKbn = kbn, .RomuName = "労務" & kbn, .GenkaTanka = tanka, .UriTanka = tanka * 1.2D, .DelFlg = 0}
@@ -148,7 +148,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J08_CategoryRatesReplacedAndTheDefaultRowUsed()
+    Public Sub CategoryRatesReplacedAndTheDefaultRowUsed()
         Dim br As New brMitsumoriHyoshi4
         Dim rate = Function(cyu As String, rieki As Decimal) New entityMitsumoriHyoshi4 With {
             .MitsumoriNo = "J08-1", .DaiBunruiCD = cyu, .RiekiRitsu = rieki, .DelFlg = 0}
@@ -163,7 +163,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub J09_WorkLinesInsertedBetweenAndRenumbered()
+    Public Sub WorkLinesInsertedBetweenAndRenumbered()
         Dim br As New brMitsumoriKoji
         Dim line = Function(ichi As Decimal, name As String) New entityMitsumoriKoji With {
             .MitsumoriNo = "J09-1", .GyoIchi = ichi, .KojiName = name, .DelFlg = 0}
@@ -182,7 +182,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J10_DetailLinesUpdatedRenumberedCopiedAndDeleted()
+    Public Sub DetailLinesUpdatedRenumberedCopiedAndDeleted()
         Dim br As New brMitsumoriMeisai
         Dim line = Function(no As String, gyo As Decimal, name As String) New entityMitsumoriMeisai With {
             .MitsumoriNo = no, .KojiGyo = 1, .GyoNo = gyo, .HinmokuName = name, .ShizaiMasterCode = "M-" & name, .DelFlg = 0}
@@ -215,7 +215,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J11_SpecTextLinesRenumbered()
+    Public Sub SpecTextLinesRenumbered()
         Dim br As New brMitsumoriShiyoData
         Dim line = Function(gyo As Integer, text As String) New entityMitsumoriShiyoData With {
             .MitsumoriNo = "J11-1", .GyoNo = gyo, .MitsumoriShiyo = text}
@@ -231,7 +231,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J12_InspectionLinesUpdatedByTheirOldNumberAndCopied()
+    Public Sub InspectionLinesUpdatedByTheirOldNumberAndCopied()
         Dim br As New brTenkenMitsumoriMeisai
         Dim line = Function(gyo As Decimal, name As String) New entityTenkenMitsumoriMeisai With {
             .MitsumoriNo = "J12-1", .KojiGyo = 1, .GyoNo = gyo, .HinmokuName = name, .DelFlg = 0}
@@ -247,7 +247,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J13_WorkingCopyEditedThenCommittedToTheLiveEstimate()
+    Public Sub WorkingCopyEditedThenCommittedToTheLiveEstimate()
         Dim reCover As New brReMitsumoriHyoshi2
         reCover.RegistData(List(Cover("J13-1", "作業中の工事")), List())
         Assert.Equal({"J13-1"}, Numbers(Search(reCover, "SelectListData1B", New Dictionary(Of String, Object) From {
@@ -283,7 +283,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J14_WholeEstimateCopiedTableByTable()
+    Public Sub WholeEstimateCopiedTableByTable()
         Dim no = "J14-1"
         Call New brMitsumoriHyoshi2().RegistData(List(Cover(no, "複写元")), List())
         Call New brMitsumoriHyoshi1().RegistData(List(New entityMitsumoriHyoshi1 With {.MitsumoriNo = no, .PaternName = "標準"}), List())
