@@ -14,7 +14,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub J15_TemplatesOfWorkItemsAndOfDetailLinesRegisteredReadAndDeleted()
+    Public Sub TemplatesOfWorkItemsAndOfDetailLinesRegisteredReadAndDeleted()
         Dim kanri As New brHinagataKosyuKanriFile, kosyu As New brHinagataKosyuFile
         kanri.RegistData(New ArrayList From {New entityHinagataKosyuKanriFile With {.GyoNo = 1, .MeisaiTsunagiKubun = 1501,
             .HinagataMeisyo = "事務所改修", .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"},
@@ -48,7 +48,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J16_SetOfDetailLinesRegisteredUpdatedAndDeleted()
+    Public Sub SetOfDetailLinesRegisteredUpdatedAndDeleted()
         Dim kanri As New brSetMeisaiKanri, lines As New brSetMeisaiFile
         Dim head As New entitySetMeisaiKanri With {.GyoNo = 3, .MeisaiTsunagiKbn = 1601, .HinagataMei = "分電盤セット", .Bunrui = "電気",
             .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"}
@@ -76,7 +76,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J17_AutomaticProcessingPatternsRegisteredSearchedUpdatedAndDeleted()
+    Public Sub AutomaticProcessingPatternsRegisteredSearchedUpdatedAndDeleted()
         Dim kanri As New brJidousyoriKanri, lines As New brJidousyoriMeisaiFile
         Dim standard As New entityJidousyoriKanri With {.ID = 1701, .Ichi = 2, .PatternMei = "標準", .Bunrui = "電気", .SyokeigyoHassei = True,
             .MitsumoriHasuketa = "100", .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"}
@@ -103,7 +103,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J18_SpecificationTemplateRegisteredRenamedAndCutFromALine()
+    Public Sub SpecificationTemplateRegisteredRenamedAndCutFromALine()
         Dim kanri As New brMitsumoriShiyoKanri, lines As New brMitsumoriShiyoFile
         Dim head As New entityMitsumoriShiyoKanri With {.GyoNo = 18, .MeisaiTsunagiKbn = 1801, .PatternMei = "標準仕様",
             .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"}
@@ -127,7 +127,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J18_SpecificationTemplateWithoutDatesReadAndRenamed()
+    Public Sub SpecificationTemplateWithoutDatesReadAndRenamed()
         Dim kanri As New brMitsumoriShiyoKanri
         kanri.RegistData(New ArrayList From {New entityMitsumoriShiyoKanri With {.GyoNo = 28, .MeisaiTsunagiKbn = 2801, .PatternMei = "日付なし"}}, New ArrayList)
         Dim head = kanri.SelectUserEntity("28")
@@ -138,7 +138,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J19_InspectionCostPatternsListedByLinePositionUpdatedAndDeleted()
+    Public Sub InspectionCostPatternsListedByLinePositionUpdatedAndDeleted()
         Dim kanri As New brTenkenKeihiKeisanKanri, lines As New brTenkenKeihiKeisanMeisaiFile
         Dim regular As New entityTenkenKeihikeisanKanri With {.ID = 1901, .Gyoichi = 2, .PatternMei = "定期点検", .HasuKeta = "10", .HasuHoho = "切捨",
             .SuryoSet = True, .TorokuBi = Day, .KoshinBi = Day, .TorokuUser = "PC1", .KoshinUser = "PC1"}
@@ -165,7 +165,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J20_EstimatePatternWithCategoryRatesAndLabourRates()
+    Public Sub EstimatePatternWithCategoryRatesAndLabourRates()
         Dim pattern As New brPatternSettei, rates As New BRPatternSyosaiSettei, labour As New brPatternRoumuTanka
         Dim code As Integer
         pattern.RegistData1(New ArrayList From {New entityPatternSettei With {.Ichi = 1, .PatternMeisyo = "公共工事", .Biko = "標準", .Bunrui = "官庁"}},
@@ -205,7 +205,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J24_DetailRemarksWithAdjustmentRatesRegisteredRenumberedAndDeleted()
+    Public Sub DetailRemarksWithAdjustmentRatesRegisteredRenumberedAndDeleted()
         Dim remarks As New brMitsumoriMeisaiBiko, remarks2 As New brMitsumoriMeisaiBiko2
         remarks.RegistData1(New ArrayList From {
             New entityMitsumoriMeisaiBiko With {.GyoIchi = 7, .BikoMeisyo = "高所作業", .BugakariCyoseiRitsu = 1.2D, .TankaCyoseiRitsu = "1.1", .DelFlg = 0, .TorokuBi = Day, .KoshinBi = Day},
@@ -230,7 +230,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J24_RemarkSavedBackKeepsItsPosition()
+    Public Sub RemarkSavedBackKeepsItsPosition()
         Dim remarks As New brMitsumoriMeisaiBiko
         remarks.RegistData1(New ArrayList From {
             New entityMitsumoriMeisaiBiko With {.GyoIchi = 81, .BikoMeisyo = "J24養生", .BugakariCyoseiRitsu = 1D, .TankaCyoseiRitsu = "1", .DelFlg = 0, .TorokuBi = Day, .KoshinBi = Day},
@@ -248,7 +248,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub J26_EstimateStatusesRegisteredInTheOpenSystemRecodedAndListedByCode()
+    Public Sub EstimateStatusesRegisteredInTheOpenSystemRecodedAndListedByCode()
         Dim br As New brJyokyo
         br.RegistData1(New ArrayList From {Status("20", "見積中", "Blue"), Status("10", "受付", "Black"), Status("30", "失注", "Gray")}, New ArrayList)
         Dim lost = Status("40", "失注", "Red")
@@ -273,12 +273,12 @@ Public Class JobTests
     End Property
 
     <Theory, MemberData(NameOf(HyoshiToroku))>
-    Public Sub J21_CoverPickListRegisteredListedUpdatedAndDeleted(name As String)
+    Public Sub CoverPickListRegisteredListedUpdatedAndDeleted(name As String)
         PickLists.RoundTrip(name)
     End Sub
 
     <Fact>
-    Public Sub J21_CoverPickListEntryRegisteredWithoutAnUpdateDate()
+    Public Sub CoverPickListEntryRegisteredWithoutAnUpdateDate()
         Dim br As New brHyoshiToroku_TokkiJikou03
         PickLists.Clear(br)
         br.RegistData(New ArrayList From {New entityMast With {.Ichi = "1", .Meisyo = "新規", .TorokuBi = Day, .TorokuUser = "PC1"}}, New ArrayList)
@@ -287,18 +287,18 @@ Public Class JobTests
     End Sub
 
     <Theory, InlineData("brSokatsuToroku_Biko"), InlineData("brSokatsuToroku_Maker")>
-    Public Sub J22_SummaryPickListRegisteredListedUpdatedAndDeleted(name As String)
+    Public Sub SummaryPickListRegisteredListedUpdatedAndDeleted(name As String)
         PickLists.RoundTrip(name)
     End Sub
 
     <Theory, InlineData("brCommentMaster"), InlineData("brMitsumoriMeisaiHinmei"), InlineData("brMitsumoriMeisaiKikaku"),
         InlineData("brMitsumoriMeisaiShiyo"), InlineData("brHinmeiKbn2Master")>
-    Public Sub J23_DetailPickListRegisteredListedUpdatedAndDeleted(name As String)
+    Public Sub DetailPickListRegisteredListedUpdatedAndDeleted(name As String)
         PickLists.RoundTrip(name)
     End Sub
 
     <Fact>
-    Public Sub J25_NegotiationClassRegisteredListedUpdatedAndDeleted()
+    Public Sub NegotiationClassRegisteredListedUpdatedAndDeleted()
         PickLists.RoundTrip("brSyodanKbnMaster")
     End Sub
 
