@@ -1,6 +1,6 @@
 Imports MelleRa.DBA
 
-''' <summary>J35-J39: the calculation parameter masters on 外堀.</summary>
+''' <summary>The calculation parameter masters on 外堀.</summary>
 <Collection("stand-in")>
 Public Class CalculationTests
 
@@ -8,7 +8,7 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
-    Public Sub J35_RoundingRulesAreKeptByCode()
+    Public Sub RoundingRulesAreKeptByCode()
         Dim br As New brMarumeSettei
         br.RegistData1(L(New entityMarumeSettei With {.Code = "1", .IchiMeisyo = "一位", .SyoriMeisyo = "切り捨て"},
                          New entityMarumeSettei With {.Code = "2", .IchiMeisyo = "十位", .SyoriMeisyo = "四捨五入"}), L())
@@ -20,7 +20,7 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
-    Public Sub J36_AmountRatesAreKeptByCode()
+    Public Sub AmountRatesAreKeptByCode()
         Dim br As New brKingakuRitsuCyosei
         br.RegistData1(L(New entityKingakuRitsuCyosei With {.Code = "A", .Meisyo = "値引", .Ritsu = 0.95D}), L())
         br.RegistData1(L(New entityKingakuRitsuCyosei With {.Code = "B", .Meisyo = "割増", .Ritsu = 1.1D}),
@@ -33,7 +33,7 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
-    Public Sub J37_CompositeUnitPriceSettingsPerMaterialMaster()
+    Public Sub CompositeUnitPriceSettingsPerMaterialMaster()
         Dim br As New brFukugoTankaSettei
         br.RegistData1(L(New entityFukugoTankaSettei With {.ShizaiMasterFileName = "大手門", .Ichi = 2, .ShiyoUmu = 1, .CyuBunruiCode = "C2", .HasuuCyoseiKeta = "十位"},
                          New entityFukugoTankaSettei With {.ShizaiMasterFileName = "大手門", .Ichi = 1, .ShiyoUmu = 1, .CyuBunruiCode = "C1", .HasuuCyoseiKeta = "一位"},
@@ -46,7 +46,7 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
-    Public Sub J38_FormulaTablesAreReplacedTrimmedAndSearched()
+    Public Sub FormulaTablesAreReplacedTrimmedAndSearched()
         Dim henkan As New brKeisanshikiHenkanMaster
         henkan.DeleteData()
         henkan.RegistData(L(New entityKeisanshikiHenkanMaster With {.Shikichi = "L1", .SyosuKeta = 2, .Row = 1, .Clear = True, .Setsumei = "長さ", .Shiyo = True},
@@ -72,7 +72,7 @@ Public Class CalculationTests
     End Sub
 
     <Fact>
-    Public Sub J39_RankLinksTakeANewPatternName()
+    Public Sub RankLinksTakeANewPatternName()
         ' The ranks come with the system; the program only renames their patterns.
         For Each rank In {"A", "B"}
             Helper.ExecuteNonQuery(Helper.GetConnection(), CommandType.Text, "INSERT INTO ランク連携マスタ (ランク, パターン名称) VALUES (@Rank, '')",

@@ -1,4 +1,4 @@
-''' <summary>J27-J29: 大/中分類, 工種名称 and 工種関連分類, 労務名称 on 外堀.</summary>
+''' <summary>大/中分類, 工種名称 and 工種関連分類, 労務名称 on 外堀.</summary>
 <Collection("stand-in")>
 Public Class ClassificationTests
 
@@ -6,7 +6,7 @@ Public Class ClassificationTests
     End Sub
 
     <Fact>
-    Public Sub J27_CategoriesOfAWorkTypeComeFromTheLinkTable()
+    Public Sub CategoriesOfAWorkTypeComeFromTheLinkTable()
         Dim dai As New brDaibunruiMaster
         dai.RegistData1(L(New entityDaibunruiMaster With {.DaibunruiCode = "D1", .DaiBunruiMeisyo = "電気", .DelFlg = 0, .TorokuBi = #2024-04-01#}), L())
         Dim cyu As New brCyubunruiMaster
@@ -45,7 +45,7 @@ Public Class ClassificationTests
     End Sub
 
     <Fact>
-    Public Sub J28_WorkTypeNamesAreRegisteredRenamedAndPurged()
+    Public Sub WorkTypeNamesAreRegisteredRenamedAndPurged()
         Dim br As New brKosyuMeisyo
         br.RegistData1(L(New entityKosyuMeisyo With {.KosyuCode = "001", .KosyuMeisyo = "電気設備工事", .TorokuUser = "山本", .DelFlg = 0},
                          New entityKosyuMeisyo With {.KosyuCode = "002", .KosyuMeisyo = "空調設備工事", .TorokuUser = "山本", .DelFlg = 0}), L())
@@ -58,14 +58,14 @@ Public Class ClassificationTests
     End Sub
 
     <Fact>
-    Public Sub J28_WorkTypeLinkReadsBackItsPosition()
+    Public Sub WorkTypeLinkReadsBackItsPosition()
         Dim link As New brKosyuKanrenBunrui
         link.RegistData1(L(New entityKosyuKanrenBunrui With {.KosyuCode = "K28", .GyoIchi = 2, .CyuBunruiCode = "C28"}), L())
         Assert.Equal(2, link.SelectUserEntity1("K28", "C28").GyoIchi)
     End Sub
 
     <Fact>
-    Public Sub J29_LabourTypesAreListedByKubun()
+    Public Sub LabourTypesAreListedByKubun()
         Dim br As New brRoumuSyurui
         br.RegistData1(L(New entityRoumuSyurui With {.RoumuKubun = "R2", .RoumuMeisyo = "電工", .DelFlg = 0},
                          New entityRoumuSyurui With {.RoumuKubun = "R1", .RoumuMeisyo = "配管工", .DelFlg = 0}), L())

@@ -1,4 +1,4 @@
-''' <summary>J30: 品目規格マスタ on the material-master database the caller names (大手門 here).</summary>
+''' <summary>品目規格マスタ on the material-master database the caller names (大手門 here).</summary>
 <Collection("stand-in")>
 Public Class ItemMasterTests
 
@@ -16,7 +16,7 @@ Public Class ItemMasterTests
     End Function
 
     <Fact>
-    Public Sub J30_ItemsAreSearchedGroupedAndDescribed()
+    Public Sub ItemsAreSearchedGroupedAndDescribed()
         br.RegistData1(L(Item(1, "C1", 1, 1, "VVFケーブル", "2C"), Item(2, "C1", 1, 2, "VVFケーブル", "3C"),
                          Item(3, "C1", 2, 1, "電線管", "19"), Item(4, "C2", 1, 1, "アース線", "5.5")), L(), Db)
         Dim earth = Item(4, "C2", 1, 1, "アース線", "5.5") : earth.EarthsenKubun = "1" : earth.KijunTanka = 80D
@@ -48,7 +48,7 @@ Public Class ItemMasterTests
     End Sub
 
     <Fact>
-    Public Sub J30_OrderIsShiftedRenumberedAndMoved()
+    Public Sub OrderIsShiftedRenumberedAndMoved()
         br.RegistData1(L(Item(1, "C1", 1, 5, "A", "a"), Item(2, "C1", 1, 9, "B", "b"), Item(3, "C1", 4, 1, "C", "c"),
                          Item(4, "C1", 7, 1, "D", "d")), L(), Db)
         br.RegistData3("C1", "1", 10, "9", "", Db)                      ' 9 -> 19
@@ -94,7 +94,7 @@ Public Class ItemMasterTests
     End Sub
 
     <Fact>
-    Public Sub J30_BothPriceBookCodesAreLinkedAtOnce()
+    Public Sub BothPriceBookCodesAreLinkedAtOnce()
         br.RegistData1(L(Item(1, "C1", 1, 1, "A", "a")), L(), Db)
         br.RegistData6("", "1", "KB1", "", False, Db)
         br.RegistData6("", "1", "KB2", "SS2", True, Db)

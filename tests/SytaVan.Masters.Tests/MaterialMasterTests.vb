@@ -1,4 +1,4 @@
-''' <summary>J31-J32: 施工区分 and 設置場所 on the named material master, the registry of material masters.</summary>
+''' <summary>施工区分 and 設置場所 on the named material master, the registry of material masters.</summary>
 <Collection("stand-in")>
 Public Class MaterialMasterTests
 
@@ -12,7 +12,7 @@ Public Class MaterialMasterTests
     End Function
 
     <Fact>
-    Public Sub J31_ConstructionClassesAndTheirLocationRates()
+    Public Sub ConstructionClassesAndTheirLocationRates()
         Dim seko As New brSekokbnMaster
         seko.RegistData1(L(New entitySekokbnMaster With {.SekoKbn = "01", .Meisyo = "屋内"}, New entitySekokbnMaster With {.SekoKbn = "02", .Meisyo = "屋外"},
                            New entitySekokbnMaster With {.SekoKbn = "03", .Meisyo = "地中", .DelFlg = 1}), L(), Db)
@@ -45,7 +45,7 @@ Public Class MaterialMasterTests
     End Sub
 
     <Fact>
-    Public Sub J32_MaterialMastersAreFoundByCodeFileAndName()
+    Public Sub MaterialMastersAreFoundByCodeFileAndName()
         Dim br As New brShizaiMasterMeisyoFile
         br.RegistData1(L(New entityShizaiMasterMeisyoFile With {.CD = "01", .Meisyo = "本社資材", .FileName = "大手門", .ServerName = ""},
                          New entityShizaiMasterMeisyoFile With {.CD = "02", .Meisyo = "支店資材", .FileName = "福岡", .ServerName = "127.0.0.1"}), L())

@@ -1,4 +1,4 @@
-''' <summary>J33: the MP material master (DB MPマスタ) and its maker/category pick-lists.</summary>
+''' <summary>The MP material master (DB MPマスタ) and its maker/category pick-lists.</summary>
 <Collection("stand-in")>
 Public Class MpMasterTests
 
@@ -15,7 +15,7 @@ Public Class MpMasterTests
     End Function
 
     <Fact>
-    Public Sub J33_MaterialsAndTheirPickListsAreKeptInMpMaster()
+    Public Sub MaterialsAndTheirPickListsAreKeptInMpMaster()
         Dim br As New brMpMaster
         br.RegistData(L(Goods("A社", "電線", "VVF", "P1", 100D, "2024/05/01"), Goods("B社", "電線", "CV", "P2", 300D, "2024/04/01"),
                         Goods("A社", "器具", "照明", "P3", 900D, "2024/06/01")), L())

@@ -1,6 +1,6 @@
 Imports MelleRa.DBA
 
-''' <summary>J45-J48: passwords and groups, permission items and settings, staff scopes, approval configuration (外堀).</summary>
+''' <summary>Passwords and groups, permission items and settings, staff scopes, approval configuration (外堀).</summary>
 <Collection("stand-in")>
 Public Class PasswordTests
 
@@ -15,7 +15,7 @@ Public Class PasswordTests
     End Function
 
     <Fact>
-    Public Sub J45_UsersAndGroupsAreRegisteredAndAPasswordChanged()
+    Public Sub UsersAndGroupsAreRegisteredAndAPasswordChanged()
         Dim users As New brPasswordKanriM, groups As New brPasswordKanriMG
         groups.RegistData(L(New entityPasswordKanriMG With {.ID = "G1", .Name = "管理者", .KanriFlg = True, .TorokuBi = Stamp, .KoshinBi = Stamp, .IDU = ""},
                             New entityPasswordKanriMG With {.ID = "G2", .Name = "営業", .KanriFlg = False, .TorokuBi = Stamp, .KoshinBi = Stamp, .IDU = ""}), L())
@@ -58,7 +58,7 @@ Public Class PasswordTests
     End Sub
 
     <Fact>
-    Public Sub J46_PermissionItemsAndPerPasswordSettings()
+    Public Sub PermissionItemsAndPerPasswordSettings()
         ' The item definitions come with the system; nothing in the program writes them.
         AddItem("M01", "1", "1", "見積入力", "1")
         AddItem("M02", "1", "2", "見積一覧", "1")
@@ -120,7 +120,7 @@ Public Class PasswordTests
     End Sub
 
     <Fact>
-    Public Sub J47_StaffScopesPerPasswordAndKubun()
+    Public Sub StaffScopesPerPasswordAndKubun()
         Dim tanto As New brPasswordSyosai_Tanto, daiko As New brPasswordSyosaiSM_Tanto
         tanto.RegistData(L(New entityPasswordSyosai_Tanto With {.Password = "pw1", .Group = False, .Kbn = "1", .TantoCD = "T02", .TorokuBi = Stamp, .KoshinBi = Stamp},
                            New entityPasswordSyosai_Tanto With {.Password = "pw1", .Group = False, .Kbn = "1", .TantoCD = "T01", .TorokuBi = Stamp, .KoshinBi = Stamp},
@@ -149,7 +149,7 @@ Public Class PasswordTests
     End Function
 
     <Fact>
-    Public Sub J48_ApproverGroupsRoutesAndNotices()
+    Public Sub ApproverGroupsRoutesAndNotices()
         Dim gm As New brSyoninKanriGM, m As New brSyoninKanriM
         Assert.Equal("False", m.isExists())
         gm.RegistData(L(New entitySyoninKanriGM With {.ID = "A", .Name = "課長", .TorokuBi = Stamp, .KoshinBi = Stamp, .IDU = ""},

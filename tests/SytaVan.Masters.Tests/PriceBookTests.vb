@@ -1,6 +1,6 @@
 Imports MelleRa.DBA
 
-''' <summary>J34: the published price books 建設物価 (DB 建設物価マスタ) and 積算資料 (DB 積算資料マスタ), edition by edition.</summary>
+''' <summary>The published price books 建設物価 (DB 建設物価マスタ) and 積算資料 (DB 積算資料マスタ), edition by edition.</summary>
 <Collection("stand-in")>
 Public Class PriceBookTests
 
@@ -15,7 +15,7 @@ Public Class PriceBookTests
     End Sub
 
     <Fact>
-    Public Sub J34_KensetsuBukkaEditionsAreLoadedReadAndDropped()
+    Public Sub KensetsuBukkaEditionsAreLoadedReadAndDropped()
         Dim rireki As New brKensetsuBukkaRirekiMaster
         rireki.RegistData1(L(New entityKensetsuBukkaRirekiMaster With {.Code = 1, .Meisyo = "2024年春", .TorokuBi = #2024-04-01#},
                              New entityKensetsuBukkaRirekiMaster With {.Code = 2, .Meisyo = "2024年秋", .TorokuBi = #2024-10-01#}), L())
@@ -50,7 +50,7 @@ Public Class PriceBookTests
     End Sub
 
     <Fact>
-    Public Sub J34_SekisanShiryoEditionsAreLoadedReadAndDropped()
+    Public Sub SekisanShiryoEditionsAreLoadedReadAndDropped()
         Dim rireki As New brSekisanShiryoRirekiMaster
         rireki.RegistData1(L(New entitySekisanShiryoRirekiMaster With {.Code = 5, .Meisyo = "5月号", .TorokuBi = #2024-05-01#, .DelFlg = 0},
                              New entitySekisanShiryoRirekiMaster With {.Code = 6, .Meisyo = "6月号", .TorokuBi = #2024-06-01#, .DelFlg = 1}), L())

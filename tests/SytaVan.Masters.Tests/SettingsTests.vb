@@ -1,6 +1,6 @@
 Imports MelleRa.DBA
 
-''' <summary>J40-J44: own company, print settings, screen labels, system settings and the schema/session lists.</summary>
+''' <summary>Own company, print settings, screen labels, system settings and the schema/session lists.</summary>
 <Collection("stand-in")>
 Public Class SettingsTests
 
@@ -8,7 +8,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J40_OwnCompaniesAndTheirPrintedLines()
+    Public Sub OwnCompaniesAndTheirPrintedLines()
         Dim kanri As New brJisyameiKanri
         kanri.RegistData(L(New entityJisyameiKanri With {.JisyaCD = "1", .KanriMei = "本社", .Hyojijun = 2, .Bunrui = "見積", .DelFlg = 0, .TorokuBi = Today, .KoshinBi = Today},
                            New entityJisyameiKanri With {.JisyaCD = "2", .KanriMei = "支店", .Hyojijun = 1, .Bunrui = "見積", .DelFlg = 0, .TorokuBi = Today, .KoshinBi = Today},
@@ -34,7 +34,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J41_PrintSettingsPerTerminalAndPerKubun()
+    Public Sub PrintSettingsPerTerminalAndPerKubun()
         Dim hyojun As New brMitsumoriInsatsuHyojunMaster
         hyojun.RegistData(L(New entityMitsumoriInsatsuHyojunMaster With {.TanmatsuNo = "PC01", .InsatsuFlg = "1", .Busu = 2, .TeisyutsusakiKeisyo = "御中", .JisyaCode = 1, .JisyameiInji = True},
                             New entityMitsumoriInsatsuHyojunMaster With {.TanmatsuNo = "PC02", .Busu = 1, .JisyaCode = 99999999}), L())
@@ -65,7 +65,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J41_NoTerminalGetsNoPrintSettings()
+    Public Sub NoTerminalGetsNoPrintSettings()
         Dim hyojun As New brMitsumoriInsatsuHyojunMaster
         hyojun.RegistData(L(New entityMitsumoriInsatsuHyojunMaster With {.TanmatsuNo = "PC03", .Busu = 1}), L())
         Assert.Null(hyojun.SelectUserEntity(""))
@@ -78,7 +78,7 @@ Public Class SettingsTests
     End Function
 
     <Fact>
-    Public Sub J42_ScreenLabelsAreRenamedByKeyAndByStandardName()
+    Public Sub ScreenLabelsAreRenamedByKeyAndByStandardName()
         Dim br As New brHyojiMeisyo
         br.RegistData(L(Label("1", "品名", "品名", 1), Label("2", "規格", "規格", 2), Label("3", "数量", "数量", 3)), L())
         br.RegistData(L(), L(Label("1", "品名", "商品名", 1)))
@@ -100,7 +100,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J43_SystemSettingsAreReadAndUpdatedByKubunAndIchi()
+    Public Sub SystemSettingsAreReadAndUpdatedByKubunAndIchi()
         Dim br As New brSystemSetteiFile
         br.RegistData(L(New entitySystemSetteiFile With {.Kubun = "消費税", .Ichi = "1", .Settei01 = "10", .Settei02 = "2019/10/01"},
                         New entitySystemSetteiFile With {.Kubun = "消費税", .Ichi = "2", .Settei01 = "8", .Settei02 = "2014/04/01"},
@@ -115,7 +115,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J44_TablesColumnsDatabasesAndSessionsComeFromTheCatalog()
+    Public Sub TablesColumnsDatabasesAndSessionsComeFromTheCatalog()
         Dim br As New brSysobjects
         Helper.ExecuteNonQuery(Helper.GetConnection(), CommandType.Text, "INSERT INTO 丸め設定ファイル (コード) VALUES ('J44')")
         Dim tables = br.SelectListData("2")
