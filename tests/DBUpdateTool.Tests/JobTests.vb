@@ -6,8 +6,9 @@ Imports DBUpdateTool
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' D1-D4 through frmMain as the program shows it, with DataBaseChange.xml pointing Honmaru at the
-''' SQL Server stand-in (db/外堀 starts with 自動処理管理ファイル's third column named ﾊﾟﾀｰﾝ名称).
+''' The tool's start, connection check, column check and update through frmMain as the program shows
+''' it, with DataBaseChange.xml pointing Honmaru at the SQL Server stand-in (db/外堀 starts with
+''' 自動処理管理ファイル's third column named ﾊﾟﾀｰﾝ名称).
 ''' </summary>
 Public Class JobTests
     Implements IClassFixture(Of StandIn)
