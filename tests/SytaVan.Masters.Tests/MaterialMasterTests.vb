@@ -15,7 +15,7 @@ Public Class MaterialMasterTests
     Public Sub ConstructionClassesAndTheirLocationRates()
         Dim seko As New brSekokbnMaster
         seko.RegistData1(L(New entitySekokbnMaster With {.SekoKbn = "01", .Meisyo = "屋内"}, New entitySekokbnMaster With {.SekoKbn = "02", .Meisyo = "屋外"},
-                           New entitySekokbnMaster With {.SekoKbn = "03", .Meisyo = "地中", .DelFlg = 1}), L(), Db)
+                           New entitySekokbnMaster With {.SekoKbn = "03", .Meisyo = "地中", .DelFlg = entitySekokbnMaster.DelFlgData.isDelete}), L(), Db)
         seko.RegistData1(L(), L(New entitySekokbnMaster With {.SekoKbn = "04", .SekoKbn2 = "02", .Meisyo = "屋外露出"}), Db)
         Assert.Equal(3, seko.Exists(Db))
         Assert.Equal({"01", "04"}, Col(seko.SelectListData0(Db), "施工区分"))
