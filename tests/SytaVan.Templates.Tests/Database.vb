@@ -15,13 +15,6 @@ Public Class Database
         End Using
     End Sub
 
-    ''' <summary>The rows a statement on 外堀 gives, for checks the BR classes don't offer.</summary>
-    Public Shared Function Rows(sql As String, ParamArray values() As Object) As DataRow()
-        Dim params = values.Select(Function(v, i) Helper.CreateHasSettedParameter("@P" & i, v)).ToArray()
-        Dim ds = Helper.ExecuteDataset(Helper.GetConnection("1", "外堀"), CommandType.Text, sql, params)
-        Return ds.Tables(0).Rows.Cast(Of DataRow)().ToArray()
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Dispose()
     End Sub
