@@ -360,7 +360,7 @@ Public Class dbaHyoshiToroku_TokkiJikou01
         params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        If CDate(entity.KoshinBi) = Nothing Then
+        If entity.KoshinBi = Nothing Then
             params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
         Else
             params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
@@ -488,7 +488,7 @@ Public Class dbaHyoshiToroku_TokkiJikou01
 
         ' An unset Date equals Date.MinValue (0001/01/01), which lies below the SQL Server
         ' datetime range, so it is sent as NULL instead.
-        If CDate(entity.KoshinBi) = Nothing Then
+        If entity.KoshinBi = Nothing Then
             params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
         Else
             params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)

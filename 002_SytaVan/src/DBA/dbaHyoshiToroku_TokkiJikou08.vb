@@ -361,7 +361,7 @@ Public Class dbaHyoshiToroku_TokkiJikou08
         Params(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
         Params(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
         Params(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
-        If entity.KoshinBi = CDate(Date.MinValue) Then
+        If entity.KoshinBi = Date.MinValue Then
             Params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
         Else
             Params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
@@ -541,7 +541,7 @@ Public Class dbaHyoshiToroku_TokkiJikou08
 
         ' A minimum date is treated as "no update date" and is stored as NULL rather than as a
         ' real value.
-        If entity.KoshinBi = CDate(Date.MinValue) Then
+        If entity.KoshinBi = Date.MinValue Then
             Params(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
         Else
             Params(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)

@@ -408,21 +408,21 @@ Namespace DBA
             ' This overload neither opens, commits nor rolls back. The caller owns the
             ' transaction, which lets several inserts or deletes share one unit of work.
             Dim prms(6) As IDataParameter
-            prms(0) = Helper.CreateHasSettedParameter("Ichi", CType(entity.Ichi, String))
-            prms(1) = Helper.CreateHasSettedParameter("Name", CType(entity.Meisyo, String))
-            prms(2) = Helper.CreateHasSettedParameter("DelFlg", CType(entity.DelFlg, Integer))
+            prms(0) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
+            prms(1) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
+            prms(2) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
             If entity.TorokuBi = Nothing Then
                 prms(3) = Helper.CreateHasSettedParameter("TorokuBi", DBNull.Value)
             Else
-                prms(3) = Helper.CreateHasSettedParameter("TorokuBi", CType(entity.TorokuBi, Date))
+                prms(3) = Helper.CreateHasSettedParameter("TorokuBi", entity.TorokuBi)
             End If
             If entity.KoshinBi = Nothing Then
                 prms(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
             Else
-                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", CType(entity.KoshinBi, Date))
+                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
             End If
-            prms(5) = Helper.CreateHasSettedParameter("TorokuUser", CType(entity.TorokuUser, String))
-            prms(6) = Helper.CreateHasSettedParameter("KoshinUser", CType(entity.KoshinUser, String))
+            prms(5) = Helper.CreateHasSettedParameter("TorokuUser", entity.TorokuUser)
+            prms(6) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
             Return Helper.ExecuteNonQuery( _
                             tran, _
@@ -602,18 +602,18 @@ Namespace DBA
                                 As Integer
 
             Dim prms(5) As IDataParameter
-            prms(0) = Helper.CreateHasSettedParameter("No", CType(entity.No, String))
-            prms(1) = Helper.CreateHasSettedParameter("Ichi", CType(entity.Ichi, String))
-            prms(2) = Helper.CreateHasSettedParameter("Name", CType(entity.Meisyo, String))
-            prms(3) = Helper.CreateHasSettedParameter("DelFlg", CType(entity.DelFlg, Integer))
+            prms(0) = Helper.CreateHasSettedParameter("No", entity.No)
+            prms(1) = Helper.CreateHasSettedParameter("Ichi", entity.Ichi)
+            prms(2) = Helper.CreateHasSettedParameter("Name", entity.Meisyo)
+            prms(3) = Helper.CreateHasSettedParameter("DelFlg", entity.DelFlg)
             ' An unset date (Nothing, which is Date.MinValue) is written as NULL instead of a real
             ' date.
             If entity.KoshinBi = Nothing Then
                 prms(4) = Helper.CreateHasSettedParameter("KoshinBi", DBNull.Value)
             Else
-                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", CType(entity.KoshinBi, Date))
+                prms(4) = Helper.CreateHasSettedParameter("KoshinBi", entity.KoshinBi)
             End If
-            prms(5) = Helper.CreateHasSettedParameter("KoshinUser", CType(entity.KoshinUser, String))
+            prms(5) = Helper.CreateHasSettedParameter("KoshinUser", entity.KoshinUser)
 
 
             Return Helper.ExecuteNonQuery( _
