@@ -16,7 +16,7 @@ Namespace DBA
 
             ' Reads outside any transaction on a connection from GetConnection. Rows come back
             ' ordered by 明細つなぎ区分 and then 行番号.
-            Dim dtDetail As DataSet
+            Dim dsDetail As DataSet
             'パラメータ設定
             Dim params(1) As IDataParameter
             ' Both parameters are always bound, even when CreateListDataSQL leaves the matching
@@ -24,22 +24,22 @@ Namespace DBA
             params(0) = CreateHasSettedParameter("@MeisaiTsunagiKbn", strHinagataMeisai)
             params(1) = CreateHasSettedParameter("@GyoNo", strGyoNo)
 
-            dtDetail = ExecuteDataset(GetConnection(), CommandType.Text, _
+            dsDetail = ExecuteDataset(GetConnection(), CommandType.Text, _
                 CreateListDataSQL(strHinagataMeisai, strGyoNo), params)
 
             ' No row returns Nothing rather than an empty table, so callers must test for Nothing
             ' before using the result.
-            If IsNothing(dtDetail) Then
+            If IsNothing(dsDetail) Then
                 Return Nothing
             End If
-            If IsNothing(dtDetail.Tables(0)) Then
+            If IsNothing(dsDetail.Tables(0)) Then
                 Return Nothing
             End If
-            If dtDetail.Tables(0).Rows.Count = 0 Then
+            If dsDetail.Tables(0).Rows.Count = 0 Then
                 Return Nothing
             End If
 
-            Return dtDetail.Tables(0)
+            Return dsDetail.Tables(0)
 
         End Function
 
@@ -90,26 +90,26 @@ Namespace DBA
 
             ' Reuses the list query and keeps only its first row. With both arguments empty this
             ' is the first row of the whole table in key and line order, not an error.
-            Dim dtDetail As DataSet
+            Dim dsDetail As DataSet
             'パラメータ設定
             Dim params(1) As IDataParameter
             params(0) = CreateHasSettedParameter("@MeisaiTsunagiKbn", strHinagataMeisai)
             params(1) = CreateHasSettedParameter("@GyoNo", strGyoNo)
 
-            dtDetail = ExecuteDataset(GetConnection(), CommandType.Text, _
+            dsDetail = ExecuteDataset(GetConnection(), CommandType.Text, _
                 CreateListDataSQL(strHinagataMeisai, strGyoNo), params)
 
-            If IsNothing(dtDetail) Then
+            If IsNothing(dsDetail) Then
                 Return Nothing
             End If
-            If IsNothing(dtDetail.Tables(0)) Then
+            If IsNothing(dsDetail.Tables(0)) Then
                 Return Nothing
             End If
-            If dtDetail.Tables(0).Rows.Count = 0 Then
+            If dsDetail.Tables(0).Rows.Count = 0 Then
                 Return Nothing
             End If
 
-            Return ConvertDataSetToEntity(dtDetail.Tables(0))
+            Return ConvertDataSetToEntity(dsDetail.Tables(0))
 
         End Function
 
