@@ -29,15 +29,11 @@ Namespace DBA
         End Sub
 
         Public Shared Function CreateDatabase() As IDbConnection
-            Dim accessor As ICusomDataAccessor = GetConnector()
-
-            Return accessor.CreateDatabase
+            Return GetConnector().CreateDatabase
         End Function
 
         Public Shared Function CreateCommand() As IDbCommand
-            Dim accessor As ICusomDataAccessor = GetConnector()
-
-            Return accessor.CreateCommand
+            Return GetConnector().CreateCommand
         End Function
 
 
@@ -55,15 +51,11 @@ Namespace DBA
 
 
         Public Shared Function CreateAdapter() As IDbDataAdapter
-            Dim accessor As ICusomDataAccessor = GetConnector()
-
-            Return accessor.CreateAdapter
+            Return GetConnector().CreateAdapter
         End Function
 
         Public Shared Function CreateParameter() As IDataParameter
-            Dim accessor As ICusomDataAccessor = GetConnector()
-
-            Return accessor.CreateParameter
+            Return GetConnector().CreateParameter
         End Function
 
         ''' <summary>
