@@ -93,12 +93,12 @@ Namespace BR
 
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
-                Using ent As New DBA.dbaPasswordSyosaiM
+                Using dba As New DBA.dbaPasswordSyosaiM
                     ' Elements must be entityPasswordSyosaiM. Either all deletes commit or none
                     ' do, and an empty list commits nothing.
                     For Each Entity As Entity.entityPasswordSyosaiM In DeleteArray
                         '削除
-                        ent.Delete(transaction, Entity)
+                        dba.Delete(transaction, Entity)
                     Next
                 End Using
 
@@ -136,18 +136,18 @@ Namespace BR
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
 
-                Using ent As New DBA.dbaPasswordSyosaiM
+                Using dba As New DBA.dbaPasswordSyosaiM
 
                     ' All inserts run before any update on the same transaction. A failed insert
                     ' therefore stops the call before any update is attempted.
                     For Each Entity As Entity.entityPasswordSyosaiM In regArray
                         '新規登録
-                        ent.Insert(transaction, Entity)
+                        dba.Insert(transaction, Entity)
                     Next
 
                     For Each Entity As Entity.entityPasswordSyosaiM In updArray
                         'データ更新
-                        ent.Update(transaction, Entity)
+                        dba.Update(transaction, Entity)
                     Next
                 End Using
 
@@ -187,18 +187,18 @@ Namespace BR
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
 
-                Using ent As New DBA.dbaPasswordSyosaiM
+                Using dba As New DBA.dbaPasswordSyosaiM
 
                     For Each Entity As Entity.entityPasswordSyosaiM In insArray
                         '新規登録
-                        ent.Insert(transaction, Entity)
+                        dba.Insert(transaction, Entity)
                     Next
 
                     ' This differs from RegistData only here, where each entity goes to Update2
                     ' instead of Update.
                     For Each Entity As Entity.entityPasswordSyosaiM In updArray
                         'データ更新
-                        ent.Update2(transaction, Entity)
+                        dba.Update2(transaction, Entity)
                     Next
                 End Using
 

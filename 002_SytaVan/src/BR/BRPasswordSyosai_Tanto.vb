@@ -81,20 +81,20 @@ Namespace BR
                 ' yet committed.
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
-                Using ent As New DBA.dbaPasswordSyosai_Tanto
+                Using dba As New DBA.dbaPasswordSyosai_Tanto
                     ' Every element must be an entityPasswordSyosai_Tanto, or the cast throws
                     ' inside the Try and the batch rolls back. A Nothing list also throws here.
                     ' Empty lists commit nothing and return True.
                     For Each Entity As Entity.entityPasswordSyosai_Tanto In regArray
                         '新規登録
-                        ent.Insert(transaction, Entity)
+                        dba.Insert(transaction, Entity)
                     Next
 
                     ' Updates run after all inserts on the same transaction, so an update can see
                     ' rows inserted earlier in this call.
                     For Each Entity As Entity.entityPasswordSyosai_Tanto In updArray
                         'データ更新
-                        ent.Update(transaction, Entity)
+                        dba.Update(transaction, Entity)
                     Next
                 End Using
 
@@ -132,11 +132,11 @@ Namespace BR
 
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
-                Using ent As New DBA.dbaPasswordSyosai_Tanto
+                Using dba As New DBA.dbaPasswordSyosai_Tanto
                     ' Only Update2 runs here, and a failure on any entity rolls back all of them.
                     For Each Entity As Entity.entityPasswordSyosai_Tanto In updArray
                         'データ更新
-                        ent.Update2(transaction, Entity)
+                        dba.Update2(transaction, Entity)
                     Next
                 End Using
 
@@ -171,10 +171,10 @@ Namespace BR
 
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
-                Using ent As New DBA.dbaPasswordSyosai_Tanto
+                Using dba As New DBA.dbaPasswordSyosai_Tanto
                     For Each Entity As Entity.entityPasswordSyosai_Tanto In DeleteArray
                         '削除
-                        ent.Delete(transaction, Entity)
+                        dba.Delete(transaction, Entity)
                     Next
                 End Using
 
@@ -209,11 +209,11 @@ Namespace BR
 
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
-                Using ent As New DBA.dbaPasswordSyosai_Tanto
+                Using dba As New DBA.dbaPasswordSyosai_Tanto
                     ' Each entity goes to Delete2, not Delete, and all deletes share one commit.
                     For Each Entity As Entity.entityPasswordSyosai_Tanto In DeleteArray
                         '更新
-                        ent.Delete2(transaction, Entity)
+                        dba.Delete2(transaction, Entity)
                     Next
                 End Using
 

@@ -23,8 +23,8 @@ Public Class brHyoshiToroku_TokkiJikou206
     ''' <returns>DataTable</returns>
     ''' <remarks></remarks>
     Public Function SelectListData() As DataTable
-        Using strDba As DBA.dbaHyoshiToroku_TokkiJikou206 = New DBA.dbaHyoshiToroku_TokkiJikou206()
-            Dim usrTable As DataTable = strDba.SelectListData()
+        Using dba As DBA.dbaHyoshiToroku_TokkiJikou206 = New DBA.dbaHyoshiToroku_TokkiJikou206()
+            Dim usrTable As DataTable = dba.SelectListData()
             ' When the data layer gives no table, the caller gets Nothing rather than an empty
             ' table.
             If IsNothing(usrTable) Then
@@ -50,8 +50,8 @@ Public Class brHyoshiToroku_TokkiJikou206
     ''' <remarks></remarks>
     Public Function SelectListData2(ByVal strName As String, ByVal bolDelFlg As Boolean, ByVal strTorokubiSt As String, ByVal strTorokubiEN As String, _
                                               ByVal strKoshinbiST As String, ByVal strKoshinbiEN As String, ByVal strTorokuUser As String, ByVal strKoshinUser As String) As DataTable
-        Using strDba As DBA.dbaHyoshiToroku_TokkiJikou206 = New DBA.dbaHyoshiToroku_TokkiJikou206()
-            Dim usrTable As DataTable = strDba.SelectListData2(strName, bolDelFlg, strTorokubiSt, strTorokubiEN, strKoshinbiST, strKoshinbiEN, strTorokuUser, strKoshinUser)
+        Using dba As DBA.dbaHyoshiToroku_TokkiJikou206 = New DBA.dbaHyoshiToroku_TokkiJikou206()
+            Dim usrTable As DataTable = dba.SelectListData2(strName, bolDelFlg, strTorokubiSt, strTorokubiEN, strKoshinbiST, strKoshinbiEN, strTorokuUser, strKoshinUser)
             If IsNothing(usrTable) Then
                 Return Nothing
             End If

@@ -72,12 +72,12 @@ Namespace BR
 
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
-                Using ent As New DBA.dbaPasswordSyosaiSF
+                Using dba As New DBA.dbaPasswordSyosaiSF
                     ' Each element must be an entityPasswordSyosaiSF. A wrong type or a Nothing
                     ' list throws inside the Try and rolls back.
                     For Each Entity As Entity.entityPasswordSyosaiSF In DeleteArray
                         '削除
-                        ent.Delete(transaction, Entity)
+                        dba.Delete(transaction, Entity)
                     Next
                 End Using
 
@@ -115,18 +115,18 @@ Namespace BR
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
 
-                Using ent As New DBA.dbaPasswordSyosaiSF
+                Using dba As New DBA.dbaPasswordSyosaiSF
 
                     For Each Entity As Entity.entityPasswordSyosaiSF In regArray
                         '新規登録
-                        ent.Insert(transaction, Entity)
+                        dba.Insert(transaction, Entity)
                     Next
 
                     ' Updates follow every insert in the same transaction, so they can see rows
                     ' inserted by this call.
                     For Each Entity As Entity.entityPasswordSyosaiSF In updArray
                         'データ更新
-                        ent.Update(transaction, Entity)
+                        dba.Update(transaction, Entity)
                     Next
                 End Using
 
@@ -167,17 +167,17 @@ Namespace BR
                 transaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
 
 
-                Using ent As New DBA.dbaPasswordSyosaiSF
+                Using dba As New DBA.dbaPasswordSyosaiSF
 
                     For Each Entity As Entity.entityPasswordSyosaiSF In insArray
                         '新規登録
-                        ent.Insert(transaction, Entity)
+                        dba.Insert(transaction, Entity)
                     Next
 
                     ' Update2 is the only difference from RegistData.
                     For Each Entity As Entity.entityPasswordSyosaiSF In updArray
                         'データ更新
-                        ent.Update2(transaction, Entity)
+                        dba.Update2(transaction, Entity)
                     Next
                 End Using
 
