@@ -8,7 +8,7 @@ Public Class Database
 
     Public ReadOnly Server As StandIn = StandIn.Start()
 
-    ''' <summary>外堀 as 001_DBUpdateTool leaves it: 自動処理管理ファイル's ﾊﾟﾀｰﾝ名称 renamed パターン名称.</summary>
+    ''' <summary>外堀 as DBUpdateTool leaves it: 自動処理管理ファイル's ﾊﾟﾀｰﾝ名称 renamed パターン名称.</summary>
     Public Sub New()
         Using cn = Helper.GetConnection("1", "外堀")
             Helper.ExecuteNonQuery(cn, CommandType.Text, "EXEC sp_rename '自動処理管理ファイル.ﾊﾟﾀｰﾝ名称', 'パターン名称', 'COLUMN'")

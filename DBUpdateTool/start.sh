@@ -21,7 +21,7 @@ until (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; do
 done
 
 if [ -n "${DISPLAY:-}" ]; then
-  mono 001_DBUpdateTool/src/bin/Release/DBUpdateTool.exe
+  mono DBUpdateTool/src/bin/Release/DBUpdateTool.exe
 else
-  xvfb-run -a mono 001_DBUpdateTool/src/bin/Release/DBUpdateTool.exe
+  xvfb-run -a mono DBUpdateTool/src/bin/Release/DBUpdateTool.exe
 fi
