@@ -238,8 +238,11 @@ Public Class JobTests
         br.RegistData(List(line(1D, "消火器"), line(2D, "誘導灯")), List())
         Dim changed = line(3D, "誘導灯(更新)")
         changed.OldIchi = 2
+        changed.Kiki1Bugakari = 0.75D : changed.Sogo5Tanka = 1250.5D     ' band rates and prices keep their fractions
         br.RegistData(List(), List(changed))
         Assert.Equal("誘導灯(更新)", br.SelectUserEntity("J12-1", "3", "1").HinmokuName)
+        Dim updated = br.SelectUserEntity("J12-1", "3", "1")
+        Assert.Equal({0.75D, 1250.5D}, {updated.Kiki1Bugakari, updated.Sogo5Tanka})
         br.CopyData2("J12-1", "J12-2", "PC2")
         br.DeleteData4("J12-1", 1, 2D)                                    ' lines from 2 on
         Assert.Equal({"消火器"}, Column(br.SelectListData("J12-1"), "品目名称"))

@@ -338,38 +338,38 @@ Public Class entityTenkenMitsumoriMeisai
         End Set
     End Property
 
-    Public Property Kiki1Bugakari() As Integer
+    Public Property Kiki1Bugakari() As Decimal
         Get
             Return _Kiki1Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki1Bugakari = value
         End Set
     End Property
 
-    Public Property Kiki1Tanka() As Integer
+    Public Property Kiki1Tanka() As Decimal
         Get
             Return _Kiki1Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki1Tanka = value
         End Set
     End Property
 
-    Public Property Sogo1Bugakari() As Integer
+    Public Property Sogo1Bugakari() As Decimal
         Get
             Return _Sogo1Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo1Bugakari = value
         End Set
     End Property
 
-    Public Property Sogo1Tanka() As Integer
+    Public Property Sogo1Tanka() As Decimal
         Get
             Return _Sogo1Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo1Tanka = value
         End Set
     End Property
@@ -392,38 +392,38 @@ Public Class entityTenkenMitsumoriMeisai
         End Set
     End Property
 
-    Public Property Kiki2Bugakari() As Integer
+    Public Property Kiki2Bugakari() As Decimal
         Get
             Return _Kiki2Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki2Bugakari = value
         End Set
     End Property
 
-    Public Property Kiki2Tanka() As Integer
+    Public Property Kiki2Tanka() As Decimal
         Get
             Return _Kiki2Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki2Tanka = value
         End Set
     End Property
 
-    Public Property Sogo2Bugakari() As Integer
+    Public Property Sogo2Bugakari() As Decimal
         Get
             Return _Sogo2Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo2Bugakari = value
         End Set
     End Property
 
-    Public Property Sogo2Tanka() As Integer
+    Public Property Sogo2Tanka() As Decimal
         Get
             Return _Sogo2Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo2Tanka = value
         End Set
     End Property
@@ -446,38 +446,38 @@ Public Class entityTenkenMitsumoriMeisai
         End Set
     End Property
 
-    Public Property Kiki3Bugakari() As Integer
+    Public Property Kiki3Bugakari() As Decimal
         Get
             Return _Kiki3Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki3Bugakari = value
         End Set
     End Property
 
-    Public Property Kiki3Tanka() As Integer
+    Public Property Kiki3Tanka() As Decimal
         Get
             Return _Kiki3Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki3Tanka = value
         End Set
     End Property
 
-    Public Property Sogo3Bugakari() As Integer
+    Public Property Sogo3Bugakari() As Decimal
         Get
             Return _Sogo3Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo3Bugakari = value
         End Set
     End Property
 
-    Public Property Sogo3Tanka() As Integer
+    Public Property Sogo3Tanka() As Decimal
         Get
             Return _Sogo3Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo3Tanka = value
         End Set
     End Property
@@ -500,38 +500,38 @@ Public Class entityTenkenMitsumoriMeisai
         End Set
     End Property
 
-    Public Property Kiki4Bugakari() As Integer
+    Public Property Kiki4Bugakari() As Decimal
         Get
             Return _Kiki4Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki4Bugakari = value
         End Set
     End Property
 
-    Public Property Kiki4Tanka() As Integer
+    Public Property Kiki4Tanka() As Decimal
         Get
             Return _Kiki4Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki4Tanka = value
         End Set
     End Property
 
-    Public Property Sogo4Bugakari() As Integer
+    Public Property Sogo4Bugakari() As Decimal
         Get
             Return _Sogo4Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo4Bugakari = value
         End Set
     End Property
 
-    Public Property Sogo4Tanka() As Integer
+    Public Property Sogo4Tanka() As Decimal
         Get
             Return _Sogo4Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo4Tanka = value
         End Set
     End Property
@@ -554,38 +554,38 @@ Public Class entityTenkenMitsumoriMeisai
         End Set
     End Property
 
-    Public Property Kiki5Bugakari() As Integer
+    Public Property Kiki5Bugakari() As Decimal
         Get
             Return _Kiki5Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki5Bugakari = value
         End Set
     End Property
 
-    Public Property Kiki5Tanka() As Integer
+    Public Property Kiki5Tanka() As Decimal
         Get
             Return _Kiki5Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Kiki5Tanka = value
         End Set
     End Property
 
-    Public Property Sogo5Bugakari() As Integer
+    Public Property Sogo5Bugakari() As Decimal
         Get
             Return _Sogo5Bugakari
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo5Bugakari = value
         End Set
     End Property
 
-    Public Property Sogo5Tanka() As Integer
+    Public Property Sogo5Tanka() As Decimal
         Get
             Return _Sogo5Tanka
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Decimal)
             _Sogo5Tanka = value
         End Set
     End Property
