@@ -28,6 +28,7 @@ Public Class CalculationTests
         Assert.Equal({"B", "C"}, Col(br.SelectListData(), "コード"))
         Assert.Equal(0.9D, br.SelectUserEntity("C").Ritsu)
         Assert.Equal(GetType(Decimal), br.SelectListData2("", False, "", "", "", "", "", "").Columns(2).DataType)
+        Assert.Equal({"C"}, Col(br.SelectListData2("値引", False, "", "", "", "", "", ""), "コード"))   ' by a part of the name
         br.DeleteData1(L(New entityKingakuRitsuCyosei With {.Code = "B"}))
         Assert.Equal({"C"}, Col(br.SelectListData(), "コード"))
     End Sub

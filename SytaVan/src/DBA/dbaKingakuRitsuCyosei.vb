@@ -76,7 +76,8 @@ Namespace DBA
             CreateListDataSQL = cmdText.ToString
         End Function
         ''' <summary>
-        ''' Returns コード, 名称 and 率 ordered by コード, or Nothing when no rows come back.
+        ''' Returns コード, 名称 and 率 ordered by コード, or Nothing when no rows come back. A given name
+        ''' keeps the rows whose 名称 holds it; the table has no delete flag, dates or users to filter.
         ''' </summary>
         Public Function SelectListData2(ByVal strMeisyo As String, _
                                         ByVal bolDelFlg As Boolean, _
@@ -144,6 +145,11 @@ Namespace DBA
                 .Append("	率             " & ControlChars.CrLf)
                 .Append("From " & ControlChars.CrLf)
                 .Append("	金額率調整ファイル " & ControlChars.CrLf)
+                If strMeisyo <> Nothing Then                               '名称
+                    .Append("Where " & ControlChars.CrLf)
+                    .Append("	名称 like @strMeisyo " & ControlChars.CrLf)
+                    clsParam.AttachParameter(ArySearch, "@strMeisyo", "%" & strMeisyo & "%")
+                End If
                 .Append("   ORDER BY       " & ControlChars.CrLf)
                 .Append("   コード         " & ControlChars.CrLf)
             End With
