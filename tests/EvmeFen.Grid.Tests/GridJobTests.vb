@@ -41,6 +41,9 @@ Public Class GridJobTests
         Dim spd = Grid("FpSpread1", 3, 3)
         UI.SpreadCommonMDI.SpreadSettings(spd)
         Assert.Equal(0, spd.ActiveSheet.RowCount)
+        For Each header In {spd.ActiveSheet.ColumnHeader.DefaultStyle, spd.ActiveSheet.RowHeader.DefaultStyle}   ' captions show on the default colour
+            Assert.NotEqual(header.BackColor.ToArgb(), header.ForeColor.ToArgb())
+        Next
         Assert.Equal(SpreadActions.ClipboardPasteValues, spd.GetInputMap(InputMapMode.WhenFocused).Get(New Keystroke(Keys.V, Keys.Control)))
         Assert.Equal(SpreadActions.ClipboardCopy, spd.GetInputMap(InputMapMode.WhenAncestorOfFocused).Get(New Keystroke(Keys.C, Keys.Control)))
 

@@ -142,9 +142,8 @@ Partial Public Class SpreadCommonMDI
                 ' ヘッダー 3D表示 縦文字を抑止
                 Dim subb1 As EnhancedRowHeaderRenderer
                 ' RGB packs the parts as R + G*256 + B*65536, and FromOle reads them back; for
-                ' example, (0, 64, 128) gives 8404992. Header text is always white, so the colour
-                ' passed in must contrast with white, and the defaults 255, 255, 255 produce
-                ' white.
+                ' example, (0, 64, 128) gives 8404992. Header text is black, as in the sibling
+                ' settings, so it shows on the default colour 255, 255, 255, which is white.
                 subb1 = New EnhancedRowHeaderRenderer(ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB)), ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB)), Color.RosyBrown, ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB)), ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB)), Color.RosyBrown)
                 subb1.WordWrap = False
                 .ColumnHeader.DefaultStyle.Renderer = subb1
@@ -153,7 +152,7 @@ Partial Public Class SpreadCommonMDI
                 .ColumnHeader.DefaultStyle.Border = New FarPoint.Win.LineBorder(Color.RosyBrown, 0)
                 .ColumnHeader.DefaultStyle.HorizontalAlignment = CellHorizontalAlignment.Center
                 .ColumnHeader.DefaultStyle.BackColor = ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB))
-                .ColumnHeader.DefaultStyle.ForeColor = Color.White
+                .ColumnHeader.DefaultStyle.ForeColor = Color.Black
                 .ColumnHeader.DefaultStyle.Font = New Font("MS PGothic", 11.25)
 
                 ' ヘッダー 3D表示 縦文字を抑止
@@ -165,7 +164,7 @@ Partial Public Class SpreadCommonMDI
                 .RowHeader.DefaultStyle.Border = New FarPoint.Win.LineBorder(Color.RosyBrown, 0)
                 .RowHeader.DefaultStyle.HorizontalAlignment = CellHorizontalAlignment.Center
                 .RowHeader.DefaultStyle.BackColor = ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB))
-                .RowHeader.DefaultStyle.ForeColor = Color.White
+                .RowHeader.DefaultStyle.ForeColor = Color.Black
 
                 .RowHeader.DefaultStyle.Font = New Font("MS PGothic", 11.25)
 

@@ -145,7 +145,7 @@ Partial Public Class SpreadCommonMDIG
                 .ColumnHeader.DefaultStyle.Border = New FarPoint.Win.LineBorder(System.Drawing.Color.RosyBrown, 0)
                 .ColumnHeader.DefaultStyle.HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Center
                 .ColumnHeader.DefaultStyle.BackColor = ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB))
-                .ColumnHeader.DefaultStyle.ForeColor = System.Drawing.Color.White
+                .ColumnHeader.DefaultStyle.ForeColor = System.Drawing.Color.Black
                 .ColumnHeader.DefaultStyle.Font = New System.Drawing.Font("MS PGothic", 11.25!)
 
                 ' RowHederStyle Set
@@ -162,7 +162,7 @@ Partial Public Class SpreadCommonMDIG
                 .RowHeader.DefaultStyle.Border = New FarPoint.Win.LineBorder(System.Drawing.Color.RosyBrown, 0)
                 .RowHeader.DefaultStyle.HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Center
                 .RowHeader.DefaultStyle.BackColor = ColorTranslator.FromOle(RGB(isHeadBackColorR, isHeadBackColorG, isHeadBackColorB))
-                .RowHeader.DefaultStyle.ForeColor = System.Drawing.Color.White
+                .RowHeader.DefaultStyle.ForeColor = System.Drawing.Color.Black
                 .RowHeader.DefaultStyle.Font = New System.Drawing.Font("MS PGothic", 11.25!)
 
                 ' Sheet Corner
