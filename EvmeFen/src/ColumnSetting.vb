@@ -666,8 +666,10 @@ Public Class ColumnSetting
                     Exit Sub
                 End If
                 counter = 0
-                ' Columns are applied by position: the n-th Column element sets sheet column n.
+                ' Columns are applied by position: the n-th Column element sets sheet column n, and
+                ' saved columns past the sheet's last are skipped.
                 For Each column In programs
+                    If counter >= worksheet.ColumnCount Then Exit For
                     '   該当するWidthのノードからプロパティノードのリストを取得する
                     widthes = column.GetElementsByTagName("Width")
                     For Each width In widthes

@@ -118,6 +118,10 @@ Public Class GridJobTests
         Dim other = Grid("FpSpread1", 1, 3)
         ColumnSetting.Load_SpreadWidth(other, "MainCircle", "Estimate", "Detail", "Grid", AppFolder:=Temp)
         Assert.Equal({50.0F, 70.0F, 141.0F}, Enumerable.Range(0, 3).Select(Function(c) other.ActiveSheet.Columns(c).Width))
+
+        Dim fewer = Grid("FpSpread1", 1, 2)                                 ' the sheet has lost a column since
+        ColumnSetting.Load_SpreadWidth(fewer, "MainCircle", "Estimate", "Detail", "Grid", AppFolder:=Temp)
+        Assert.Equal({50.0F, 70.0F}, Enumerable.Range(0, 2).Select(Function(c) fewer.ActiveSheet.Columns(c).Width))
     End Sub
 
 End Class
